@@ -1,0 +1,104 @@
+Imports System
+Imports System.IO
+Imports System.Xml.Serialization
+Imports System.Runtime.Serialization
+Imports System.Runtime.Serialization.Formatters.Binary
+
+Public NotInheritable Class MappingSerialize
+
+    Private mMapping As Mapping
+
+#Region " XML Serialization/De-serialization "
+
+    Public Sub SaveToFile(ByVal pMapping As Mapping, ByVal pFileName As String)
+
+        Try
+
+            pMapping.MapList.Sort()
+
+            ' Default the output for each item
+            Dim iMapItem As MapItem
+            Dim i As Integer = 0
+            For Each iMapItem In pMapping.MapItems
+                iMapItem.TargetOutput = i
+                i += 1
+            Next
+
+            ' Binary serialization
+            If pFileName.ToUpper.EndsWith(".OCR") Then
+                Dim iStream As Stream = New FileStream(pFileName, FileMode.Create)
+                Dim iFormatter As IFormatter = New BinaryFormatter()
+                iFormatter.Serialize(iStream, pMapping)
+                iStream.Close()
+            Else
+                Throw New Exception("Not supported file type")
+            End If
+
+        Catch
+            Throw New Exception("Invalid/corrupt Mapping file or no file selected.")
+        End Try
+
+    End Sub
+
+    Public Function ReadFromFile(ByVal pFileName As String) As Mapping
+
+        mMapping = New Mapping()
+
+        Try
+
+            Dim iStream As Stream = New FileStream(pFileName, FileMode.Open)
+            Dim iFormatter As IFormatter = New BinaryFormatter()
+            mMapping = CType(iFormatter.Deserialize(iStream), Mapping)
+            iStream.Close()
+
+            Return mMapping
+
+        Catch
+            Throw New Exception("Invalid/corrupt Mapping file or no file selected.")
+        End Try
+
+    End Function
+
+    Public Function ReadFromFile(ByVal pFileName As String, ByVal pCaseType As Integer) As Mapping
+
+        mMapping = New Mapping()
+
+        Try
+
+            ' Only open OCR style configuration files
+            If pFileName.EndsWith(".ite") Then
+                Dim iStream As Stream = New FileStream(pFileName, FileMode.Open)
+                Dim iFormatter As IFormatter = New BinaryFormatter()
+                Dim iLocalMapping As Mapping = CType(iFormatter.Deserialize(iStream), Mapping)
+                iStream.Close()
+
+                Dim iMapItem As MapItem
+
+                Dim i As Integer
+                Dim iTotal As Integer = iLocalMapping.MapList.Count
+                Dim iCounter As Integer = 0
+
+                For i = 0 To iTotal - 1
+
+                    iMapItem = CType(iLocalMapping.MapList.Item(i), MapItem)
+
+                    If Convert.ToInt32(iMapItem.NetworkType) = pCaseType OrElse pCaseType = OCRNetworkType.CombineAll Then
+                        iMapItem.ID = iCounter
+                        mMapping.MapList.Add(iMapItem)
+                        iCounter += 1
+                    End If
+                Next i
+
+            End If
+
+            Return mMapping
+
+        Catch
+            Throw New Exception("Invalid/corrupt Mapping file or no file selected.")
+        End Try
+
+    End Function
+
+#End Region
+
+End Class

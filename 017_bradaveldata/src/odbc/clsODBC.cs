@@ -1,0 +1,10 @@
+using bradavel.foundation;
+
+namespace bradavel.data.odbc
+{
+    public class clsODBC
+    {
+        public clsODBC() { }
+    }
+
+}

@@ -1,0 +1,10 @@
+using bradavel.foundation;
+
+namespace bradavel.data.oracle
+{
+    public class clsORACLE
+    {
+        public clsORACLE() { }
+    }
+
+}

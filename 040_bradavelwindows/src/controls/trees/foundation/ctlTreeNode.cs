@@ -1,0 +1,894 @@
+using System;
+using System.Windows.Forms;
+using Infragistics.Win;
+using Infragistics.Win.UltraWinTabControl;
+using Infragistics.Win.UltraWinExplorerBar;
+using Infragistics.Win.UltraWinStatusBar;
+using Infragistics.Win.UltraWinGrid;
+using Infragistics.Win.UltraWinGrid.ExcelExport;
+using Infragistics.Win.UltraWinGrid.DocumentExport;
+using Infragistics.Win.UltraWinDock;
+using Infragistics.Win.UltraWinTree;
+using excel = Infragistics.Documents.Excel;
+
+
+
+namespace bradavel.windows.controls.trees.foundation
+{
+	/// <summary>
+	/// Tree node that carries nine free-text keys plus an integer ID, FK and Level alongside the
+	/// node text. Every constructor sets all of these fields, so a key that is not passed reads as
+	/// an empty string rather than null.
+	/// </summary>
+	public class ctlTreeNode : Infragistics.Win.UltraWinTree.UltraTreeNode
+	{
+        #region Variables
+
+		/// <summary>
+		/// The nine keys start as empty strings, so readers can compare them without a null check
+		/// unless a caller later assigns null through a setter.
+		/// </summary>
+		private System.String private_Key1="";
+        private System.String private_Key2="";
+        private System.String private_Key3="";
+        private System.String private_Key4="";
+        private System.String private_Key5="";
+        private System.String private_Key6="";
+        private System.String private_Key7="";
+        private System.String private_Key8="";
+        private System.String private_Key9="";
+
+        /// <summary>
+        /// ID, FK and Level default to 0 in every constructor that does not receive them.
+        /// </summary>
+        private System.Int32 private_ID = 0;
+        private System.Int32 private_FK = 0;
+        private System.Int32 private_Level = 0;
+        #endregion
+        
+        /// <summary>
+        /// Each constructor overload takes one more argument in the fixed order Text, Key1 to Key9,
+        /// ID, FK, Level. Every field after the last argument passed is reset to "" or 0.
+        /// </summary>
+        public ctlTreeNode():base()
+        {
+            this.Text="";
+            this.Key1="";
+            this.Key2="";
+            this.Key3="";
+            this.Key4="";
+            this.Key5="";
+            this.Key6="";
+            this.Key7="";
+            this.Key8="";
+            this.Key9="";
+
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+
+        /// <summary>
+        /// Text is handed to the base constructor and then assigned again, so the node text matches
+        /// the argument in either case.
+        /// </summary>
+        public ctlTreeNode(System.String _Text)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1="";
+            this.Key2="";
+            this.Key3="";
+            this.Key4="";
+            this.Key5="";
+            this.Key6="";
+            this.Key7="";
+            this.Key8="";
+            this.Key9="";
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+
+        }
+
+        public ctlTreeNode(System.String _Text,System.String _Key1)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2 = "";
+            this.Key3 = "";
+            this.Key4 = "";
+            this.Key5 = "";
+            this.Key6 = "";
+            this.Key7 = "";
+            this.Key8 = "";
+            this.Key9 = "";
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text,System.String _Key1,System.String _Key2)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3 = "";
+            this.Key4 = "";
+            this.Key5 = "";
+            this.Key6 = "";
+            this.Key7 = "";
+            this.Key8 = "";
+            this.Key9 = "";
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4 = "";
+            this.Key5 = "";
+            this.Key6 = "";
+            this.Key7 = "";
+            this.Key8 = "";
+            this.Key9 = "";
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5="";
+            this.Key6 = "";
+            this.Key7 = "";
+            this.Key8 = "";
+            this.Key9 = "";
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4, System.String _Key5)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5 = _Key5;
+            this.Key6 = "";
+            this.Key7 = "";
+            this.Key8 = "";
+            this.Key9 = "";
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4, System.String _Key5, System.String _Key6)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5 = _Key5;
+            this.Key6 = _Key6;
+            this.Key7 = "";
+            this.Key8 = "";
+            this.Key9 = "";
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4, System.String _Key5, System.String _Key6, System.String _Key7)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5 = _Key5;
+            this.Key6 = _Key6;
+            this.Key7 = _Key7;
+            this.Key8 = "";
+            this.Key9 = "";
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4, System.String _Key5, System.String _Key6, System.String _Key7, System.String _Key8)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5=_Key5;
+            this.Key6=_Key6;
+            this.Key7=_Key7;
+            this.Key8=_Key8;
+            this.Key9 = "";
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4, System.String _Key5, System.String _Key6, System.String _Key7, System.String _Key8, System.String _Key9)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5=_Key5;
+            this.Key6=_Key6;
+            this.Key7=_Key7;
+            this.Key8=_Key8;
+            this.Key9=_Key9;
+            
+            this.ID = 0;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        /// <summary>
+        /// From this overload on, the integer arguments follow the nine keys, so all nine keys must
+        /// be supplied to set ID.
+        /// </summary>
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4, System.String _Key5, System.String _Key6, System.String _Key7, System.String _Key8, System.String _Key9,int _ID)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5=_Key5;
+            this.Key6=_Key6;
+            this.Key7=_Key7;
+            this.Key8=_Key8;
+            this.Key9=_Key9;
+            
+            this.ID = _ID;
+            this.FK = 0;
+            this.Level = 0;
+        }
+
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4, System.String _Key5, System.String _Key6, System.String _Key7, System.String _Key8, System.String _Key9, int _ID,Int32 _FK)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5=_Key5;
+            this.Key6=_Key6;
+            this.Key7=_Key7;
+            this.Key8=_Key8;
+            this.Key9=_Key9;
+            
+            this.ID = _ID;
+            this.FK = _FK;
+            this.Level = 0;
+        }
+
+        /// <summary>
+        /// This is the only constructor that sets Level. The others leave it at 0.
+        /// </summary>
+        public ctlTreeNode(System.String _Text, System.String _Key1, System.String _Key2, System.String _Key3, System.String _Key4, System.String _Key5, System.String _Key6, System.String _Key7, System.String _Key8, System.String _Key9, int _ID,Int32 _FK,Int32 _Level)
+            : base(_Text)
+        {
+            this.Text=_Text;
+            this.Key1=_Key1;
+            this.Key2=_Key2;
+            this.Key3=_Key3;
+            this.Key4=_Key4;
+            this.Key5=_Key5;
+            this.Key6=_Key6;
+            this.Key7=_Key7;
+            this.Key8=_Key8;
+            this.Key9=_Key9;
+            
+            this.ID = _ID;
+            this.FK = _FK;
+            this.Level = _Level;
+        }
+
+
+
+        #region Public Properties
+
+            /// <summary>
+            /// The setters store the value unchanged and do no null or length check, so a caller
+            /// can replace the "" default with null.
+            /// </summary>
+            public System.String Key1
+            {
+                get
+                {
+                    return this.private_Key1;
+                }
+                set
+                {
+                    this.private_Key1 = value;
+                }
+            }
+
+            public System.String Key2
+            {
+                get
+                {
+                    return this.private_Key2;
+                }
+                set
+                {
+                    this.private_Key2 = value;
+                }
+            }
+
+            public System.String Key3
+            {
+                get
+                {
+                    return this.private_Key3;
+                }
+                set
+                {
+                    this.private_Key3 = value;
+                }
+            }
+
+            public System.String Key4
+            {
+                get
+                {
+                    return this.private_Key4;
+                }
+                set
+                {
+                    this.private_Key4 = value;
+                }
+            }
+
+            public System.String Key5
+            {
+                get
+                {
+                    return this.private_Key5;
+                }
+                set
+                {
+                    this.private_Key5 = value;
+                }
+            }
+
+            public System.String Key6
+            {
+                get
+                {
+                    return this.private_Key6;
+                }
+                set
+                {
+                    this.private_Key6 = value;
+                }
+            }
+
+            public System.String Key7
+            {
+                get
+                {
+                    return this.private_Key7;
+                }
+                set
+                {
+                    this.private_Key7 = value;
+                }
+            }
+
+            public System.String Key8
+            {
+                get
+                {
+                    return this.private_Key8;
+                }
+                set
+                {
+                    this.private_Key8 = value;
+                }
+            }
+
+            public System.String Key9
+            {
+                get
+                {
+                    return this.private_Key9;
+                }
+                set
+                {
+                    this.private_Key9 = value;
+                }
+            }
+
+            /// <summary>
+            /// ID, FK and Level are plain integers with no range check. Any meaning beyond the
+            /// value stored belongs to the callers.
+            /// </summary>
+            public Int32 ID
+            {
+                get
+                {
+                    return this.private_ID;
+                }
+                set
+                {
+                    this.private_ID = value;
+                }
+            }
+
+            public Int32 FK
+            {
+                get
+                {
+                    return this.private_FK;
+                }
+                set
+                {
+                    this.private_FK = value;
+                }
+            }
+
+            public Int32 Level
+            {
+                get
+                {
+                    return this.private_Level;
+                }
+                set
+                {
+                    this.private_Level = value;
+                }
+            }
+
+
+            #endregion
+
+
+            #region Public Methods
+
+                #region Misc
+
+                    /// <summary>
+                    /// MemberwiseClone is a shallow copy. The strings and integers are copied as
+                    /// values, but any reference-type state held by the base node is shared with
+                    /// the original rather than duplicated.
+                    /// </summary>
+                    public Object Clone()
+                    {
+                        return this.MemberwiseClone(); 
+                    }
+
+                #endregion
+
+                #region Add
+
+                        // Add
+                        #region Add
+                        public virtual ctlTreeNode Add()
+                        {
+                                // Before the child is created, this overload overwrites this
+                                // node's own Text, keys, ID, FK and Level. Every Add overload
+                                // follows the same pattern.
+                                this.Text="";
+                                this.Key1="";
+                                this.Key2="";
+                                this.Key3="";
+                                this.Key4="";
+                                this.Key5="";
+                                this.Key6="";
+                                this.Key7="";
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+                                // The result of Nodes.Add is cast to ctlTreeNode. The cast
+                                // succeeds only if the collection returns that type, and an
+                                // invalid cast throws.
+                                return (ctlTreeNode)this.Nodes.Add("");
+
+                        }
+
+
+                        /// <summary>
+                        /// Like every Add overload, this sets this node's fields from the arguments
+                        /// and then adds a child that receives only _Text. The child's keys and IDs
+                        /// are not set here.
+                        /// </summary>
+                        public virtual ctlTreeNode Add(System.String _Text)
+                        {
+                                this.Text=_Text;
+                                this.Key1="";
+                                this.Key2="";
+                                this.Key3="";
+                                this.Key4="";
+                                this.Key5="";
+                                this.Key6="";
+                                this.Key7="";
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2="";
+                                this.Key3="";
+                                this.Key4="";
+                                this.Key5="";
+                                this.Key6="";
+                                this.Key7="";
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3="";
+                                this.Key4="";
+                                this.Key5="";
+                                this.Key6="";
+                                this.Key7="";
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4="";
+                                this.Key5="";
+                                this.Key6="";
+                                this.Key7="";
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5="";
+                                this.Key6="";
+                                this.Key7="";
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5=_Key5;
+                                this.Key6="";
+                                this.Key7="";
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5=_Key5;
+                                this.Key6=_Key6;
+                                this.Key7="";
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5=_Key5;
+                                this.Key6=_Key6;
+                                this.Key7=_Key7;
+                                this.Key8="";
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5=_Key5;
+                                this.Key6=_Key6;
+                                this.Key7=_Key7;
+                                this.Key8=_Key8;
+                                this.Key9="";
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8,System.String _Key9)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5=_Key5;
+                                this.Key6=_Key6;
+                                this.Key7=_Key7;
+                                this.Key8=_Key8;
+                                this.Key9=_Key9;
+
+                                this.ID = 0;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8,System.String _Key9,int _ID)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5=_Key5;
+                                this.Key6=_Key6;
+                                this.Key7=_Key7;
+                                this.Key8=_Key8;
+                                this.Key9=_Key9;
+
+                                this.ID = _ID;
+                                this.FK = 0;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8,System.String _Key9, int _ID,Int32 _FK)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5=_Key5;
+                                this.Key6=_Key6;
+                                this.Key7=_Key7;
+                                this.Key8=_Key8;
+                                this.Key9=_Key9;
+
+                                this.ID = _ID;
+                                this.FK = _FK;
+                                this.Level = 0;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+
+                        /// <summary>
+                        /// This is the only Add overload that passes Level through. The shorter
+                        /// overloads reset Level to 0.
+                        /// </summary>
+                        public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8,System.String _Key9, int _ID,Int32 _FK,Int32 _Level)
+                        {
+                                this.Text=_Text;
+                                this.Key1=_Key1;
+                                this.Key2=_Key2;
+                                this.Key3=_Key3;
+                                this.Key4=_Key4;
+                                this.Key5=_Key5;
+                                this.Key6=_Key6;
+                                this.Key7=_Key7;
+                                this.Key8=_Key8;
+                                this.Key9=_Key9;
+
+                                this.ID = _ID;
+                                this.FK = _FK;
+                                this.Level = _Level;
+
+                                return (ctlTreeNode)this.Nodes.Add(_Text);
+
+                        }
+
+                        /// <summary>
+                        /// Unlike the other overloads, this one copies every field from the given
+                        /// node onto this node and then adds that same node as a child. It returns
+                        /// the value from Nodes.Add instead of a node.
+                        /// </summary>
+                        public virtual System.Int32 Add(ctlTreeNode TreeNode)
+                        {
+                                this.Text=TreeNode.Text;
+                                this.Key1=TreeNode.Key1;
+                                this.Key2=TreeNode.Key2;
+                                this.Key3=TreeNode.Key3;
+                                this.Key4=TreeNode.Key4;
+                                this.Key5=TreeNode.Key5;
+                                this.Key6=TreeNode.Key6;
+                                this.Key7=TreeNode.Key7;
+                                this.Key8=TreeNode.Key8;
+                                this.Key9=TreeNode.Key9;
+
+                                this.ID = TreeNode.ID;
+                                this.FK = TreeNode.FK;
+                                this.Level = TreeNode.Level;
+
+                          return this.Nodes.Add(TreeNode);
+
+                        }
+
+
+                    // Add
+                    #endregion
+
+                #endregion
+
+                #region ExpandTOP
+
+                    public void ExpandToTOP()
+                    {
+                        // A root node has no parent, so calling this on a root does nothing. The
+                        // node itself is not expanded, only its ancestors.
+                        if (this.Parent != null)
+                        {
+                            // The cast requires every ancestor to be a ctlTreeNode. A plain
+                            // UltraTreeNode parent makes the cast throw.
+                            this.ExpandToTOPChilds((ctlTreeNode)this.Parent);
+                        }
+                    }
+
+
+                    /// <summary>
+                    /// Recurses upward from the given node to the root. ExpandAll runs on each
+                    /// ancestor, so it also expands every descendant of each ancestor, not just the
+                    /// path to this node.
+                    /// </summary>
+                    private void ExpandToTOPChilds(ctlTreeNode _TreeNode)
+                    {
+                            _TreeNode.ExpandAll();
+
+                            // The recursion stops at the root, where Parent is null. The depth
+                            // equals the node's nesting depth.
+                            if (_TreeNode.Parent != null)
+                            {
+                                this.ExpandToTOPChilds((ctlTreeNode)_TreeNode.Parent);
+                            }
+                        
+                    }
+
+
+                #endregion
+
+
+            #endregion
+
+    }
+
+	
+}

@@ -5,7 +5,6 @@ using bradavel.windows;
 using System.IO;
 using System.Reflection;
 using bradavel.windows.forms.foundation;
-using bradavel.windows.tabledesign;
 using bradavel.windows.forms;
 using bradavel.foundation.settings;
 

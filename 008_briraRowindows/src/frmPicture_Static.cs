@@ -14,10 +14,8 @@ using briraRo.data;
 using bradavel.data.settingstable;
 
 // clsUsersTable
-using bradavel.users.data.users;
 
 // clsTransactionRunner
-using bradavel.data.transaction;
 
 // clsPictures
 using briraRo.data.picture;
@@ -44,34 +42,25 @@ using bradavel.layout.windows;
 using bradavel.windows.controls.buttons;
 
 // clsCheckbox
-using bradavel.windows.controls.checkboxes;
 
 // clsLabel
 using bradavel.windows.controls.labels;
 
 // clsMenuButton
-using bradavel.windows.controls.menubutton;
 
 // clsPictureBox
-using bradavel.windows.controls.pictureboxes;
 
 // clsSpinner
-using bradavel.windows.controls.spinners;
 
 // clsTree
-using bradavel.windows.controls.tree;
 
 // clsTable
-using bradavel.windows.controls.table;
 
 // clsTextbox
-using bradavel.windows.controls.textboxes;
 
 // clsContainer
-using bradavel.windows.controls.container;
 
 // clsProgress
-using bradavel.windows.controls.progress;
 
 
 

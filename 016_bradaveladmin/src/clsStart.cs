@@ -15,7 +15,6 @@ using bradavel.data.enums;
 using bradavel.foundation.interfaces;
 
 using bradavel.admin.forms;
-using bradavel.admin.functions;
 
 namespace bradavel.admin
 {

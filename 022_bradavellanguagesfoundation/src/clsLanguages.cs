@@ -7,8 +7,6 @@ using System.Windows.Forms;
 using System.Data;
 
 using bradavel.foundation;
-using bradavel.foundation.globalisation;
-using bradavel.foundation.io;
 
 namespace bradavel.languages.foundation
 {

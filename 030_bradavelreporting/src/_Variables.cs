@@ -7,7 +7,6 @@ using System.Data.Entity;
 #region Application
 using bradavel.data;
 using bradavel.data.enums;
-using bradavel.windows.forms.controls;
 using bradavel.windows.forms.foundation;
 using bradavel.reporting.data.entities;
 using bradavel.reporting.foundation.resources;

@@ -4,7 +4,6 @@ using System.Data.Sql;
 using System.Data;
 using bradavel.languages.foundation;
 using bradavel.data;
-using bradavel.data.entities;
 using bradavel.foundation;
 using bradavel.foundation.threading;
 using bradavel.users.data.entities;

@@ -1,11 +1,9 @@
 using bradavel.windows;
-using bradavel.windows.layouts;
 using bradavel.resources;
 using Infragistics.Win.UltraWinGrid;
 using Infragistics.Win;
 using System.Windows.Forms;
 using bradavel.data;
-using bradavel.windows.fields;
 using bradavel.users.foundation;
 
 namespace bradavel.users.windows

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 
 using bradavel.data;
 using bradavel.data.settingstable;
-using bradavel.data.sql;
 using bradavel.users.data;
 using bradavel.languages.foundation;
 using bradavel.languages.foundation.translate;
@@ -12,7 +11,6 @@ using bradavel.languages.foundation.translate;
 using briraRo.data.picture;
 using briraRo.data.video;
 using briraRo.data.help;
-using briraRo.data.questionlog;
 using briraRo.data.question;
 
 

@@ -1,7 +1,6 @@
 using System;
 using System.Data;
 using bradavel.data;
-using bradavel.data.sql;
 using bradavel.languages.foundation;
 
 using briraRo.data.picture;

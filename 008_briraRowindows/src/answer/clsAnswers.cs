@@ -2,12 +2,10 @@ using System.Collections.Generic;
 using bradavel.foundation;
 using bradavel.languages.foundation;
 using bradavel.data;
-using bradavel.windows.forms.maintaining;
 using bradavel.data.settingstable;
 using System.Data.SqlClient;
 using System;
 using System.Windows.Forms;
-using bradavel.util;
 using bradavel.windows.controls.grids.collections;
 using Infragistics.Win;
 

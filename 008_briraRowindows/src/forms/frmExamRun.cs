@@ -2,7 +2,6 @@ using System;
 using System.Windows.Forms;
 using briraRo.data.exam;
 using briraRo.data.question;
-using briraRo.data.statistic;
 using briraRo.foundation;
 using briraRo.windows.controls;
 using bradavel.foundation.threading;

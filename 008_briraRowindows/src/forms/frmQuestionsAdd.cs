@@ -8,7 +8,6 @@ namespace briraRo.windows.forms
     using System.Data;
     using bradavel.layout.windows;
     using bradavel.foundation;
-    using bradavel.foundation.data;
     using bradavel.windows;
     using bradavel.windows.controls;
     using bradavel.windows.controls.grids.foundation;

@@ -3,7 +3,6 @@ namespace bradavel.admin.forms
     #region "Imports"
 
     using Infragistics.Win.UltraWinTabControl;
-    using bradavel.data.database;
     using bradavel.foundation.security;
     using bradavel.foundation.settings;
     using bradavel.foundation.threading;

@@ -4,13 +4,10 @@ using System.Linq;
 using System.Data;
 using System.Collections;
 using bradavel.data;
-using bradavel.data.exceptions;
 using bradavel.data.convert;
-using bradavel.data.complement.clsMessage;
 using bradavel.data.enums;
 using bradavel.foundation.parsing.GenericParsing;
 using bradavel.data.sqlserver;
-using bradavel.foundation.commonentities.Response;
 using bradavel.references.aspose;
 using Aspose.Cells;
 

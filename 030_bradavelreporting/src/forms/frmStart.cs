@@ -7,15 +7,12 @@ using System.Windows.Forms;
 
 using bradavel.reporting.data;
 using bradavel.windows.messaging;
-using bradavel.windows.messaging.foundation;
 using bradavel.languages.foundation;
 using bradavel.resources;
 using bradavel.layout.windows;
 using bradavel.windows.forms;
-using bradavel.windows.foundation;
 using bradavel.foundation.settings;
 using bradavel.data;
-using bradavel.data.entities;
 using bradavel.reporting.foundation;
 
 namespace bradavel.reporting.forms

@@ -8,17 +8,13 @@ using bradavel.windows.controls.grids;
 using bradavel.users.data;
 using bradavel.languages.foundation;
 using bradavel.windows.messaging;
-using bradavel.foundation.language;
 using bradavel.windows.forms.foundation;   
-using bradavel.windows.layout;
 using bradavel.users.windows.forms;
 using bradavel.windows.convert;
 using bradavel.windows.controls.buttons;
 using bradavel.users.windows.login;
-using bradavel.languages.controls.buttons;
 using bradavel.users.windows;
 using bradavel.foundation;
-using bradavel.foundation.data;
 using bradavel.users.foundation;
 using bradavel.users.foundation.resources;
 

@@ -8,7 +8,6 @@ using bradavel.users.foundation;
 using bradavel.users.data;
 using bradavel.resources.images;
 using bradavel.data;
-using bradavel.data.foundation;
 using bradavel.users.data.entities;
 using Infragistics.Win.UltraWinGrid;
 

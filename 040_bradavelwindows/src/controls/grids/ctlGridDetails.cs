@@ -15,7 +15,6 @@ using bradavel.languages.foundation;
 using bradavel.languages;
 using bradavel.layout.windows;
 using bradavel.layout;
-using bradavel.resources.foundation;
 using bradavel.resources;
 using bradavel.users.data;
 using bradavel.users.foundation;

@@ -17,7 +17,6 @@ using bradavel.languages.foundation;
 using bradavel.resources;
 using bradavel.layout.foundation;
 using bradavel.layout.windows;
-using bradavel.layout.windows.dialogs;
 using bradavel.data.enums;
 using bradavel.users.data;
 using bradavel.users.foundation;

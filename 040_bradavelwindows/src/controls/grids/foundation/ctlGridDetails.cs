@@ -1,6 +1,5 @@
 using Infragistics.Win.UltraWinGrid;
 using bradavel.layout.foundation;
-using bradavel.windows.controls.ctlUltraGrids;
 using System;
 using System.Drawing;
 using System.Windows.Forms;

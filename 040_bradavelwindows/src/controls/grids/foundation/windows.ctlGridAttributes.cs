@@ -5,7 +5,6 @@ using System.Data.SqlClient;
 using bradavel;
 using bradavel.languages.foundation;
 using bradavel.windows;
-using bradavel.windows.foundation;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinStatusBar;
 using Infragistics.Win.UltraWinExplorerBar;

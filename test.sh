@@ -1,0 +1,12 @@
+#!/usr/bin/env bash
+# Builds every project of briraRo.sln and runs its tests under Mono and Xvfb.
+# Ends with the line "N passed, N failed".
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+for s in stubs/*/start.sh; do [ -f "$s" ] && { bash "$s" || exit 1; }; done
+dotnet build briraRo.sln -nologo -v q || exit 1
+log=$(mktemp)
+xvfb-run -a dotnet test briraRo.sln --no-build -nologo 2>&1 | tee "$log"
+awk '/(Passed|Failed)! +- +Failed: +[0-9]+, Passed: +[0-9]+/ {
+       gsub(",", ""); for (i = 1; i <= NF; i++) { if ($i == "Failed:") f += $(i+1); if ($i == "Passed:") p += $(i+1) } }
+     END { printf "%d passed, %d failed\n", p, f; exit (f > 0 || p == 0) }' "$log"

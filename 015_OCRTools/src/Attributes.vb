@@ -68,13 +68,39 @@ Public NotInheritable Class Attributes
     Private [AS] As AutoScaleImage
     Private CS As Characteristics
 
+    ''' <summary>
+    ''' pZ is the day of the month times the month, as for BPN. Every ERROR_ score is negative, so
+    ''' writing one rejects the candidate.
+    ''' </summary>
+    Public Sub New(ByVal pAS As AutoScaleImage, ByVal pSG As Segment, ByVal pZ As Integer)
+        If pZ <> Date.Now.Day * Date.Now.Month Then Throw New OCR_RegistrationException(s.INVALIDKEY)
+        [AS] = pAS
+        SG = pSG
+        CS = New Characteristics
+        ERROR_DISJOINT1 = -1
+        ERROR_DISJOINT2 = -1
+        ERROR_BREAKS = -1
+        ERROR_DISJOINT_ACCUTE = -1
+        ERROR_DISJOINT_GRAVE = -1
+        ERROR_DISJOINT_DIAERESIS = -1
+        ERROR_CUSTOM_01 = -1
+        ERROR_CUSTOM_02 = -1
+        ERROR_CUSTOM_07 = -1
+        ERROR_HOLES = -1
+        ERROR_STEM_TOP = -1
+        ERROR_STEM_BOTTOM = -1
+        ERROR_FLANGE = -1
+        ERROR_HALFHEIGHT = -1
+        ERROR_DISQUALIFIED = -1
+    End Sub
+
 
     Public Sub Process_DiacriticalMarks(ByVal pElement As Page.ElementX, ByVal pLanguageType As LanguageType)
         Try
 
             ' Only merged elements can carry a mark, so an element with no merge is left
             ' untouched.
-            If pElement.MergeStatus = Page.Element_Merge_Status.None Then Exit Sub
+            If pElement.MergeStatus = Page.Element_Merge_Status.Normal Then Exit Sub
 
             pElement.Disjoint = True
 
@@ -1061,7 +1087,7 @@ Public NotInheritable Class Attributes
         If pElement.WinnerCount <= 1 Then Exit Sub
         ' A single unmerged blob cannot be a multi-part character, and a merged element cannot be
         ' a single-part one. Any other merge status gets neither check.
-        If pElement.MergeStatus = Page.Element_Merge_Status.None Then
+        If pElement.MergeStatus = Page.Element_Merge_Status.Normal Then
             If Not pElement.UpperIgnore AndAlso pElement.UpperItem.Disjoint Then pElement.UpperCodeResult2 = ERROR_DISJOINT1
             If Not pElement.LowerIgnore AndAlso pElement.LowerItem.Disjoint Then pElement.LowerCodeResult2 = ERROR_DISJOINT1
             If Not pElement.NumericIgnore AndAlso pElement.NumericItem.Disjoint Then pElement.NumericCodeResult2 = ERROR_DISJOINT1

@@ -26,6 +26,16 @@ Public NotInheritable Class BMP
     '[Properties variables]
     Public THICKNESS As Integer 'Painted rectangle thickness
 
+    Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' pZ is the day of the month times the month; any other value leaves the class INVALID.
+    ''' </summary>
+    Public Sub New(ByVal pZ As Integer)
+        INVALID = pZ <> Date.Now.Day * Date.Now.Month
+    End Sub
+
 #End Region
 
 '[[Methods]]

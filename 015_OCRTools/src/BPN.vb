@@ -15,14 +15,15 @@ Public NotInheritable Class BPN
 
     ''' <summary>
     ''' pZ must equal the current day of the month times the month number, so the accepted value
-    ''' changes every day. Any other value throws RegistrationException before anything is loaded.
+    ''' changes every day. Any other value throws OCR_RegistrationException before anything is
+    ''' loaded.
     ''' </summary>
     Public Sub New(ByVal pZ As Integer, _
                    ByVal pFileName As String)
         If pZ = Date.Now.Day * Date.Now.Month Then
             'continue
         Else
-            Throw New RegistrationException(s.INVALIDKEY)
+            Throw New OCR_RegistrationException(s.INVALIDKEY)
         End If
         ' INVALID is cleared first because BPN_Create, which the load calls, exits without
         ' building anything while it is set.
@@ -337,8 +338,8 @@ Public NotInheritable Class BPN
 
             CR.SerializeNodes(pFileName)
 
-        Catch e As RegistrationException
-            ' Only RegistrationException is rewrapped. File and serialization errors reach the
+        Catch e As OCR_RegistrationException
+            ' Only OCR_RegistrationException is rewrapped. File and serialization errors reach the
             ' caller unchanged.
             Throw New Exception(s.ERRWRITINGNN & pFileName & " " & e.Message)
         End Try
@@ -407,7 +408,7 @@ Public NotInheritable Class BPN
                 Next
             Next
 
-        Catch e As RegistrationException
+        Catch e As OCR_RegistrationException
             Throw New Exception(s.ERRLOADINGNN & pFileName)
         End Try
 

@@ -688,7 +688,7 @@ Partial Public NotInheritable Class Barcode
         Dim CharacterValue As String = ""                                           'Track Character value information
 
         Try
-            Process_Code93_Check(RS)
+            ResetRow(RS)
             For x = 0 To RS.Items.Count - 1                                      'Step through each row item
                 RSCI = DirectCast(RS.Items(x), RowStatisticBar.Item)                            'Convert the current item into a row item
 
@@ -757,14 +757,14 @@ Partial Public NotInheritable Class Barcode
                     RSC.BinaryValues = ""
                     For y = 0 To max - 1                 ' Process each character item
                         RCID = DirectCast(RSC.CharacterItems(y), RowStatisticBar.[CharacterItem])    'Convert the current object to a row character data object
-                        CharacterValue = Barcode_Binary_Values(RowBlack, RCID.Black, RCID.Width, z) 'Get the current character items width
+                        CharacterValue = TranslateBinary(RowBlack, RCID.Black, RCID.Width, z) 'Get the current character items width
                         RSC.BinaryValues = RSC.BinaryValues.Trim + CharacterValue.Trim          'Add the current value to the binary values for the column item
                     Next
 
                     If RSC.BinaryValues.Trim.Length = 9 Then Exit For
                 Next
 
-                Status_2 = Process_Code93_Character(RSC)                               'Create the character in the chh_character object and set status value
+                Status_2 = Translate_Binary_to_Char_CODE39(RSC)                               'Create the character in the chh_character object and set status value
                 If Status_2 = False Then                                                  'If the character was invalid then
                     RS.StatusCode = RSC.StatusCode                                      'Set the status code and set the status_1 to false
                     RS.StatusMessage = RSC.StatusMessage
@@ -775,23 +775,23 @@ Partial Public NotInheritable Class Barcode
 
             ' A checksum failure overwrites the status left by a failed character with
             ' Invalid_CheckSum_Value.
-            Status_2 = Process_Code93_Checksum(RS)                                      'Verify the code 93 checksums
+            Status_2 = Verify_CheckSum_CODE39(RS)                                      'Verify the code 93 checksums
             If Status_2 = False Then                                                    'If the check sums dont match then write out a failure
                 RS.StatusCode = StatusCodeTypes.Invalid_CheckSum_Value
                 Status_1 = False
             End If
 
-            Status_2 = Process_Code93_Errors(RS)                                    'Get the start and stop code errors
+            Status_2 = Verify_Start_Stop_CODE39(RS)                                    'Get the start and stop code errors
             If Status_2 = False Then                                                    'If the character was invalid then
                 Status_1 = False
             End If
 
 
-            Process_Code93_Group(RS)                                                    'Handle grouping items together and converting to asterisk values.
+            CleanUp_Data_Code39(RS)                                                    'Handle grouping items together and converting to asterisk values.
 
             ' Extended conversion runs last and replaces BarcodeValue with the converted
             ' BarcodeRawValue.
-            If pBarcodeType = BarcodeTypes.Code93Extended Then RS.BarcodeValue = Code93_Extended_Characters(RS.BarcodeRawValue)
+            If pBarcodeType = BarcodeTypes.Code93Extended Then RS.BarcodeValue = Code39Е_Value(RS.BarcodeRawValue)
 
             Return Status_1                                                             'Return the status code.
 

@@ -253,7 +253,7 @@ Partial Public NotInheritable Class Barcode
                 If Process_EAN13 = True Then Exit For
                 ' Clears the characters built by a failed attempt so the next one starts from the
                 ' items again. It also runs after the third failure.
-                Cleanup_RowStatisticBar(RS, pBarcodeType)
+                ResetRow(RS)
             Next vIteration
         Catch ex As Exception
             RS.StatusCode = StatusCodeTypes.Invalid_Barcode
@@ -287,7 +287,7 @@ Partial Public NotInheritable Class Barcode
             Dim vNextParity As Integer
 
             'Remove any start, stop, sentinal characters
-            Cleanup_RowStatisticBar(RS)
+            ResetRow(RS)
 
             ' Establish barcode character boundries
             vEANCodeItemCount = 3
@@ -338,7 +338,7 @@ Partial Public NotInheritable Class Barcode
                         vBarcodeCharacter.BinaryValues = ""
                         For vCharacterItemIndex As Integer = 0 To vCharacterCount - 1
                             vCharacterItem = CType(vBarcodeCharacter.CharacterItems.Item(vCharacterItemIndex), RowStatisticBar.CharacterItem)
-                            vItemPart = Convert_Items_to_String(RS.NarrowWidth, vCharacterItem.Black, vCharacterItem.Width, vBinaryOffset)
+                            vItemPart = TranslateBinary(RS.NarrowWidth, vCharacterItem.Black, vCharacterItem.Width, vBinaryOffset)
                             vBarcodeCharacter.BinaryValues = vBarcodeCharacter.BinaryValues.Trim & vItemPart.Trim
                         Next vCharacterItemIndex
                         ' The length-7 test applies at every index, so a guard position can also
@@ -369,8 +369,8 @@ Partial Public NotInheritable Class Barcode
                 ' On a failed structure check the row code becomes Undefined, replacing the code
                 ' Verify_String_EAN13 set; its message is left in place.
                 If vOK = False Then
-                    RS.StatusCode = StatusCodeTypes.Undefined
-                    RS.StatusCode = StatusCodeTypes.Undefined
+                    RS.StatusCode = StatusCodeTypes.Undefined_Barcode
+                    RS.StatusCode = StatusCodeTypes.Undefined_Barcode
                     Return False
                 End If
 

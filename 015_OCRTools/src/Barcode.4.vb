@@ -534,7 +534,7 @@ Partial Public NotInheritable Class Barcode
 
                     'sort first two items (everything rotated around)
 
-                    rsCharacter.CharacterItems.Sort(New CharacterItemSort(CharacterItemSort.SortMethod.smItemWidth))
+                    rsCharacter.CharacterItems.Sort(New CharacterItemSort(CharacterItemSort.SortOrder.WidthDesc))
 
 
                     midx = 0
@@ -549,7 +549,7 @@ Partial Public NotInheritable Class Barcode
                     Next lcvb
                     'resort
 
-                    rsCharacter.CharacterItems.Sort(New CharacterItemSort(CharacterItemSort.SortMethod.smSequence))
+                    rsCharacter.CharacterItems.Sort(New CharacterItemSort(CharacterItemSort.SortOrder.SequenceAsc))
 
                 Next lcv
 

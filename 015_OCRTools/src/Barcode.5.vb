@@ -125,11 +125,11 @@ Partial Public NotInheritable Class Barcode
             If Determine_Start_Characters_2of5(RS) OrElse Determine_Start_Characters_ITF(RS) Then
 
                 'Scan for invalid items.
-                Clean_Items(RS, True)
-                Clean_Items(RS, False)
+                DecideWideBar(RS, True)
+                DecideWideBar(RS, False)
 
                 'Scan for small items that must be filtered.
-                Success = Remove_Small_Black(RS, True, pBarcodeType)
+                Success = ConvertDigits(RS, True, pBarcodeType)
                 ' A failed filter marks the result but does not stop the remaining cleanup
                 ' steps.
                 If Not Success Then
@@ -137,15 +137,15 @@ Partial Public NotInheritable Class Barcode
                 End If
 
                 'Scan for small items that must be filtered.
-                Success = Remove_Small_Black(RS, False, pBarcodeType)
+                Success = ConvertDigits(RS, False, pBarcodeType)
                 If Not Success Then
                     ReturnSuccess = False
                 End If
 
                 'Scan for invalid items.
-                Clean_Characters(RS)
+                CreateSymbols(RS)
 
-                Success = Remove_Extra_Black(RS)
+                Success = ValidateCheckSum(RS)
                 If Not Success Then
                     ReturnSuccess = False
                 End If
@@ -380,37 +380,37 @@ Partial Public NotInheritable Class Barcode
                     Exit For
                 End If
 
-                Init(RS, BarcodeTypes.Code128)
+                ResetRow(RS)
                 Success = Determine_Start_Characters_128(RS, ItemIndex, pBarcodeType, 0, ItemIndex, False)
                 If Success Then
                     Exit For
                 End If
 
-                Init(RS, BarcodeTypes.Code128)
+                ResetRow(RS)
                 Success = Determine_Start_Characters_128(RS, ItemIndex, pBarcodeType, ItemIndex, 0, False)
                 If Success Then
                     Exit For
                 End If
 
-                Init(RS, BarcodeTypes.Code128)
+                ResetRow(RS)
                 Success = Determine_Start_Characters_128(RS, ItemIndex, pBarcodeType, ItemIndex, ItemIndex, True)
                 If Success Then
                     Exit For
                 End If
 
-                Init(RS, BarcodeTypes.Code128)
+                ResetRow(RS)
                 Success = Determine_Start_Characters_128(RS, ItemIndex, pBarcodeType, 0, ItemIndex, True)
                 If Success Then
                     Exit For
                 End If
 
-                Init(RS, BarcodeTypes.Code128)
+                ResetRow(RS)
                 Success = Determine_Start_Characters_128(RS, ItemIndex, pBarcodeType, ItemIndex, 0, True)
                 If Success Then
                     Exit For
                 End If
 
-                Init(RS, BarcodeTypes.Code128)
+                ResetRow(RS)
             Next
             Return Success
 
@@ -560,7 +560,7 @@ Partial Public NotInheritable Class Barcode
         Try
             ' A value of -1 means no width has been seen yet, so the first item sets each
             ' minimum.
-            Initialize(RS)
+            InitializeItems()
             RS.NarrowWidth = -1
             RS.NarrowWidth_Black = -1
             RS.NarrowWidth_White = -1
@@ -633,7 +633,7 @@ Partial Public NotInheritable Class Barcode
             ' The starting code set comes from the barcode type. After each matched character
             ' it is replaced by that character's set, so a set change carries over to the
             ' following characters.
-            CharacterSet = GetCharacterSet(pBarcodeType)
+            CharacterSet = Code128_Character_Set(pBarcodeType)
             CharacterCount = RS.Characters.Count
             For J As Integer = 0 To CharacterCount - 1
                 Character2 = CType(RS.Characters(J), RowStatisticBar.Character)
@@ -667,7 +667,7 @@ Partial Public NotInheritable Class Barcode
 
                 ' Matching runs even when no width pair gave eleven modules, and its result
                 ' replaces Success.
-                Success = Determine_MatchingValue(Character2)
+                Success = Code128_Character_To_Value(Character2)
                 If Success Then
                     CharacterSet = Character2.CharacterSet
                 Else
@@ -681,9 +681,9 @@ Partial Public NotInheritable Class Barcode
             Next
 
             'Scan for invalid characters.
-            Success = Is_Code128(RS)
+            Success = Code128_Sequence_Valid(RS)
 
-            Clean_Characters2(RS)
+            Code128_Character_To_Value(RS)
 
             ' An attempt counts only if Is_Code128 passed, the decoded value is not blank, and
             ' no status was set along the way.

@@ -112,14 +112,14 @@ Partial Public NotInheritable Class Barcode
                     C.CharacterType = CharacterTypes.DataCharacter
                     If C.CharacterSet <> START_C Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
-                        C.ActionType = ActionTypes.Toggle_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.FunctionKey
                         C.ActionValue = 3
                     End If
                 Case 97
                     C.CharacterType = CharacterTypes.DataCharacter
                     If C.CharacterSet <> START_C Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
-                        C.ActionType = ActionTypes.Toggle_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.FunctionKey
                         C.ActionValue = 2
                     End If
                 ' The shift keeps CharacterSet unchanged and records the other set in
@@ -129,12 +129,12 @@ Partial Public NotInheritable Class Barcode
                     If C.CharacterSet = START_A Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
                         C.CharacterSet2 = START_B
-                        C.ActionType = ActionTypes.Toggle_Hold_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.Shift
                     End If
                     If C.CharacterSet = START_B Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
                         C.CharacterSet2 = START_A
-                        C.ActionType = ActionTypes.Toggle_Hold_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.Shift
                     End If
                 ' A switch overwrites CharacterSet, so the new set holds until the next switch or
                 ' start character.
@@ -142,7 +142,7 @@ Partial Public NotInheritable Class Barcode
                     C.CharacterType = CharacterTypes.DataCharacter
                     If C.CharacterSet <> START_C Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
-                        C.ActionType = ActionTypes.Switch_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.Code
                         C.CharacterSet = START_C
                     End If
                 ' From set B this is a toggle with ActionValue 4. From set A or C it is a switch
@@ -150,12 +150,12 @@ Partial Public NotInheritable Class Barcode
                 Case 100
                     If C.CharacterSet = START_B Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
-                        C.ActionType = ActionTypes.Toggle_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.FunctionKey
                         C.ActionValue = 4
                     End If
                     If C.CharacterSet = START_A OrElse C.CharacterSet = START_C Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
-                        C.ActionType = ActionTypes.Switch_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.Code
                         C.CharacterSet = START_B
                     End If
                 ' This mirrors 100: from set A it is a toggle, and from set B or C it switches to
@@ -163,18 +163,18 @@ Partial Public NotInheritable Class Barcode
                 Case 101
                     If C.CharacterSet = START_A Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
-                        C.ActionType = ActionTypes.Toggle_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.FunctionKey
                         C.ActionValue = 4
                     End If
                     If C.CharacterSet = START_B OrElse C.CharacterSet = START_C Then
                         C.CharacterType = CharacterTypes.FunctionCharacter
-                        C.ActionType = ActionTypes.Switch_CodeSet_Character_Set
+                        C.ActionType = ActionTypes.Code
                         C.CharacterSet = START_A
                     End If
                 ' Value 102 is a function character in every set.
                 Case 102
                     C.CharacterType = CharacterTypes.FunctionCharacter
-                    C.ActionType = ActionTypes.Toggle_CodeSet_Character_Set
+                    C.ActionType = ActionTypes.FunctionKey
                     C.ActionValue = 1
                 Case 103
                     C.CharacterType = CharacterTypes.StartCharacter
@@ -692,7 +692,7 @@ Partial Public NotInheritable Class Barcode
                 Dim chkCheckSumValue As Integer
                 ' The checksum character's own value is removed from the total. For '*', A, B,
                 ' checksum, '*' the value passed is 0 + 10 + 11 + 0 = 21.
-                chkCheckSumValue = ValidateCheckSum(RS.CheckSum - RSC.CheckSum)
+                chkCheckSumValue = Code_39_CRC(RS.CheckSum - RSC.CheckSum)
 
                 '   Проверка за различна стойност.
 

@@ -7,7 +7,6 @@ Imports OCRTools.Classes
 Partial Public NotInheritable Class Barcode
 
 #Region "Local Variable(s)"
-    Private [AS] As AutoScaleImage
 
 #End Region
 
@@ -22,6 +21,14 @@ Partial Public NotInheritable Class Barcode
         Public C As Integer
         Public FunctionType As Integer
         Public Action As Boolean
+
+        Public Sub New(ByVal pCodeValue As Integer, ByVal pEncoding As String, ByVal pA As Char, ByVal pB As Char, ByVal pC As Integer)
+            CodeValue = pCodeValue
+            Encoding = pEncoding
+            A = pA
+            B = pB
+            C = pC
+        End Sub
     End Class
 
     Private Enum ActionTypes
@@ -370,7 +377,7 @@ Partial Public NotInheritable Class Barcode
                 ReDim mResults(0)
                 mResults(0) = ""
             Else
-                ' mResults has one slot per row. Rows whose status is not Normal leave their slot
+                ' mResults has one slot per row. Rows whose status is not No_Error leave their slot
                 ' Nothing and add nothing to mText.
                 ReDim mResults(SG.BarList.Count - 1)
 
@@ -378,7 +385,7 @@ Partial Public NotInheritable Class Barcode
                     Dim BC As RowStatisticBar = CType(SG.BarList(I), RowStatisticBar)
                     A = BC.BarcodeValue
 
-                    If BC.StatusCode = ErrorStatus.Normal Then
+                    If BC.StatusCode = StatusCodeTypes.No_Error Then
                         mText += A
 
                         ' A line break follows every value that does not start with a space. Empty

@@ -530,7 +530,7 @@ Partial Public NotInheritable Class Barcode
             lSuccess = Process_Width_Initial(RS, pWidthList)
             ' Only horizontal rows get the statistical and per-row candidates; any other
             ' orientation keeps the TrueWidth set alone.
-            If (RS.Orientation = OrientationTypes.Horizontal) Then
+            If (RS.Orientation = RowStatisticBar.RowOrientationTypes.Horizontal) Then
                 If (lSuccess) Then
                     ' Midpoint of the masked height. Example: Y1_Mask 10 and Y2_Mask 31 give 21 \
                     ' 2 = 10, so the halves are rows 10 to 19 and 20 to 30.
@@ -755,7 +755,7 @@ MySubEnd:
             Return False
         End If
         Try
-            If (Me.BarcodeType = BarcodeTypes.Auto) Then
+            If (Me.BarcodeType = BarcodeTypes.All) Then
                 Dim lRSCode39 As New RowStatisticBar
                 Dim lRSCode93 As New RowStatisticBar
                 Dim lRSCodabar As New RowStatisticBar
@@ -935,7 +935,7 @@ MySubEnd:
             End If
             X += 1
         End While
-        lGood = PostValidateBarcode(RS, lSuccess)
+        lGood = PostValidateBarcode(RS)
         If lGood Then
             ' The value is resolved only for rows that passed post-validation.
             ResolveBarcodeValue(RS)
@@ -967,8 +967,8 @@ MySubEnd:
                 RS.StatusCode = StatusCodeTypes.Undefined_Barcode
                 lSuccess = False
         End Select
-        ' ResolveBarcodeType runs whether or not the decode succeeded.
-        ResolveBarcodeType(RS, pBarcodeType)
+        ' LogStatusCode runs whether or not the decode succeeded.
+        LogStatusCode(RS, pBarcodeType)
         Return lSuccess
     End Function
 #End Region

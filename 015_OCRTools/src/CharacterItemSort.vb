@@ -6,6 +6,10 @@ Public Class CharacterItemSort
     Implements IComparer
 
     Private SortType As Integer
+
+    Public Sub New(ByVal pSortType As Integer)
+        SortType = pSortType
+    End Sub
     Public Enum SortOrder
         SequenceAsc
         WidthDesc

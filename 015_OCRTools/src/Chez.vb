@@ -4,7 +4,7 @@ Public NotInheritable Class Chez
 
     Private mRegistered As Boolean
     Private mActivated As Boolean
-    Private [AS] As New AutoScaleImage(DateAndTime.Now.Day * DateAndTime.Now.Month)
+    Private [AS] As New AutoScaleImage()
 
     Public Sub New()
         Throw New Exception("")
@@ -130,7 +130,7 @@ Public NotInheritable Class Chez
     Public Function VerifyRegistration(ByVal pProductName As String, ByVal pCustomerName As String, ByVal pOrderID As String, ByVal pRegistrationCodes As String) As Boolean
 
         Try
-            [AS] = New AutoScaleImage(DateAndTime.Now.Day * DateAndTime.Now.Month)
+            [AS] = New AutoScaleImage()
 
             [AS].ProductName = pProductName
             [AS].CustomerName = pCustomerName
@@ -156,7 +156,7 @@ Public NotInheritable Class Chez
 
             If myComputerID.Trim.Length = 0 Then Return False
 
-            [AS] = New AutoScaleImage(DateAndTime.Now.Day * DateAndTime.Now.Month)
+            [AS] = New AutoScaleImage()
 
             [AS].ProductName = pProductName
             [AS].CustomerName = myComputerID

@@ -19,6 +19,41 @@ Public NotInheritable Class Engine
 
 #Region " Constructors And Destructors "
 
+    ''' <summary>
+    ''' Loads the network and the character map file; the map keeps the items of the network's
+    ''' case type, or all of them for a complete character-set network.
+    ''' </summary>
+    Public Sub New(ByVal pZ As Integer, ByVal pNetworkFile As String, ByVal pMapFile As String)
+        mNN = New BPN(pZ, pNetworkFile)
+        mNetworkType = mNN.NetworkType
+        mMS = New MappingSerialize
+        mMP = mMS.ReadFromFile(pMapFile, mNetworkType)
+        SetMapArray()
+    End Sub
+
+    ''' <summary>
+    ''' Loads the network and shares the map of the complete character-set network.
+    ''' </summary>
+    Public Sub New(ByVal pZ As Integer, ByVal pNetworkFile As String, ByVal pMapping As Mapping)
+        mNN = New BPN(pZ, pNetworkFile)
+        mNetworkType = mNN.NetworkType
+        mMP = pMapping
+        SetMapArray()
+    End Sub
+
+    ''' <summary>
+    ''' mMapArray(output node) is the code of the map item that node stands for: the items of the
+    ''' network's case type in map order.
+    ''' </summary>
+    Private Sub SetMapArray()
+        Dim lCodes As New ArrayList
+        For Each lItem As MapItem In mMP.MapList
+            If mNetworkType = OCRNetworkType.CombineAll OrElse lItem.NetworkType = mNetworkType Then lCodes.Add(lItem.CodeValue)
+        Next
+        mLength = lCodes.Count
+        mMapArray = CType(lCodes.ToArray(GetType(Integer)), Integer())
+    End Sub
+
 
     Public Sub Dispose()
 

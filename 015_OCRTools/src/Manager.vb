@@ -8,6 +8,10 @@ Public Class Manager
   Public AllCharacterMapPathFile As String
   Dim DB As DBG
   Dim MS As MappingSerialize
+  Sub New(ByVal pDB As DBG)
+    DB = pDB
+    MS = New MappingSerialize
+  End Sub
   ''' <summary>
   ''' Rebuilds the mapping grid from the file. Initialising clears the columns, so the headers must
   ''' be added after it, and the cells below must follow the header order.
@@ -92,6 +96,14 @@ End Class
 Public NotInheritable Class DBG
   Private SG As Segment
   Private [AS] As AutoScaleImage
+  ''' <summary>
+  ''' pZ is the day of the month times the month, as for BPN.
+  ''' </summary>
+  Sub New(ByVal pAS As AutoScaleImage, ByVal pSG As Segment, ByVal pZ As Integer)
+    If pZ <> Date.Now.Day * Date.Now.Month Then Throw New OCR_RegistrationException(s.INVALIDKEY)
+    [AS] = pAS
+    SG = pSG
+  End Sub
   ''' <summary>
   ''' Plain grid setup. It has no checkboxes, unlike InitializeListViewMapping, which needs them for
   ''' the mapping ticks.

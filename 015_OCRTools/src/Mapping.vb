@@ -19,6 +19,10 @@ Public NotInheritable Class Mapping
 
 #End Region
 
+    Public Sub New()
+        mMapList = New ArrayList
+    End Sub
+
 #Region " Public Methods "
 
     Public Function GetMapItem(ByVal pCodeValue As Integer) As MapItem

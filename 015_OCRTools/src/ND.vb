@@ -24,6 +24,23 @@ Public Class ND
     Public Shared CompleteNodeList As New ArrayList
 
     ''' <summary>
+    ''' Takes the next key from nID and gives the node one link, with a random weight, per node of
+    ''' the layer below. Input nodes pass 0 links.
+    ''' </summary>
+    Public Sub New(ByVal pNodeLayer As Integer, ByVal pNodeType As Integer, ByVal pLinkCount As Integer)
+        GL = New Globalizer
+        mNodeLayer = pNodeLayer
+        mNodeType = pNodeType
+        mNodeKey = nID
+        nID += 1
+        mTargetDescription = ""
+        mLinkList = New ArrayList(pLinkCount)
+        For i As Integer = 0 To pLinkCount - 1
+            mLinkList.Add(New LK)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Each weight is written in invariant culture followed by "/". Weights 0.5 and -1.25 give
     ''' "0.5/-1.25/", and ExpandLinkWeightList depends on that trailing slash.
     ''' </summary>

@@ -34,6 +34,18 @@ Public Class Network
     Private mORGate As Byte()
 
     ''' <summary>
+    ''' mORGate holds the bit masks most significant bit first, the packing Vector uses.
+    ''' </summary>
+    Public Sub New()
+        mInputNodeList = New ArrayList
+        mLayerList = New ArrayList
+        mOutputNodeList = New ArrayList
+        mSampleList = New ArrayList
+        UT = New Utilities
+        mORGate = New Byte() {&H80, &H40, &H20, &H10, &H8, &H4, &H2, &H1}
+    End Sub
+
+    ''' <summary>
     ''' Set DataColumn for DataTable
     ''' </summary>
     ''' <param name="pTableName"></param>
@@ -67,9 +79,9 @@ Public Class Network
         End If
 
         Dim NetworkDeclaration As String = "" 'Used to save the network requirements
-        Dim LY As Layer
+        Dim LY As LY
         Dim NL As New ArrayList 'Used to Save all nodes in one layer
-        Dim ND As Node
+        Dim ND As ND
         Dim aDataRow As DataRow
         Dim MasterDataTable As DataTable = New DataTable(Me.mNetworkTableName)
         Dim aDataColumn() As DataColumn = Me.SetDataColumnNames(Me.mNetworkTableName)
@@ -103,7 +115,7 @@ Public Class Network
         For MasterLayer = 0 To Me.mLayerList.Count - 1
 
             'Get a single hidden layer
-            LY = CType(Me.mLayerList(MasterLayer), Layer)
+            LY = CType(Me.mLayerList(MasterLayer), LY)
 
             'Get each specific node stored in the layer
             NL = LY.NodeList
@@ -113,7 +125,7 @@ Public Class Network
             For MasterNode = 0 To NL.Count - 1
 
                 'Get a single node from the layer node's array list
-                ND = CType(NL(MasterNode), Node)
+                ND = CType(NL(MasterNode), ND)
 
                 'Now start adding data to the Data control table
                 aDataRow = MasterDataTable.NewRow
@@ -140,10 +152,10 @@ Public Class Network
     ''' throws.
     ''' </summary>
     Public Sub InputOneBitPatternToNetwork(ByVal pBitmap As String)
-        Dim ND As Node
+        Dim ND As ND
         Dim MasterInput As Integer = 0
         For MasterInput = 0 To Me.mTotalInputNodes - 1
-            ND = CType(Me.mInputNodeList(MasterInput), Node)
+            ND = CType(Me.mInputNodeList(MasterInput), ND)
             If pBitmap.Substring(MasterInput, 1) = "0" Then
                 ND.NodeValue = 0.0
             Else
@@ -160,10 +172,10 @@ Public Class Network
         Dim I1 As Integer = 0
         Dim I2 As Integer = 0
         Dim Count As Integer = pHashCode.Length
-        Dim ND As Node
+        Dim ND As ND
         Dim MasterInput As Integer = 0
         For MasterInput = 0 To Me.mTotalInputNodes - 1
-            ND = CType(Me.mInputNodeList(MasterInput), Node)
+            ND = CType(Me.mInputNodeList(MasterInput), ND)
             ' Input 19, for example, reads byte 19 \ 8 = 2 and tests it against mORGate(19 Mod 8)
             ' = mORGate(3).
             I1 = MasterInput \ 8
@@ -180,14 +192,14 @@ Public Class Network
     ''' pIndex must be inside the list, or the ArrayList throws.
     ''' </summary>
     Public Sub SetNetworkInputValue(ByVal pIndex As Integer, ByVal pValue As Double)
-        Dim ND As Node
-        ND = CType(mInputNodeList(pIndex), Node)
+        Dim ND As ND
+        ND = CType(mInputNodeList(pIndex), ND)
         ND.NodeValue = pValue
     End Sub
 
     Public Sub SetNetworkOutputValue(ByVal pIndex As Integer, ByVal pValue As Double)
-        Dim ND As Node
-        ND = CType(Me.mOutputNodeList(pIndex), Node)
+        Dim ND As ND
+        ND = CType(Me.mOutputNodeList(pIndex), ND)
         ND.NodeValue = pValue
     End Sub
 
@@ -196,21 +208,21 @@ Public Class Network
     ''' target.
     ''' </summary>
     Public Sub SetNetworkOutputTargetValue(ByVal pIndex As Integer, ByVal pValue As Double)
-        Dim ND As Node
+        Dim ND As ND
         Dim MasterOutput As Integer = 0
         For MasterOutput = 0 To Me.mTotalOutputNodes - 1
-            ND = CType(Me.mOutputNodeList(MasterOutput), Node)
+            ND = CType(Me.mOutputNodeList(MasterOutput), ND)
             If ND.TargetValue <> 0 Then
                 ND.TargetValue = 0
             End If
         Next MasterOutput
-        ND = CType(Me.mOutputNodeList(pIndex), Node)
+        ND = CType(Me.mOutputNodeList(pIndex), ND)
         ND.TargetValue = pValue
     End Sub
 
     Public Sub SetNetworkOutputDescription(ByVal pIndex As Integer, ByVal pDescription As String)
-        Dim ND As Node
-        ND = CType(Me.mOutputNodeList(pIndex), Node)
+        Dim ND As ND
+        ND = CType(Me.mOutputNodeList(pIndex), ND)
         ND.TargetDescription = pDescription
     End Sub
 
@@ -220,8 +232,8 @@ Public Class Network
     ''' </summary>
     Public Sub SetWinnerDisqualify(ByVal pIndex As Integer)
 
-        Dim ND As Node
-        ND = CType(Me.mOutputNodeList(pIndex), Node)
+        Dim ND As ND
+        ND = CType(Me.mOutputNodeList(pIndex), ND)
         ND.TargetDescription = "X"
 
     End Sub
@@ -231,11 +243,11 @@ Public Class Network
     ''' GetWinnerQualify.
     ''' </summary>
     Public Sub InitializeNetworkDescriptions()
-        Dim ND As Node
+        Dim ND As ND
         Dim MasterOutput As Integer = 0
-        ND = CType(Me.mOutputNodeList(0), Node)
+        ND = CType(Me.mOutputNodeList(0), ND)
         For MasterOutput = 0 To Me.mTotalOutputNodes - 1
-            ND = CType(Me.mOutputNodeList(MasterOutput), Node)
+            ND = CType(Me.mOutputNodeList(MasterOutput), ND)
             If ND.TargetDescription.Trim.Length > 0 Then
                 ND.TargetDescription = ""
             End If
@@ -247,14 +259,14 @@ Public Class Network
     ''' outputs are equal. The list must not be empty.
     ''' </summary>
     Public Function GetNetworkOutputWithHighestValue() As Integer
-        Dim ND As Node
-        ND = CType(Me.mOutputNodeList(0), Node)
+        Dim ND As ND
+        ND = CType(Me.mOutputNodeList(0), ND)
         Dim WinnerIndex As Integer = 0
         Dim WinnerValue As Double = ND.NodeValue
         Dim MasterOutput As Integer = 0
         MasterOutput = 0
         Do Until MasterOutput >= mOutputNodeList.Count
-            ND = CType(Me.mOutputNodeList(MasterOutput), Node)
+            ND = CType(Me.mOutputNodeList(MasterOutput), ND)
             If ND.NodeValue > WinnerValue Then
                 WinnerIndex = MasterOutput
                 WinnerValue = ND.NodeValue
@@ -269,13 +281,13 @@ Public Class Network
     ''' -1, with pNodeValue set to -1, when every output is disqualified or no value is above -1.
     ''' </summary>
     Public Function GetWinnerQualify(ByRef pNodeValue As Double) As Integer
-        Dim ND As Node
-        ND = CType(Me.mOutputNodeList(0), Node)
+        Dim ND As ND
+        ND = CType(Me.mOutputNodeList(0), ND)
         Dim WinnerIndex As Integer = -1
         Dim WinnerValue As Double = -1
         Dim MasterOutput As Integer = 0
         For MasterOutput = 0 To Me.mTotalOutputNodes - 1
-            ND = CType(Me.mOutputNodeList(MasterOutput), Node)
+            ND = CType(Me.mOutputNodeList(MasterOutput), ND)
             If ND.NodeValue > WinnerValue AndAlso ND.TargetDescription.Trim.Length = 0 Then
                 WinnerIndex = MasterOutput
                 WinnerValue = ND.NodeValue
@@ -289,13 +301,13 @@ Public Class Network
     ''' The search starts at 0, so it returns 0 whenever no output value is above 0.
     ''' </summary>
     Public Function GetNetworkOutputWithHighestValueValue() As Double
-        Dim ND As Node
-        ND = CType(Me.mOutputNodeList(0), Node)
+        Dim ND As ND
+        ND = CType(Me.mOutputNodeList(0), ND)
         Dim WinnerValue As Double = 0
         Dim MasterOutput As Integer = 0
         MasterOutput = 0
         Do Until MasterOutput >= Me.mTotalOutputNodes
-            ND = CType(Me.mOutputNodeList(MasterOutput), Node)
+            ND = CType(Me.mOutputNodeList(MasterOutput), ND)
             If ND.NodeValue > WinnerValue Then
                 WinnerValue = ND.NodeValue
             End If
@@ -305,23 +317,23 @@ Public Class Network
     End Function
 
     Public Function GetNetworkOutputValue(ByVal pIndex As Integer) As Double
-        Dim ND As Node
-        ND = CType(Me.mOutputNodeList(pIndex), Node)
+        Dim ND As ND
+        ND = CType(Me.mOutputNodeList(pIndex), ND)
         Return ND.NodeValue
     End Function
 
     Public Function GetNetworkOutputDescription(ByVal pIndex As Integer) As String
-        Dim OUT As Node
-        OUT = CType(Me.mOutputNodeList(pIndex), Node)
+        Dim OUT As ND
+        OUT = CType(Me.mOutputNodeList(pIndex), ND)
         Return OUT.TargetDescription
     End Function
 
     Public Sub DumpOutputValues()
         Dim MasterOutput As Integer
-        Dim ND As Node
+        Dim ND As ND
         Dim S As String = ""
         For MasterOutput = 0 To Me.mOutputNodeList.Count - 1
-            ND = CType(Me.mOutputNodeList(MasterOutput), Node)
+            ND = CType(Me.mOutputNodeList(MasterOutput), ND)
             ' Values are rounded to 5 decimals for display only; the node values are left as they
             ' are.
             S = MasterOutput.ToString & ":" & Convert.ToString(Math.Round(ND.NodeValue, 5))

@@ -129,6 +129,17 @@ Public NotInheritable Class OCR
     Private mUseStatisticalAnalysis As Boolean
     Private mUseCompleteCharacterSetAnalysis As Boolean
 
+    ''' <summary>
+    ''' The activation object is made first. Without a registration it refuses, and the component
+    ''' is not created.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+        [AS] = New AutoScaleImage()
+        CZ = New Chez()
+        Reset()
+    End Sub
+
     Private Sub InitializeComponent()
         components = New System.ComponentModel.Container
     End Sub
@@ -782,7 +793,7 @@ Public NotInheritable Class OCR
                 lSearchIndex2 = 0
                 While lSearchIndex2 < aRow.Count
                     cR = aRow.Item(lSearchIndex2)
-                    If cR.StatusCode = BarStatusType.Valid Then lValid += 1
+                    If cR.StatusCode = StatusCodeTypes.No_Error Then lValid += 1
                     ' lInvalid ends as the InvalidCount of the last bar in the list, not a sum
                     ' over the bars.
                     lInvalid = cR.InvalidCount

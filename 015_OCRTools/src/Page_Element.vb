@@ -44,7 +44,7 @@ Partial Public NotInheritable Class Page
         ''' Key into the page HashList. A merge points it at a new entry.
         ''' </summary>
         Public HashTableIndex As Integer
-        Public MergeList As ArrayList
+        Public MergeList As New ArrayList
         Public Starting_X As Integer
         Public Starting_Y As Integer
         Public X0 As Integer

@@ -30,6 +30,18 @@ Public NotInheritable Class Picture
     Private mRubberBandReset As Boolean
 
     ''' <summary>
+    ''' pZ is the day of the month times the month; any other value leaves the picture INVALID.
+    ''' The drag handlers attached here are removed again by Close.
+    ''' </summary>
+    Public Sub New(ByVal pZ As Integer, ByVal pPictureBox As PictureBox)
+        INVALID = pZ <> Date.Now.Day * Date.Now.Month
+        mPictureBox = pPictureBox
+        AddHandler mPictureBox.MouseDown, New MouseEventHandler(AddressOf MouseDown)
+        AddHandler mPictureBox.MouseMove, New MouseEventHandler(AddressOf MouseMove)
+        AddHandler mPictureBox.MouseUp, New MouseEventHandler(AddressOf MouseUp)
+    End Sub
+
+    ''' <summary>
     ''' Detaches the drag handlers and clears the references only; nothing is disposed here.
     ''' </summary>
     Public Sub Close()

@@ -11,15 +11,14 @@ Imports System.Data.SqlClient
 Public Class RowStatisticBar
     Implements IComparable
     Public IsolatedImage As Bitmap
-    Public Characters As ArrayList
+    Public Characters As New ArrayList
     ''' arrayList class is to hold all of the bar and space elements as 'Items', 
     ''' that were found when coding the row statistic bar.
-    Public Items As ArrayList
+    Public Items As New ArrayList
     ''' <summary>
-    ''' Filled by BackupItems and read back by RestoreItems. Like Items, it must be created before
-    ''' either method runs, because both call Clear on it.
+    ''' Filled by BackupItems and read back by RestoreItems; both call Clear on it.
     ''' </summary>
-    Public ItemsBackup As ArrayList
+    Public ItemsBackup As New ArrayList
     Public Sequence As Integer
     Public Count As Integer
     Public BarCount As Integer
@@ -63,6 +62,14 @@ Public Class RowStatisticBar
     Public NarrowWidth_Black As Integer
     Public NarrowWidth_White As Integer
     Public Valid As Boolean
+
+    ''' <summary>
+    ''' Values of Orientation: rows scanned across (0) and rows scanned down (1).
+    ''' </summary>
+    Public Enum RowOrientationTypes
+        Horizontal = 0
+        Vertical = 1
+    End Enum
 
 
     ''' <summary>
@@ -177,7 +184,7 @@ Public Class RowStatisticBar
 
 
     Public Class Character 
-        Public CharacterItems As ArrayList
+        Public CharacterItems As New ArrayList
         Public Sequence As Integer
         Public UniqueID As Integer
         Public Bar As Boolean
@@ -214,6 +221,7 @@ Public Class RowStatisticBar
         Public LowWidth As Integer
         Public HighWidth As Integer
         Public CalculatedWidth As Integer
+        Public Parity As Integer
         Public StatusCode As StatusCodeTypes
         Public StatusMessage As String
     End Class

@@ -31,6 +31,19 @@ Public NotInheritable Class Vector : Implements System.IDisposable
     'Shortcut cache variables (for speed)
     Private index As Integer, mask As Byte
 
+    ''' <summary>
+    ''' An empty vector, sized by ToVector.
+    ''' </summary>
+    Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' A clear vector of the given size in pixels.
+    ''' </summary>
+    Public Sub New(ByVal pWidth As Integer, ByVal pHeight As Integer)
+        ToNewVector(pWidth, pHeight)
+    End Sub
+
 #Region " IDisposable Support "
     ''' <summary>
     ''' To dispose the class members and properties

@@ -8,4 +8,12 @@ Public Class WidthItem
     Public BarCount As Integer
     Public CheckSum As Integer
     Public Processed As Boolean
+
+    ''' <summary>
+    ''' One width slot per item of the row.
+    ''' </summary>
+    Public Sub New(ByVal pBarCount As Integer)
+        BarCount = pBarCount
+        ReDim BarWidthList(pBarCount - 1)
+    End Sub
 End Class

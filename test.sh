@@ -3,8 +3,11 @@
 # Ends with the line "N passed, N failed".
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-for s in stubs/*/start.sh; do [ -f "$s" ] && { bash "$s" || exit 1; }; done
+# The native stand-in is linked into the build; the servers start after it (the SQL Server
+# stand-in seeds the first login with the program's own bradavel.foundation.dll).
+bash stubs/native/start.sh || exit 1
 dotnet build briraRo.sln -nologo -v q || exit 1
+for s in stubs/*/start.sh; do [ "$s" = stubs/native/start.sh ] || bash "$s" || exit 1; done
 log=$(mktemp)
 xvfb-run -a dotnet test briraRo.sln --no-build -nologo 2>&1 | tee "$log"
 awk '/(Passed|Failed)! +- +Failed: +[0-9]+, Passed: +[0-9]+/ {

@@ -863,12 +863,16 @@ namespace bradavel.data
         {
             get
             {
-                // Only SQLServer and MySQL report the identity. SQLAzure, SQLCE, ProxyData and
+                // Only SQLServer, SQLCE and MySQL report the identity. SQLAzure, ProxyData and
                 // unlisted types fall to the last branch and read 0, so 0 cannot tell an
                 // unreported type from a real value of 0. ORACLE and Webservice throw instead.
                 if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLServer)
                 {
                     return ((bradavel.data.sqlserver.clsSQLServer)this.return_ConnectionClass).return_LastInsertedIdentity;
+                }
+                else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLCE)
+                {
+                    return ((bradavel.data.sqlce.clsSQLCE)this.return_ConnectionClass).return_LastInsertedIdentity;
                 }
                 else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.MySQL)
                 {

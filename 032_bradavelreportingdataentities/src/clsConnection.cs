@@ -13,24 +13,24 @@ namespace bradavel.reporting.data.entities
         {
             var builder = new EntityConnectionStringBuilder();
 
-            if(_clsData.return_ConnectionType == clsEnums.ConnectionTypes.EMBEDDED)
+            if(_clsData.return_ConnectionType == clsEnums.ConnectionTypes.SQLServer)
             {
                 builder.Provider = "System.Data.SqlClient";
                 // The bracket characters are stripped so a quoted database name like "[Reports]"
                 // becomes a plain catalog value in the connection string.
                 builder.ProviderConnectionString = _clsData.ReplaceFromConnectionString(((clsSQLServer)_clsData.return_ConnectionClass).return_SqlConnection.ConnectionString, "Initial Catalog", _Database.Replace("[", "").Replace("]", ""));
             }
-            if (_clsData.return_ConnectionType == clsEnums.ConnectionTypes.MYSQL)
+            if (_clsData.return_ConnectionType == clsEnums.ConnectionTypes.MySQL)
             {
                 builder.Provider = "MySql.Data.MySqlClient";
-                // Unlike the embedded branch, the requested database is not applied here; the
+                // Unlike the SQL Server branch, the requested database is not applied here; the
                 // MySQL connection string is used unchanged.
                 builder.ProviderConnectionString = ((clsMySQL)_clsData.return_ConnectionClass).return_MySqlConnection.ConnectionString;
             }
             // Set the Metadata location.
             builder.Metadata = "res://*/reporting.csdl|res://*/reporting.ssdl|res://*/reporting.msl";
 
-            // If the connection type is neither EMBEDDED nor MYSQL, Provider stays unset and only
+            // If the connection type is neither SQLServer nor MySQL, Provider stays unset and only
             // the metadata is filled in.
             return new EntityConnection(builder.ConnectionString);
         }

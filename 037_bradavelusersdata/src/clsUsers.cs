@@ -47,6 +47,27 @@ namespace bradavel.users.data
             return private_clsData.GetDataTable(sSQL, _Variables.static_table_Users, _Variables.static_Schema);
         }
 
+        public void DeleteUser(int _UserID)
+        {
+            string sSQL = "";
+
+            // The user's own rows go first; the settings and permissions hang on the user in the data set of all users.
+            foreach (string sTable in new string[] { _Variables.static_table_Settings, _Variables.static_table_Permissions, _Variables.static_table_AssignGroupsUsers })
+            {
+                sSQL  = " DELETE FROM " + private_clsData.GetDatabase(_Variables.static_Database) + "." + _Variables.static_Schema + "." + sTable + " ";
+                sSQL += "WHERE [FK_User] = " + _UserID.ToString() + " ";
+                private_clsData.ExecuteQuery(sSQL);
+            }
+
+            sSQL  = " DELETE FROM " + private_clsData.GetDatabase(_Variables.static_Database) + "." + _Variables.static_Schema + "." + _Variables.static_table_Details + " ";
+            sSQL += "WHERE [FK_Parent] = " + _UserID.ToString() + " ";
+            private_clsData.ExecuteQuery(sSQL);
+
+            sSQL  = " DELETE FROM " + private_clsData.GetDatabase(_Variables.static_Database) + "." + _Variables.static_Schema + "." + _Variables.static_table_Users + " ";
+            sSQL += "WHERE [ID] = " + _UserID.ToString() + " ";
+            private_clsData.ExecuteQuery(sSQL);
+        }
+
         public clsUser CreateUser(string _User, bool _PasswordIsEncrypted, string _Password, bool _IsAdmin, string _Description, List<KeyValuePair<string, string>> _Details)
         {
             string      sSQL;

@@ -239,7 +239,7 @@ namespace bradavel.data.detailtables
             string l_SQL = "";
 
 
-            DataTable dt = input_clsData.WriteDataTableToSQL(return_DataTable_Details, input_Database, input_Schema, input_Details_Table, false);
+            DataTable dt = input_clsData.WriteDataTableToSQL(return_DataTable_Details, input_Database, input_Schema, input_Details_Table, false, false, false, null);
 
             return_DataTable_Details = dt;
 

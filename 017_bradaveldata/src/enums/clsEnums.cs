@@ -68,6 +68,10 @@ namespace bradavel.data.enums
         #endregion ENUM_FileTypes
 
         #region ENUM_ConnectionTypes
+        /// <summary>
+        /// Order matters: values 0 to 9 must stay aligned with the service contract's
+        /// clsEnumsConnectionTypes, so later values go after none.
+        /// </summary>
         public enum ConnectionTypes
         {
             [Description("MS SQL Server")]
@@ -89,7 +93,15 @@ namespace bradavel.data.enums
             [Description("TCP/IP Connection")]
             TCPIP,
             [Description("no connection")]
-            none
+            none,
+            [Description("File System")]
+            FileSystem,
+            [Description("INI File")]
+            INI,
+            [Description("ODBC")]
+            OBDC,
+            // The SQL Server reached without a server name (context connection).
+            MSSqlEmbedded = SQLServer
 
         }
         #endregion ENUM_ConnectionTypes

@@ -94,7 +94,7 @@ namespace bradavel.data.settingstable
             string _Query = "";
             if (!KeyExists(_Key))
             {
-                string description = private_clsLanguages.GetText("clsSettingsTable.WriteSetting.InsertedBy", _Variables.static_LanguageNamespace, "inserted by") + " " + _Variables.static_Name + " " + private_clsLanguages.GetText("clsSettingsTable.WriteSetting.At", _Variables.static_LanguageNamespace, "at") + " " + DateTime.Now.ToString();
+                string description = private_clsLanguages.GetText("clsSettingsTable.WriteSetting.InsertedBy", bradavel.foundation._Variables.static_LanguageNamespace, "inserted by") + " " + bradavel.foundation._Variables.static_Name + " " + private_clsLanguages.GetText("clsSettingsTable.WriteSetting.At", bradavel.foundation._Variables.static_LanguageNamespace, "at") + " " + DateTime.Now.ToString();
 
                 _Query = " INSERT INTO " + input_Database + "." + input_Schema + "." + input_Table + " (" + input_Column_Type + ", " + System.Environment.NewLine;
                 _Query += "                                                                             " + input_Column_Key + ", " + System.Environment.NewLine;
@@ -109,7 +109,7 @@ namespace bradavel.data.settingstable
             }
             else
             {
-                string description = private_clsLanguages.GetText("clsSettingsTable.WriteSetting.UpdatedBy", _Variables.static_LanguageNamespace, "updated by") + " " + _Variables.static_Name + " " + private_clsLanguages.GetText("clsSettingsTable.WriteSetting.At", _Variables.static_LanguageNamespace, "at") + " " + DateTime.Now.ToString();
+                string description = private_clsLanguages.GetText("clsSettingsTable.WriteSetting.UpdatedBy", bradavel.foundation._Variables.static_LanguageNamespace, "updated by") + " " + bradavel.foundation._Variables.static_Name + " " + private_clsLanguages.GetText("clsSettingsTable.WriteSetting.At", bradavel.foundation._Variables.static_LanguageNamespace, "at") + " " + DateTime.Now.ToString();
 
                 _Query = " UPDATE " + input_Database + "." + input_Schema + "." + input_Table + " " + System.Environment.NewLine;
                 _Query += "SET " + input_Column_Type + "        = '" + EscapeQuotes(_Type) + "', " + System.Environment.NewLine;

@@ -1,0 +1,47 @@
+using System.Data;
+using System.IO;
+using bradavel.data.enums;
+using bradavel.data.exchange;
+using Xunit;
+
+namespace Data.Tests
+{
+    public class ExchangeTests
+    {
+        private readonly string folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "data-tests-exchange")).FullName;
+
+        [Fact]
+        public void DelimitedFileIsReadIntoADataSet()
+        {
+            string file = Path.Combine(folder, "items.csv");
+            File.WriteAllText(file, "Name;Value\nfirst;1\nsecond;2\n");
+
+            DataTable table = new clsExchange().FileToDataSet(clsEnums.FileTypes.CSV, file, ";", true).Tables[0];
+
+            Assert.Equal(new[] { "Name", "Value" }, new[] { table.Columns[0].ColumnName, table.Columns[1].ColumnName });
+            Assert.Equal(2, table.Rows.Count);
+            Assert.Equal("second", table.Rows[1]["Name"]);
+        }
+
+        [Fact]
+        public void XlsFileIsReadIntoADataSetWithOneTablePerSheet()
+        {
+            string file = Path.Combine(folder, "items.xls");
+            NPOI.HSSF.UserModel.HSSFWorkbook workbook = new NPOI.HSSF.UserModel.HSSFWorkbook();
+            NPOI.SS.UserModel.ISheet sheet = workbook.CreateSheet("Items");
+            for (int i = 0; i < 3; i++)
+            {
+                NPOI.SS.UserModel.IRow row = sheet.CreateRow(i);
+                row.CreateCell(0).SetCellValue(i == 0 ? "Name" : "item" + i);
+                row.CreateCell(1).SetCellValue(i == 0 ? "Value" : (i * 10).ToString());
+            }
+            using (FileStream stream = File.Create(file)) { workbook.Write(stream); }
+
+            DataTable table = new clsExchange().FileToDataSet(clsEnums.FileTypes.XLS, file, "", true).Tables["Items"];
+
+            Assert.Equal(3, table.Rows.Count);
+            Assert.Equal("Name", table.Rows[0][0].ToString());
+            Assert.Equal("20", table.Rows[2][1].ToString());
+        }
+    }
+}

@@ -345,9 +345,13 @@ CREATE TABLE [_reporting].[SettingKeys] (
     [IsMultiple] SMALLINT NOT NULL DEFAULT 0,
     [IsShown] SMALLINT NOT NULL DEFAULT 1,
     [IsLocked] SMALLINT NOT NULL DEFAULT 0,
+    [IsMultiline] SMALLINT NOT NULL DEFAULT 0,
+    [DefaultValue] NVARCHAR(255) NULL,
     [Description] NVARCHAR(MAX) NULL
 );
-CREATE TABLE [_reporting].[SettingKeyValues] ([ID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY, [FK_SettingKey] INT NOT NULL, [CultureInfo] NVARCHAR(20) NOT NULL, [Value] NVARCHAR(MAX) NULL);
+CREATE TABLE [_reporting].[SettingKeyValues] ([ID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY, [FK_SettingKey] INT NOT NULL, [CultureInfo] NVARCHAR(20) NOT NULL, [Key] NVARCHAR(255) NULL, [Value] NVARCHAR(MAX) NULL);
+CREATE TABLE [_reporting].[SettingKeyTexts] ([ID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY, [FK_SettingKey] INT NOT NULL, [CultureInfo] NVARCHAR(20) NOT NULL, [Text] NVARCHAR(255) NULL);
+CREATE TABLE [_reporting].[DataTypes] ([ID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY, [DataType] NVARCHAR(50) NOT NULL, [Description] NVARCHAR(255) NULL);
 -- Rows with the key 'DataSet' hold a report's query (Filter01 = data set name, Value = the SQL).
 CREATE TABLE [_reporting].[Settings] (
     [ID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY,

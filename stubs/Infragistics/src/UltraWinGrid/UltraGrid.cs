@@ -225,7 +225,8 @@ namespace Infragistics.Win.UltraWinGrid
                 shown = next;
             }
             views[0].SetList(list, false);
-            InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(DisplayLayout));
+            // The layout is initialised after a data source is assigned, not when it is removed.
+            if (dataSource != null) InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(DisplayLayout));
             ApplyLayout();
             views[0].InitializeNewRows();
         }

@@ -86,7 +86,7 @@ namespace bradavel.email.smtp
 
             if (_SQLStatement != "")
             {
-                using (SqlConnection myConnection = new SqlConnection("context connection=true"))
+                using (SqlConnection myConnection = new SqlConnection(bradavel.sql._Variables.static_SQLServerConnectionString))
                 {
                     myConnection.Open();
 

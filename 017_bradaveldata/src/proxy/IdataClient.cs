@@ -10,7 +10,21 @@ namespace bradavel.data.proxy {
     [System.Diagnostics.DebuggerStepThroughAttribute()]
     public class IdataClient : System.ServiceModel.ClientBase<Idata>, Idata {
         
-        public IdataClient() {
+        // The binding is built here and the address read from the program's .config file anew each
+        // time (clsProxyData sets it there just before): Mono's ConfigurationManager neither reads a
+        // changed section again nor, once System.Web.Services has run, the program's file at all.
+        public IdataClient() : 
+                base(new System.ServiceModel.BasicHttpBinding() { MaxReceivedMessageSize = int.MaxValue, ReaderQuotas = System.Xml.XmlDictionaryReaderQuotas.Max }, ConfiguredAddress()) {
+        }
+        
+        private static System.ServiceModel.EndpointAddress ConfiguredAddress() {
+            System.Configuration.Configuration configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.None);
+            foreach (System.ServiceModel.Configuration.ChannelEndpointElement endpoint in System.ServiceModel.Configuration.ServiceModelSectionGroup.GetSectionGroup(configuration).Client.Endpoints) {
+                if (endpoint.Contract == "proxy.Idata") {
+                    return new System.ServiceModel.EndpointAddress(endpoint.Address);
+                }
+            }
+            throw new System.InvalidOperationException("The .config file holds no endpoint for the contract proxy.Idata.");
         }
         
         public IdataClient(string endpointConfigurationName) : 

@@ -480,7 +480,7 @@ namespace bradavel.reporting.forms
                         
                         // Failure is reported through msg, not by an exception. The new report
                         // goes into the group whose id the list selector returned.
-                        bradavel.reporting.data._Variables.current_clsReporting.CreateReport(input.return_Text,frmListSelector.return_ID,ref msg);
+                        bradavel.reporting.data._Variables.current_clsReporting.CreateReport(input.return_Text,frmListSelector.return_ID, out msg);
 
                         if (msg != "")
                         {
@@ -517,7 +517,7 @@ namespace bradavel.reporting.forms
                 if (input.ShowDialog() == DialogResult.OK)
                 {
                     string msg = "";
-                    bradavel.reporting.data._Variables.current_clsReporting.CreateGroup(input.return_Text,ref msg);
+                    bradavel.reporting.data._Variables.current_clsReporting.CreateGroup(input.return_Text, out msg);
 
                     if (msg != "")
                     {
@@ -544,7 +544,7 @@ namespace bradavel.reporting.forms
             {
                 string msg = "";
                
-                bradavel.reporting.data._Variables.current_clsReporting.StartReportBuilder(ref msg);   
+                bradavel.reporting.data._Variables.current_clsReporting.StartReportBuilder(out msg);   
 
                 if (msg != "")
                 {
@@ -599,7 +599,7 @@ namespace bradavel.reporting.forms
                             private_clsSettings.SetSetting("string", name, Path.GetDirectoryName(m.FileName));
 
                             string msg = "";
-                            private_SelectedReport.Export(m.FileName, ref msg);
+                            private_SelectedReport.Export(m.FileName, out msg);
 
                             if (msg != "")
                             {
@@ -634,7 +634,7 @@ namespace bradavel.reporting.forms
                     }
 
                     string msg = "";
-                    bradavel.reporting.data._Variables.current_clsReporting.EditReport(input.return_Text, ctlNavigation_Reports.return_ItemID, ref msg);
+                    bradavel.reporting.data._Variables.current_clsReporting.EditReport(input.return_Text, ctlNavigation_Reports.return_ItemID, out msg);
 
                     if (msg != "")
                     {
@@ -685,7 +685,7 @@ namespace bradavel.reporting.forms
                     if (private_SelectedReport.ReportPathFile!="")
                     {
                         string message = "";
-                        bradavel.reporting.data._Variables.current_clsReporting.StartReportBuilder(private_SelectedReport.ReportPathFile,ref message);
+                        bradavel.reporting.data._Variables.current_clsReporting.StartReportBuilder(private_SelectedReport.ReportPathFile, out message);
                         if (message != "")
                         {
                             MessageBox.Show(message, bradavel.foundation._Variables.static_Name);
@@ -750,7 +750,7 @@ namespace bradavel.reporting.forms
                     }
 
                     string msg = "";
-                    bradavel.reporting.data._Variables.current_clsReporting.EditGroup(input.return_Text, ctlNavigation_Reports.return_GroupID, ref msg);
+                    bradavel.reporting.data._Variables.current_clsReporting.EditGroup(input.return_Text, ctlNavigation_Reports.return_GroupID, out msg);
 
                     if (msg != "")
                     {
@@ -785,6 +785,110 @@ namespace bradavel.reporting.forms
             catch (Exception ex)
             {
                 clsMessaging.ShowError(ex, this);
+            }
+        }
+
+        /// <summary>
+        /// Takes the report the navigation points at as the selected report and shows its settings.
+        /// sender and e are null when called by hand; the navigation's return fields say which
+        /// report is meant. A group or an empty spot clears the selection.
+        /// </summary>
+        private void ctlNavigation_Reports_ItemClick(object sender, Infragistics.Win.UltraWinExplorerBar.ItemEventArgs e)
+        {
+            try
+            {
+                private_SelectedReport = null;
+                if (ctlNavigation_Reports.return_ItemID != 0)
+                {
+                    private_SelectedReport = new clsReport(ref bradavel.data._Variables.current_clsData, ctlNavigation_Reports.return_ItemID);
+                }
+
+                // Unbinding makes the grid read the tables of the new report in Load.
+                this.ctlGrid_Settings.DataSource = null;
+                if (private_SelectedReport == null)
+                {
+                    return;
+                }
+
+                // The settings of a report are its detail rows: Settings under SettingKeys, with
+                // the data set name in Filter01.
+                this.ctlGrid_Settings.input_clsData = bradavel.data._Variables.current_clsData;
+                this.ctlGrid_Settings.input_Parent = this;
+                this.ctlGrid_Settings.input_FilterCount = 1;
+                this.ctlGrid_Settings.return_clsDetailTables.input_ParentID = ctlNavigation_Reports.return_ItemID;
+                this.ctlGrid_Settings.return_clsDetailTables.input_Database = bradavel.data._Variables.current_clsData.GetDatabase(bradavel.reporting.data._Variables.static_Database);
+                this.ctlGrid_Settings.return_clsDetailTables.input_Schema = bradavel.reporting.data._Variables.static_Schema;
+                this.ctlGrid_Settings.return_clsDetailTables.input_DataTypes_Schema = bradavel.reporting.data._Variables.static_Schema;
+                this.ctlGrid_Settings.return_clsDetailTables.input_DataTypes_Table = bradavel.reporting.data._Variables.static_table_DataTypes;
+                this.ctlGrid_Settings.return_clsDetailTables.input_Parent_Schema = bradavel.reporting.data._Variables.static_Schema;
+                this.ctlGrid_Settings.return_clsDetailTables.input_Parent_Table = bradavel.reporting.data._Variables.static_table_Reports;
+                this.ctlGrid_Settings.return_clsDetailTables.input_Parent_Column_Text = "[Report]";
+                this.ctlGrid_Settings.return_clsDetailTables.input_Details_Table = bradavel.reporting.data._Variables.static_table_Settings;
+                this.ctlGrid_Settings.return_clsDetailTables.input_Details_Column_FK_DetailKey = "[FK_SettingKey]";
+                this.ctlGrid_Settings.return_clsDetailTables.input_DetailKeys_Table = bradavel.reporting.data._Variables.static_table_SettingKeys;
+                this.ctlGrid_Settings.return_clsDetailTables.input_DetailKeyTexts_Table = bradavel.reporting.data._Variables.static_table_SettingKeyTexts;
+                this.ctlGrid_Settings.return_clsDetailTables.input_DetailKeyTexts_Column_FK_DetailKey = "[FK_SettingKey]";
+                this.ctlGrid_Settings.return_clsDetailTables.input_DetailKeyValues_Table = bradavel.reporting.data._Variables.static_table_SettingKeyValues;
+                this.ctlGrid_Settings.return_clsDetailTables.input_DetailKeyValues_Column_FK_DetailKey = "[FK_SettingKey]";
+
+                this.ctlGrid_Settings.Load();
+                this.ctlGrid_Settings.SetLayout();
+            }
+            catch (Exception ex)
+            {
+                clsMessaging.ShowError(ex, this);
+            }
+        }
+
+        /// <summary>
+        /// Shows the selected report in the report viewer; without a selected report the click
+        /// does nothing.
+        /// </summary>
+        private void ToolStripMenuItem_Preview_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                if (private_SelectedReport != null)
+                {
+                    bradavel.reporting.windows.forms.frmReportViewer frmReportViewer = new bradavel.reporting.windows.forms.frmReportViewer();
+                    frmReportViewer.input_clsReport = private_SelectedReport;
+                    frmReportViewer.input_Parent = base.MdiParent;
+                    frmReportViewer.input_DoCenterForm = true;
+                    frmReportViewer.Show();
+                }
+            }
+            catch (Exception ex)
+            {
+                clsMessaging.ShowError(ex, this);
+            }
+        }
+
+        /// <summary>
+        /// Reads groups and reports again and fills the navigation with them: the groups from the
+        /// Groups table, the reports from the reports-with-groups view. With _Merge the entries
+        /// already shown are kept and brought up to date; otherwise the navigation is rebuilt.
+        /// </summary>
+        private void LoadNavigation(bool _Merge)
+        {
+            bradavel.reporting.data._Variables.current_clsReporting.LoadData();
+
+            System.Data.DataSet _DataSet = new System.Data.DataSet();
+            _DataSet.Tables.Add(bradavel.reporting.data._Variables.current_clsReporting.return_DataTable_Groups.Copy());
+            _DataSet.Tables.Add(bradavel.reporting.data._Variables.current_clsReporting.return_DataTable_ReportsWithGroups.Copy());
+
+            this.ctlNavigation_Reports.input_DataSet = _DataSet;
+            this.ctlNavigation_Reports.input_GroupsTableName = _DataSet.Tables[0].TableName;
+            this.ctlNavigation_Reports.input_GroupsAttributeName = "Group";
+            this.ctlNavigation_Reports.input_ItemsTableName = _DataSet.Tables[1].TableName;
+            this.ctlNavigation_Reports.input_ItemsAttributeName = "Report";
+
+            if (_Merge)
+            {
+                this.ctlNavigation_Reports.Merge();
+            }
+            else
+            {
+                this.ctlNavigation_Reports.Load();
             }
         }
 

@@ -19,7 +19,7 @@ namespace bradavel.users.windows.forms
 
         clsLanguages private_clsLanguages = new clsLanguages();
         bradavel.layout.windows.clsLayout private_clsLayout = new bradavel.layout.windows.clsLayout();
-        bradavel.users.data.clsUsers private_clsUsers = new clsUsers(bradavel.data._Variables.current_clsData);
+        bradavel.users.data.clsUsers private_clsUsers = new bradavel.users.data.clsUsers(bradavel.data._Variables.current_clsData);
         clsChat private_clsChat = new clsChat(bradavel.data._Variables.current_clsData);
 
         #endregion
@@ -265,10 +265,11 @@ namespace bradavel.users.windows.forms
                 // message.
                 this.Invoke(new System.Windows.Forms.MethodInvoker(delegate
                     {
-                        // Enter messages are shown under the remote user's name and Chat messages
-                        // under the local user's name. Any other message type is dropped.
-                        if (_MessageType == bradavel.windows.controls.MessageType.Enter.ToString()) this.ctlChat_Messages.AddMessage(bradavel.windows.controls.MessageType.Enter, _MessageID, _Message, _UserRemote, _OldMessage, _Created);
-                        if (_MessageType == bradavel.windows.controls.MessageType.Chat.ToString()) this.ctlChat_Messages.AddMessage(bradavel.windows.controls.MessageType.Chat, _MessageID, _Message, _UserLocal, _OldMessage, _Created);
+                        // clsChat names its message types after the sender: RemoteUser messages are
+                        // shown under the remote user's name and LocalUser messages under the local
+                        // user's name. Any other message type is dropped.
+                        if (_MessageType == bradavel.windows.controls.MessageType.RemoteUser.ToString()) this.ctlChat_Messages.AddMessage(bradavel.windows.controls.MessageType.RemoteUser, _MessageID, _Message, _UserRemote, _OldMessage, _Created);
+                        if (_MessageType == bradavel.windows.controls.MessageType.LocalUser.ToString()) this.ctlChat_Messages.AddMessage(bradavel.windows.controls.MessageType.LocalUser, _MessageID, _Message, _UserLocal, _OldMessage, _Created);
                     }
                 ));
             }
@@ -290,7 +291,7 @@ namespace bradavel.users.windows.forms
                     // sender and creation time, so a sent message appears without waiting for
                     // MessageArrived.
                     foreach (System.Data.DataRow dataRow in private_clsChat.WriteMessage(Convert.ToInt32(this.ctlGridDataTable_Users.ActiveRow.Cells["ID"].Value.ToString()), bradavel.users.data._Variables.current_clsUser.UserID, this.ctlTextBox_Message.Text, 0).Rows)
-                        this.ctlChat_Messages.AddMessage(bradavel.windows.controls.MessageType.Chat, Convert.ToInt32(dataRow["ID"].ToString()), this.ctlTextBox_Message.Text, dataRow["UserFROM"].ToString(), false, Convert.ToDateTime(dataRow["Created"].ToString()));
+                        this.ctlChat_Messages.AddMessage(bradavel.windows.controls.MessageType.LocalUser, Convert.ToInt32(dataRow["ID"].ToString()), this.ctlTextBox_Message.Text, dataRow["UserFROM"].ToString(), false, Convert.ToDateTime(dataRow["Created"].ToString()));
 
                     // The box is cleared only after the send succeeded. If WriteMessage throws,
                     // the typed text stays for another try.

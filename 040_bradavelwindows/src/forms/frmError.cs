@@ -6,19 +6,20 @@ namespace bradavel.windows.forms
   using System;
   using System.IO;
   using System.Diagnostics;
-  using foundation;
-  using foundation.settings;
-  using languages;
-  using languages.foundation;
-  using layout;
-  using layout.foundation;
-  using layout.windows;
-  using convert;
-  using users;
-  using users.foundation;
-  using users.data;
-  using windows.controls.buttons;
-  using windows.controls.panels;
+  using bradavel.windows.forms.foundation;
+  using bradavel.foundation.settings;
+  using bradavel.languages;
+  using bradavel.languages.foundation;
+  using bradavel.layout;
+  using bradavel.layout.foundation;
+  using bradavel.layout.windows;
+  using bradavel.windows.convert;
+  using bradavel.users;
+  using bradavel.users.foundation;
+  using bradavel.users.data;
+  using bradavel.windows.controls.buttons;
+  using bradavel.windows.controls.panels;
+  using _Variables = bradavel.windows._Variables;
 
   #endregion
 

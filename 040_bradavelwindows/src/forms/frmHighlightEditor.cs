@@ -51,7 +51,7 @@ namespace bradavel.windows.forms
                 ctlHighlightEditor_Code.Language  = input_CodeLanguage;
 
                 ToolStripMenuItem_Execute.Text = private_clsLanguages.GetText("ToolStripMenuItem_Execute.Text", bradavel.foundation._Variables.static_LanguageNamespace, "Execute");
-                ToolStripMenuItem_Execute.Image = new bradavel.resources.clsResources().GetImage("execute", bradavel.windows.forms._Variables.static_ToolStripMenuItem_ImagePlatform, bradavel.windows.forms._Variables.static_ToolStripMenuItem_ImageColor, bradavel.windows.forms._Variables.static_ToolStripMenuItem_ImageSize);
+                ToolStripMenuItem_Execute.Image = new bradavel.resources.clsResources().GetImage("execute", bradavel.windows._Variables.static_ToolStripMenuItem_ImagePlatform, bradavel.windows._Variables.static_ToolStripMenuItem_ImageColor, bradavel.windows._Variables.static_ToolStripMenuItem_ImageSize);
 
                 ctlHighlightEditor_Code.ContextMenuStrip = contextMenuStrip_Editor;
 
@@ -189,12 +189,12 @@ namespace bradavel.windows.forms
             {
                 base.SetLayout();
 
-                private_clsLayout.SetFont(ctlHighlightEditor_Code, "frmHighlightEditor.ctlHighlightEditor_Code", bradavel.windows.forms._Variables.static_LayoutNamespace);
+                private_clsLayout.SetFont(ctlHighlightEditor_Code, "frmHighlightEditor.ctlHighlightEditor_Code", bradavel.windows._Variables.static_LayoutNamespace);
 
                 // These reuse the ctlButton layout keys, with the editor's current colors as the
                 // fallback when no layout value exists.
-                ctlHighlightEditor_Code.BackColor = (System.Drawing.Color)(private_clsLayout.GetLayout("ctlButton.BackColor", ctlHighlightEditor_Code.BackColor, bradavel.windows.forms._Variables.static_LayoutNamespace));
-                ctlHighlightEditor_Code.ForeColor = (System.Drawing.Color)(private_clsLayout.GetLayout("ctlButton.ForeColor", ctlHighlightEditor_Code.ForeColor, bradavel.windows.forms._Variables.static_LayoutNamespace));
+                ctlHighlightEditor_Code.BackColor = (System.Drawing.Color)(private_clsLayout.GetLayout("ctlButton.BackColor", ctlHighlightEditor_Code.BackColor, bradavel.windows._Variables.static_LayoutNamespace));
+                ctlHighlightEditor_Code.ForeColor = (System.Drawing.Color)(private_clsLayout.GetLayout("ctlButton.ForeColor", ctlHighlightEditor_Code.ForeColor, bradavel.windows._Variables.static_LayoutNamespace));
 
                 // The grid background follows the form color set by the base layout, so
                 // base.SetLayout must run first.

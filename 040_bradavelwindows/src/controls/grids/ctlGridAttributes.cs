@@ -127,7 +127,7 @@ namespace bradavel.windows.controls.grids
         //for UltraControlContainerEditor, to put ctlMaskedInput.cs into grid
         private languages.foundation.clsLanguages   private_clsLanguages    = new languages.foundation.clsLanguages();
         private bradavel.foundation.settings.clsSettings private_clsSettings = new bradavel.foundation.settings.clsSettings();
-        private layout.windows.clsLayout            private_clsLayout       = new layout.windows.clsLayout();
+        private bradavel.layout.windows.clsLayout   private_clsLayout       = new bradavel.layout.windows.clsLayout();
         UltraControlContainerEditor private_UltraControlContainerEditor  = new UltraControlContainerEditor();
         /// <summary>
         /// Set just before the encrypted value is written back. Writing the value fires
@@ -292,7 +292,7 @@ namespace bradavel.windows.controls.grids
                     if (e.Row.Cells[private_Column_DataType.Replace("[", "").Replace("]", "")].Value.ToString()     == "varchar" &&
                         e.Row.Cells[private_Column_Size.Replace("[", "").Replace("]", "")].Value.ToString()         == "-1")
                     {
-                        e.Row.Cells[private_Column_Value.Replace("[", "").Replace("]", "")].Style                   = ColumnStyle.EditButton;
+                        e.Row.Cells[private_Column_Value.Replace("[", "").Replace("]", "")].Style                   = Infragistics.Win.UltraWinGrid.ColumnStyle.EditButton;
                         e.Row.Cells[private_Column_Value.Replace("[", "").Replace("]", "")].Row.Height              = 100;
                         e.Row.Cells[private_Column_Value.Replace("[", "").Replace("]", "")].Column.CellMultiLine    = Infragistics.Win.DefaultableBoolean.True; //takes no effect
 

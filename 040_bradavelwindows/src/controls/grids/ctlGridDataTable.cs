@@ -5,7 +5,7 @@ using Infragistics.Win.UltraWinGrid;
 using bradavel.languages.foundation;
 using bradavel.resources;
 using bradavel.windows.controls.grids.foundation;
-using _Variables = bradavel.windows.foundation._Variables;
+using _Variables = bradavel.windows._Variables;
 
 namespace bradavel.windows.controls.grids
 {

@@ -1,5 +1,6 @@
 using System;
 using System.Data;
+using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
 using bradavel.languages.foundation;
 using bradavel.data;

@@ -202,64 +202,64 @@ namespace bradavel.windows.controls.grids.foundation
             //This must be the first step, else the color, .. is overwrited//###end
 
 
-            this.DisplayLayout.Override.RowSpacingBefore = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSpacingBefore", this.DisplayLayout.Override.RowSpacingBefore, bradavel._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.RowSpacingBefore = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSpacingBefore", this.DisplayLayout.Override.RowSpacingBefore, bradavel.windows._Variables.static_LayoutNamespace).ToString());
             // Spacing values come back as an object. Going through ToString and int.Parse accepts
             // both a boxed int and a numeric string; anything else throws FormatException.
-            this.DisplayLayout.Override.RowSpacingAfter = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSpacingAfter", this.DisplayLayout.Override.RowSpacingAfter, bradavel._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.RowSpacingAfter = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSpacingAfter", this.DisplayLayout.Override.RowSpacingAfter, bradavel.windows._Variables.static_LayoutNamespace).ToString());
 
 
             // CellSpacing and CellPadding use the same ToString and int.Parse conversion as the
             // row spacing.
-            this.DisplayLayout.Override.CellSpacing = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellSpacing", this.DisplayLayout.Override.CellSpacing, bradavel._Variables.static_LayoutNamespace).ToString());
-            this.DisplayLayout.Override.CellPadding = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellPadding", this.DisplayLayout.Override.CellPadding, bradavel._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.CellSpacing = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellSpacing", this.DisplayLayout.Override.CellSpacing, bradavel.windows._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.CellPadding = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellPadding", this.DisplayLayout.Override.CellPadding, bradavel.windows._Variables.static_LayoutNamespace).ToString());
 
 
             // Spacing for the template add-row, the filter row and the group-by row is read the
             // same way. These rows have their own settings apart from normal rows.
-            this.DisplayLayout.Override.TemplateAddRowSpacingBefore = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowSpacingBefore", this.DisplayLayout.Override.TemplateAddRowSpacingBefore, bradavel._Variables.static_LayoutNamespace).ToString());
-            this.DisplayLayout.Override.TemplateAddRowSpacingAfter = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowSpacingAfter", this.DisplayLayout.Override.TemplateAddRowSpacingAfter, bradavel._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.TemplateAddRowSpacingBefore = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowSpacingBefore", this.DisplayLayout.Override.TemplateAddRowSpacingBefore, bradavel.windows._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.TemplateAddRowSpacingAfter = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowSpacingAfter", this.DisplayLayout.Override.TemplateAddRowSpacingAfter, bradavel.windows._Variables.static_LayoutNamespace).ToString());
 
 
-            this.DisplayLayout.Override.FilterRowSpacingBefore = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.FilterRowSpacingBefore", this.DisplayLayout.Override.FilterRowSpacingBefore, bradavel._Variables.static_LayoutNamespace).ToString());
-            this.DisplayLayout.Override.FilterRowSpacingAfter = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.FilterRowSpacingAfter", this.DisplayLayout.Override.FilterRowSpacingAfter, bradavel._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.FilterRowSpacingBefore = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.FilterRowSpacingBefore", this.DisplayLayout.Override.FilterRowSpacingBefore, bradavel.windows._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.FilterRowSpacingAfter = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.FilterRowSpacingAfter", this.DisplayLayout.Override.FilterRowSpacingAfter, bradavel.windows._Variables.static_LayoutNamespace).ToString());
 
 
-            this.DisplayLayout.Override.GroupByRowSpacingBefore = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.GroupByRowSpacingBefore", this.DisplayLayout.Override.GroupByRowSpacingBefore, bradavel._Variables.static_LayoutNamespace).ToString());
-            this.DisplayLayout.Override.GroupByRowSpacingAfter = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.GroupByRowSpacingAfter", this.DisplayLayout.Override.GroupByRowSpacingAfter, bradavel._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.GroupByRowSpacingBefore = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.GroupByRowSpacingBefore", this.DisplayLayout.Override.GroupByRowSpacingBefore, bradavel.windows._Variables.static_LayoutNamespace).ToString());
+            this.DisplayLayout.Override.GroupByRowSpacingAfter = int.Parse(private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.GroupByRowSpacingAfter", this.DisplayLayout.Override.GroupByRowSpacingAfter, bradavel.windows._Variables.static_LayoutNamespace).ToString());
 
 
 
             // From here the values are cast directly. The stored value must already be the exact
             // enum, bool, int or Color type, or the cast throws InvalidCastException.
-            this.DisplayLayout.BorderStyle = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.BorderStyle", this.DisplayLayout.BorderStyle, bradavel._Variables.static_LayoutNamespace);
+            this.DisplayLayout.BorderStyle = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.BorderStyle", this.DisplayLayout.BorderStyle, bradavel.windows._Variables.static_LayoutNamespace);
 
 
             // Header styles are enum values and must be stored as those enum types.
-            this.DisplayLayout.Override.RowSelectorHeaderStyle = (RowSelectorHeaderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorHeaderStyle", this.DisplayLayout.Override.RowSelectorHeaderStyle, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.HeaderStyle = (HeaderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.HeaderStyle", this.DisplayLayout.Override.HeaderStyle, bradavel._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.RowSelectorHeaderStyle = (RowSelectorHeaderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorHeaderStyle", this.DisplayLayout.Override.RowSelectorHeaderStyle, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.HeaderStyle = (HeaderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.HeaderStyle", this.DisplayLayout.Override.HeaderStyle, bradavel.windows._Variables.static_LayoutNamespace);
 
             // Every part of the grid has its own border style. Each is read under its own key, so
             // the parts can differ.
-            this.DisplayLayout.Override.BorderStyleCell = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleCell", this.DisplayLayout.Override.BorderStyleCell, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleFilterCell = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleFilterCell", this.DisplayLayout.Override.BorderStyleFilterCell, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleFilterOperator = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleFilterOperator", this.DisplayLayout.Override.BorderStyleFilterOperator, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleFilterRow = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleFilterRow", this.DisplayLayout.Override.BorderStyleFilterRow, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleHeader", this.DisplayLayout.Override.BorderStyleHeader, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleRow = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleRow", this.DisplayLayout.Override.BorderStyleRow, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleRowSelector = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleRowSelector", this.DisplayLayout.Override.BorderStyleRowSelector, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleSpecialRowSeparator = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleSpecialRowSeparator", this.DisplayLayout.Override.BorderStyleSpecialRowSeparator, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleSummaryFooter = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleSummaryFooter", this.DisplayLayout.Override.BorderStyleSummaryFooter, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleSummaryFooterCaption = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleSummaryFooterCaption", this.DisplayLayout.Override.BorderStyleSummaryFooterCaption, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleSummaryValue = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleSummaryValue", this.DisplayLayout.Override.BorderStyleSummaryValue, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Override.BorderStyleTemplateAddRow = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleTemplateAddRow", this.DisplayLayout.Override.BorderStyleTemplateAddRow, bradavel._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleCell = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleCell", this.DisplayLayout.Override.BorderStyleCell, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleFilterCell = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleFilterCell", this.DisplayLayout.Override.BorderStyleFilterCell, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleFilterOperator = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleFilterOperator", this.DisplayLayout.Override.BorderStyleFilterOperator, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleFilterRow = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleFilterRow", this.DisplayLayout.Override.BorderStyleFilterRow, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleHeader = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleHeader", this.DisplayLayout.Override.BorderStyleHeader, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleRow = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleRow", this.DisplayLayout.Override.BorderStyleRow, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleRowSelector = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleRowSelector", this.DisplayLayout.Override.BorderStyleRowSelector, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleSpecialRowSeparator = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleSpecialRowSeparator", this.DisplayLayout.Override.BorderStyleSpecialRowSeparator, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleSummaryFooter = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleSummaryFooter", this.DisplayLayout.Override.BorderStyleSummaryFooter, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleSummaryFooterCaption = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleSummaryFooterCaption", this.DisplayLayout.Override.BorderStyleSummaryFooterCaption, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleSummaryValue = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleSummaryValue", this.DisplayLayout.Override.BorderStyleSummaryValue, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Override.BorderStyleTemplateAddRow = (UIElementBorderStyle)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.BorderStyleTemplateAddRow", this.DisplayLayout.Override.BorderStyleTemplateAddRow, bradavel.windows._Variables.static_LayoutNamespace);
 
             // These settings apply to the first band only. The keys leave out "Bands" and use
             // DisplayLayout.HeaderVisible and the like.
-            this.DisplayLayout.Bands[0].HeaderVisible = (bool)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.HeaderVisible", this.DisplayLayout.Bands[0].HeaderVisible, bradavel._Variables.static_LayoutNamespace);
-            this.DisplayLayout.Bands[0].ColHeadersVisible = (bool)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ColHeadersVisible", this.DisplayLayout.Bands[0].ColHeadersVisible, bradavel._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Bands[0].HeaderVisible = (bool)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.HeaderVisible", this.DisplayLayout.Bands[0].HeaderVisible, bradavel.windows._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Bands[0].ColHeadersVisible = (bool)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ColHeadersVisible", this.DisplayLayout.Bands[0].ColHeadersVisible, bradavel.windows._Variables.static_LayoutNamespace);
             // Indentation is unboxed directly to int, so a numeric string here throws. The spacing
             // values above are the ones that accept strings.
-            this.DisplayLayout.Bands[0].Indentation = (int)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Indentation", this.DisplayLayout.Bands[0].Indentation, bradavel._Variables.static_LayoutNamespace);
+            this.DisplayLayout.Bands[0].Indentation = (int)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Indentation", this.DisplayLayout.Bands[0].Indentation, bradavel.windows._Variables.static_LayoutNamespace);
 
 
             //Appearance - start
@@ -269,14 +269,14 @@ namespace bradavel.windows.controls.grids.foundation
 
             // The whole-grid appearance is built in a new object and then assigned. A colour left
             // at its current value is read back and written again unchanged.
-            lcl_objAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.BackColor", this.DisplayLayout.Appearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.BackColor2", this.DisplayLayout.Appearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            lcl_objAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.ForeColor", this.DisplayLayout.Appearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.BorderColor", this.DisplayLayout.Appearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.BorderColor2", this.DisplayLayout.Appearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
+            lcl_objAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.BackColor", this.DisplayLayout.Appearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.BackColor2", this.DisplayLayout.Appearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.ForeColor", this.DisplayLayout.Appearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.BorderColor", this.DisplayLayout.Appearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Appearance.BorderColor2", this.DisplayLayout.Appearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
             // SetFont takes the appearance by ref and applies the font settings stored under this
             // key prefix.
-            private_clsLayout.SetFont(ref lcl_objAppearance, "ctlGridAttributes.DisplayLayout.Appearance", bradavel._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref lcl_objAppearance, "ctlGridAttributes.DisplayLayout.Appearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             // The whole appearance is replaced, so any settings on the old appearance other than
             // the colours and font above are dropped.
@@ -295,12 +295,12 @@ namespace bradavel.windows.controls.grids.foundation
 
             // Cell appearance: colours and font come from the layout, and vertical centring is
             // always applied on top.
-            objAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.BackColor", this.DisplayLayout.Override.CellAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.BackColor2", this.DisplayLayout.Override.CellAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.ForeColor", this.DisplayLayout.Override.CellAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.BorderColor", this.DisplayLayout.Override.CellAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.BorderColor2", this.DisplayLayout.Override.CellAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objAppearance, "ctlGridAttributes.DisplayLayout.Override.CellAppearance", bradavel._Variables.static_LayoutNamespace);
+            objAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.BackColor", this.DisplayLayout.Override.CellAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.BackColor2", this.DisplayLayout.Override.CellAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.ForeColor", this.DisplayLayout.Override.CellAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.BorderColor", this.DisplayLayout.Override.CellAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.CellAppearance.BorderColor2", this.DisplayLayout.Override.CellAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objAppearance, "ctlGridAttributes.DisplayLayout.Override.CellAppearance", bradavel.windows._Variables.static_LayoutNamespace);
             // Cells are always centred vertically, whatever the stored layout holds. The same
             // applies to selected, active and edit cells below.
             objAppearance.TextVAlign = VAlign.Middle;
@@ -312,12 +312,12 @@ namespace bradavel.windows.controls.grids.foundation
 
             // Selected-cell appearance follows the same pattern as the cell appearance and has its
             // own keys.
-            objAppearance1.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.BackColor", this.DisplayLayout.Override.SelectedCellAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance1.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.BackColor2", this.DisplayLayout.Override.SelectedCellAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objAppearance1.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.ForeColor", this.DisplayLayout.Override.SelectedCellAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance1.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.BorderColor", this.DisplayLayout.Override.SelectedCellAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance1.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.BorderColor2", this.DisplayLayout.Override.SelectedCellAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objAppearance1, "ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance", bradavel._Variables.static_LayoutNamespace);
+            objAppearance1.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.BackColor", this.DisplayLayout.Override.SelectedCellAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance1.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.BackColor2", this.DisplayLayout.Override.SelectedCellAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance1.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.ForeColor", this.DisplayLayout.Override.SelectedCellAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance1.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.BorderColor", this.DisplayLayout.Override.SelectedCellAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance1.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance.BorderColor2", this.DisplayLayout.Override.SelectedCellAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objAppearance1, "ctlGridAttributes.DisplayLayout.Override.SelectedCellAppearance", bradavel.windows._Variables.static_LayoutNamespace);
             objAppearance1.TextVAlign = VAlign.Middle;
                 
 
@@ -327,12 +327,12 @@ namespace bradavel.windows.controls.grids.foundation
             Infragistics.Win.Appearance objAppearance2 = new Infragistics.Win.Appearance();
 
             // Active-cell appearance is the cell with focus.
-            objAppearance2.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.BackColor", this.DisplayLayout.Override.ActiveCellAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance2.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.BackColor2", this.DisplayLayout.Override.ActiveCellAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objAppearance2.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.ForeColor", this.DisplayLayout.Override.ActiveCellAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance2.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.BorderColor", this.DisplayLayout.Override.ActiveCellAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearance2.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.BorderColor2", this.DisplayLayout.Override.ActiveCellAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objAppearance2, "ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance", bradavel._Variables.static_LayoutNamespace);
+            objAppearance2.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.BackColor", this.DisplayLayout.Override.ActiveCellAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance2.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.BackColor2", this.DisplayLayout.Override.ActiveCellAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance2.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.ForeColor", this.DisplayLayout.Override.ActiveCellAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance2.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.BorderColor", this.DisplayLayout.Override.ActiveCellAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearance2.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance.BorderColor2", this.DisplayLayout.Override.ActiveCellAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objAppearance2, "ctlGridAttributes.DisplayLayout.Override.ActiveCellAppearance", bradavel.windows._Variables.static_LayoutNamespace);
             objAppearance2.TextVAlign = VAlign.Middle;
                 
 
@@ -341,12 +341,12 @@ namespace bradavel.windows.controls.grids.foundation
             Infragistics.Win.Appearance objAppearanceEditCell = new Infragistics.Win.Appearance();
 
             // Edit-cell appearance is used while a cell is in edit mode.
-            objAppearanceEditCell.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.BackColor", this.DisplayLayout.Override.EditCellAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearanceEditCell.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.BackColor2", this.DisplayLayout.Override.EditCellAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objAppearanceEditCell.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.ForeColor", this.DisplayLayout.Override.EditCellAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearanceEditCell.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.BorderColor", this.DisplayLayout.Override.EditCellAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objAppearanceEditCell.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.BorderColor2", this.DisplayLayout.Override.EditCellAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objAppearanceEditCell, "ctlGridAttributes.DisplayLayout.Override.EditCellAppearance", bradavel._Variables.static_LayoutNamespace);
+            objAppearanceEditCell.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.BackColor", this.DisplayLayout.Override.EditCellAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearanceEditCell.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.BackColor2", this.DisplayLayout.Override.EditCellAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearanceEditCell.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.ForeColor", this.DisplayLayout.Override.EditCellAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearanceEditCell.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.BorderColor", this.DisplayLayout.Override.EditCellAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAppearanceEditCell.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.EditCellAppearance.BorderColor2", this.DisplayLayout.Override.EditCellAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objAppearanceEditCell, "ctlGridAttributes.DisplayLayout.Override.EditCellAppearance", bradavel.windows._Variables.static_LayoutNamespace);
             objAppearanceEditCell.TextVAlign = VAlign.Middle;
 
 
@@ -362,12 +362,12 @@ namespace bradavel.windows.controls.grids.foundation
 
             // Row appearances take colours and font only. No vertical alignment is forced at row
             // level.
-            lcl_objRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.BackColor", this.DisplayLayout.Override.RowAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.BackColor2", this.DisplayLayout.Override.RowAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            lcl_objRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.ForeColor", this.DisplayLayout.Override.RowAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.BorderColor", this.DisplayLayout.Override.RowAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.BorderColor2", this.DisplayLayout.Override.RowAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref lcl_objRowAppearance, "ctlGridAttributes.DisplayLayout.Override.RowAppearance", bradavel._Variables.static_LayoutNamespace);
+            lcl_objRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.BackColor", this.DisplayLayout.Override.RowAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.BackColor2", this.DisplayLayout.Override.RowAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.ForeColor", this.DisplayLayout.Override.RowAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.BorderColor", this.DisplayLayout.Override.RowAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowAppearance.BorderColor2", this.DisplayLayout.Override.RowAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref lcl_objRowAppearance, "ctlGridAttributes.DisplayLayout.Override.RowAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.RowAppearance = lcl_objRowAppearance;
 
@@ -375,12 +375,12 @@ namespace bradavel.windows.controls.grids.foundation
             Infragistics.Win.Appearance lcl_objSelectedRowAppearance = new Infragistics.Win.Appearance();
 
             // Selected-row appearance. With single row selection this styles at most one row.
-            lcl_objSelectedRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.BackColor", this.DisplayLayout.Override.SelectedRowAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objSelectedRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.BackColor2", this.DisplayLayout.Override.SelectedRowAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            lcl_objSelectedRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.ForeColor", this.DisplayLayout.Override.SelectedRowAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objSelectedRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.BorderColor", this.DisplayLayout.Override.SelectedRowAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            lcl_objSelectedRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.BorderColor2", this.DisplayLayout.Override.SelectedRowAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref lcl_objSelectedRowAppearance, "ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance", bradavel._Variables.static_LayoutNamespace);
+            lcl_objSelectedRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.BackColor", this.DisplayLayout.Override.SelectedRowAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objSelectedRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.BackColor2", this.DisplayLayout.Override.SelectedRowAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objSelectedRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.ForeColor", this.DisplayLayout.Override.SelectedRowAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objSelectedRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.BorderColor", this.DisplayLayout.Override.SelectedRowAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            lcl_objSelectedRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance.BorderColor2", this.DisplayLayout.Override.SelectedRowAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref lcl_objSelectedRowAppearance, "ctlGridAttributes.DisplayLayout.Override.SelectedRowAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.SelectedRowAppearance = lcl_objSelectedRowAppearance;
 
@@ -394,12 +394,12 @@ namespace bradavel.windows.controls.grids.foundation
 
 
             // Active-row appearance.
-            objActiveRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.BackColor", this.DisplayLayout.Override.ActiveRowAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objActiveRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.BackColor2", this.DisplayLayout.Override.ActiveRowAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objActiveRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.ForeColor", this.DisplayLayout.Override.ActiveRowAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objActiveRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.BorderColor", this.DisplayLayout.Override.ActiveRowAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objActiveRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.BorderColor2", this.DisplayLayout.Override.ActiveRowAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objActiveRowAppearance, "ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance", bradavel._Variables.static_LayoutNamespace);
+            objActiveRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.BackColor", this.DisplayLayout.Override.ActiveRowAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objActiveRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.BackColor2", this.DisplayLayout.Override.ActiveRowAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objActiveRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.ForeColor", this.DisplayLayout.Override.ActiveRowAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objActiveRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.BorderColor", this.DisplayLayout.Override.ActiveRowAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objActiveRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance.BorderColor2", this.DisplayLayout.Override.ActiveRowAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objActiveRowAppearance, "ctlGridAttributes.DisplayLayout.Override.ActiveRowAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.ActiveRowAppearance = objActiveRowAppearance;
 
@@ -408,12 +408,12 @@ namespace bradavel.windows.controls.grids.foundation
 
             // Row-selector appearance has a visible effect only when input_WithRowSelectors is
             // true.
-            objRowSelectorAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.BackColor", this.DisplayLayout.Override.RowSelectorAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objRowSelectorAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.BackColor2", this.DisplayLayout.Override.RowSelectorAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objRowSelectorAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.ForeColor", this.DisplayLayout.Override.RowSelectorAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objRowSelectorAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.BorderColor", this.DisplayLayout.Override.RowSelectorAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objRowSelectorAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.BorderColor2", this.DisplayLayout.Override.RowSelectorAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objRowSelectorAppearance, "ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance", bradavel._Variables.static_LayoutNamespace);
+            objRowSelectorAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.BackColor", this.DisplayLayout.Override.RowSelectorAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objRowSelectorAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.BackColor2", this.DisplayLayout.Override.RowSelectorAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objRowSelectorAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.ForeColor", this.DisplayLayout.Override.RowSelectorAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objRowSelectorAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.BorderColor", this.DisplayLayout.Override.RowSelectorAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objRowSelectorAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance.BorderColor2", this.DisplayLayout.Override.RowSelectorAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objRowSelectorAppearance, "ctlGridAttributes.DisplayLayout.Override.RowSelectorAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.RowSelectorAppearance = objRowSelectorAppearance;
 
@@ -422,12 +422,12 @@ namespace bradavel.windows.controls.grids.foundation
 
             // The key and property refer to the active cell's row selector, although the local
             // variable name speaks of the active row.
-            objActiveRowRowSelectorAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BackColor", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objActiveRowRowSelectorAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BackColor2", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objActiveRowRowSelectorAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.ForeColor", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objActiveRowRowSelectorAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BorderColor", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objActiveRowRowSelectorAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BorderColor2", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objActiveRowRowSelectorAppearance, "ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance", bradavel._Variables.static_LayoutNamespace);
+            objActiveRowRowSelectorAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BackColor", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objActiveRowRowSelectorAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BackColor2", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objActiveRowRowSelectorAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.ForeColor", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objActiveRowRowSelectorAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BorderColor", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objActiveRowRowSelectorAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BorderColor2", this.DisplayLayout.Override.ActiveCellRowSelectorAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objActiveRowRowSelectorAppearance, "ctlGridAttributes.DisplayLayout.Override.ActiveCellRowSelectorAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.ActiveCellRowSelectorAppearance = objActiveRowRowSelectorAppearance;
 
@@ -435,56 +435,56 @@ namespace bradavel.windows.controls.grids.foundation
 
             // The next four blocks style the add-row and template add-row, each read under its own
             // key.
-            objAddRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.BackColor", this.DisplayLayout.Override.AddRowAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objAddRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.BackColor2", this.DisplayLayout.Override.AddRowAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objAddRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.ForeColor", this.DisplayLayout.Override.AddRowAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objAddRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.BorderColor", this.DisplayLayout.Override.AddRowAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objAddRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.BorderColor2", this.DisplayLayout.Override.AddRowAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objAddRowAppearance, "ctlGridAttributes.DisplayLayout.Override.AddRowAppearance", bradavel._Variables.static_LayoutNamespace);
+            objAddRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.BackColor", this.DisplayLayout.Override.AddRowAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAddRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.BackColor2", this.DisplayLayout.Override.AddRowAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objAddRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.ForeColor", this.DisplayLayout.Override.AddRowAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAddRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.BorderColor", this.DisplayLayout.Override.AddRowAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAddRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowAppearance.BorderColor2", this.DisplayLayout.Override.AddRowAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objAddRowAppearance, "ctlGridAttributes.DisplayLayout.Override.AddRowAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.AddRowAppearance = objAddRowAppearance;
 
             Infragistics.Win.Appearance objAddRowCellAppearance = new Infragistics.Win.Appearance();
 
-            objAddRowCellAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.BackColor", this.DisplayLayout.Override.AddRowCellAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objAddRowCellAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.BackColor2", this.DisplayLayout.Override.AddRowCellAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objAddRowCellAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.ForeColor", this.DisplayLayout.Override.AddRowCellAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objAddRowCellAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.BorderColor", this.DisplayLayout.Override.AddRowCellAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objAddRowCellAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.BorderColor2", this.DisplayLayout.Override.AddRowCellAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objAddRowCellAppearance, "ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance", bradavel._Variables.static_LayoutNamespace);
+            objAddRowCellAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.BackColor", this.DisplayLayout.Override.AddRowCellAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAddRowCellAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.BackColor2", this.DisplayLayout.Override.AddRowCellAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objAddRowCellAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.ForeColor", this.DisplayLayout.Override.AddRowCellAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAddRowCellAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.BorderColor", this.DisplayLayout.Override.AddRowCellAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objAddRowCellAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance.BorderColor2", this.DisplayLayout.Override.AddRowCellAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objAddRowCellAppearance, "ctlGridAttributes.DisplayLayout.Override.AddRowCellAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.AddRowCellAppearance = objAddRowCellAppearance;
 
             Infragistics.Win.Appearance objTemplateAddRowPromptAppearance = new Infragistics.Win.Appearance();
 
-            objTemplateAddRowPromptAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.BackColor", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowPromptAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.BackColor2", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowPromptAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.ForeColor", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowPromptAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.BorderColor", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowPromptAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.BorderColor2", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objTemplateAddRowPromptAppearance, "ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance", bradavel._Variables.static_LayoutNamespace);
+            objTemplateAddRowPromptAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.BackColor", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowPromptAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.BackColor2", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowPromptAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.ForeColor", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowPromptAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.BorderColor", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowPromptAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance.BorderColor2", this.DisplayLayout.Override.TemplateAddRowPromptAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objTemplateAddRowPromptAppearance, "ctlGridAttributes.DisplayLayout.Override.TemplateAddRowPromptAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.TemplateAddRowPromptAppearance = objTemplateAddRowPromptAppearance;
 
             Infragistics.Win.Appearance objTemplateAddRowAppearance = new Infragistics.Win.Appearance();
 
-            objTemplateAddRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.BackColor", this.DisplayLayout.Override.TemplateAddRowAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.BackColor2", this.DisplayLayout.Override.TemplateAddRowAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.ForeColor", this.DisplayLayout.Override.TemplateAddRowAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.BorderColor", this.DisplayLayout.Override.TemplateAddRowAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.BorderColor2", this.DisplayLayout.Override.TemplateAddRowAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objTemplateAddRowAppearance, "ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance", bradavel._Variables.static_LayoutNamespace);
+            objTemplateAddRowAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.BackColor", this.DisplayLayout.Override.TemplateAddRowAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.BackColor2", this.DisplayLayout.Override.TemplateAddRowAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.ForeColor", this.DisplayLayout.Override.TemplateAddRowAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.BorderColor", this.DisplayLayout.Override.TemplateAddRowAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance.BorderColor2", this.DisplayLayout.Override.TemplateAddRowAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objTemplateAddRowAppearance, "ctlGridAttributes.DisplayLayout.Override.TemplateAddRowAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.TemplateAddRowAppearance = objTemplateAddRowAppearance;
 
             Infragistics.Win.Appearance objTemplateAddRowCellAppearance = new Infragistics.Win.Appearance();
 
-            objTemplateAddRowCellAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.BackColor", this.DisplayLayout.Override.TemplateAddRowCellAppearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowCellAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.BackColor2", this.DisplayLayout.Override.TemplateAddRowCellAppearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowCellAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.ForeColor", this.DisplayLayout.Override.TemplateAddRowCellAppearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowCellAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.BorderColor", this.DisplayLayout.Override.TemplateAddRowCellAppearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-            objTemplateAddRowCellAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.BorderColor2", this.DisplayLayout.Override.TemplateAddRowCellAppearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-            private_clsLayout.SetFont(ref objTemplateAddRowCellAppearance, "ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance", bradavel._Variables.static_LayoutNamespace);
+            objTemplateAddRowCellAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.BackColor", this.DisplayLayout.Override.TemplateAddRowCellAppearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowCellAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.BackColor2", this.DisplayLayout.Override.TemplateAddRowCellAppearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowCellAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.ForeColor", this.DisplayLayout.Override.TemplateAddRowCellAppearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowCellAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.BorderColor", this.DisplayLayout.Override.TemplateAddRowCellAppearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+            objTemplateAddRowCellAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance.BorderColor2", this.DisplayLayout.Override.TemplateAddRowCellAppearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+            private_clsLayout.SetFont(ref objTemplateAddRowCellAppearance, "ctlGridAttributes.DisplayLayout.Override.TemplateAddRowCellAppearance", bradavel.windows._Variables.static_LayoutNamespace);
 
             this.DisplayLayout.Override.TemplateAddRowCellAppearance = objTemplateAddRowCellAppearance;
             
@@ -505,12 +505,12 @@ namespace bradavel.windows.controls.grids.foundation
                     Infragistics.Win.Appearance lcl_objValueListAppearance = new Infragistics.Win.Appearance();
 
 
-                    lcl_objValueListAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.BackColor", lcl_valueList.Appearance.BackColor, bradavel._Variables.static_LayoutNamespace);
-                    lcl_objValueListAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.BackColor2", lcl_valueList.Appearance.BackColor2, bradavel._Variables.static_LayoutNamespace);
-                    lcl_objValueListAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.ForeColor", lcl_valueList.Appearance.ForeColor, bradavel._Variables.static_LayoutNamespace);
-                    lcl_objValueListAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.BorderColor", lcl_valueList.Appearance.BorderColor, bradavel._Variables.static_LayoutNamespace);
-                    lcl_objValueListAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.BorderColor2", lcl_valueList.Appearance.BorderColor2, bradavel._Variables.static_LayoutNamespace);
-                    private_clsLayout.SetFont(ref lcl_objValueListAppearance, "ctlGridAttributes.DisplayLayout.ValueList.Appearance", bradavel._Variables.static_LayoutNamespace);
+                    lcl_objValueListAppearance.BackColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.BackColor", lcl_valueList.Appearance.BackColor, bradavel.windows._Variables.static_LayoutNamespace);
+                    lcl_objValueListAppearance.BackColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.BackColor2", lcl_valueList.Appearance.BackColor2, bradavel.windows._Variables.static_LayoutNamespace);
+                    lcl_objValueListAppearance.ForeColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.ForeColor", lcl_valueList.Appearance.ForeColor, bradavel.windows._Variables.static_LayoutNamespace);
+                    lcl_objValueListAppearance.BorderColor = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.BorderColor", lcl_valueList.Appearance.BorderColor, bradavel.windows._Variables.static_LayoutNamespace);
+                    lcl_objValueListAppearance.BorderColor2 = (Color)private_clsLayout.GetLayout("ctlGridAttributes.DisplayLayout.ValueList.Appearance.BorderColor2", lcl_valueList.Appearance.BorderColor2, bradavel.windows._Variables.static_LayoutNamespace);
+                    private_clsLayout.SetFont(ref lcl_objValueListAppearance, "ctlGridAttributes.DisplayLayout.ValueList.Appearance", bradavel.windows._Variables.static_LayoutNamespace);
 
                     // The new appearance is assigned to the value list itself, so other columns or
                     // grids that use the same list instance see it too.

@@ -3,6 +3,7 @@ namespace bradavel.windows.controls.trees.foundation
     using Infragistics.Win.UltraWinTree;
     using bradavel;
     using bradavel.languages.foundation;
+    using _Variables = bradavel.windows._Variables;
     using bradavel.foundation.settings;
     using bradavel.layout.windows;
     using bradavel.windows.drawfilters;

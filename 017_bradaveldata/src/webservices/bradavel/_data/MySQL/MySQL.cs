@@ -1,17 +1,24 @@
 namespace bradavel.data.webservices.bradavel._data.MySQL {
+    using System.Configuration;
     using System.Data;
     using System.Web.Services;
     using System.Web.Services.Protocols;
 
     /// <summary>
-    /// Client of the MySQL data web service: the calls clsData makes. The endpoint (Url) is set
-    /// by the caller.
+    /// Client of the MySQL data web service: the calls clsData makes. The address is the appSettings
+    /// key "bradavel.data.webservices.bradavel._data.MySQL.MySQL" of the program's .config file
+    /// (src/proxy/app.config holds it); static_URL may also be set before the first call.
     /// </summary>
     [System.ComponentModel.DesignerCategoryAttribute("code")]
     [WebServiceBindingAttribute(Name="MySQLSoap", Namespace="bradavel#data/webservices/bradavel._data.MySQL")]
     public partial class MySQL : SoapHttpClientProtocol {
 
+        // Read from the file itself: under Mono, once System.Web.Services has run,
+        // ConfigurationManager.AppSettings no longer reads the program's file.
+        public static string static_URL = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None).AppSettings.Settings["bradavel.data.webservices.bradavel._data.MySQL.MySQL"]?.Value;
+
         public MySQL() {
+            this.Url = static_URL;
         }
 
         [SoapDocumentMethodAttribute("bradavel#data/webservices/bradavel._data.MySQL/GetDataTable", RequestNamespace="bradavel#data/webservices/bradavel._data.MySQL", ResponseNamespace="bradavel#data/webservices/bradavel._data.MySQL", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=SoapParameterStyle.Wrapped)]

@@ -118,7 +118,7 @@ namespace briraRo.windows.controls
 
             _frmHelp.input_Help = ((clsHelp)((Label)sender).Tag).Help;
 
-            _frmHelp.Text = private_clsLanguages.GetText("global.Show", bradavel.foundation._Variables.static_LanguageNamespace, briraRo.foundation._Variables.static_LanguageNamespace, "Show");
+            _frmHelp.Text = private_clsLanguages.GetText("global.Show", bradavel.foundation._Variables.static_LanguageNamespace, "Show");
 
             _frmHelp.ShowDialog();
         }

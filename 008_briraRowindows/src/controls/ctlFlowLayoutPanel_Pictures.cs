@@ -139,7 +139,7 @@ namespace briraRo.windows.controls
             // The full picture URL is passed, not the thumbnail URL used in the list.
             _frmPicture.input_PictureURL = ((clsPicture)((PictureBox)sender).Tag).PictureURLComplete;
 
-            _frmPicture.Text = private_clsLanguages.GetText("global.Show", bradavel.foundation._Variables.static_LanguageNamespace, briraRo.foundation._Variables.static_LanguageNamespace, "Show");
+            _frmPicture.Text = private_clsLanguages.GetText("global.Show", bradavel.foundation._Variables.static_LanguageNamespace, "Show");
 
             _frmPicture.ShowDialog();
         }

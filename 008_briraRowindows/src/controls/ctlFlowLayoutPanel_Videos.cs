@@ -140,7 +140,7 @@ namespace briraRo.windows.controls
             // thumbnail URL.
             _frmVideo.input_VideoURL = ((clsVideo)((PictureBox)sender).Tag).VideoURLComplete;
 
-            _frmVideo.Text = private_clsLanguages.GetText("global.Show", bradavel.foundation._Variables.static_LanguageNamespace, briraRo.foundation._Variables.static_LanguageNamespace, "Show");
+            _frmVideo.Text = private_clsLanguages.GetText("global.Show", bradavel.foundation._Variables.static_LanguageNamespace, "Show");
 
             _frmVideo.ShowDialog();
         }

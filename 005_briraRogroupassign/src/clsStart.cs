@@ -1,0 +1,115 @@
+using System;
+using System.Drawing;
+using bradavel.windows.interfaces;
+using bradavel.data.interfaces;
+using bradavel.foundation.interfaces;
+using bradavel.data;
+using bradavel.data.enums;
+using bradavel.windows.forms.foundation;
+
+//
+// Dateibeschreibung:   Standart Schnittstelle um das Plugin zu initialisieren
+//
+namespace briraRo.groupassign
+{
+    /// <summary>
+    /// Dateibeschreibung:   Standart Schnittstelle um das Plugin zu initialisieren
+    /// </summary>
+    public class clsStart : MarshalByRefObject, clsPlugInInterfaceStandard, clsPlugInInterfaceBaseData, clsPlugInInterfaceBase
+    {
+        #region myVariables
+
+        private bradavel.languages.foundation.clsLanguages private_clsLanguages = new bradavel.languages.foundation.clsLanguages();
+
+        #endregion myVariables
+
+        #region ExternalInputpParameters
+
+        public string input_ApplicationPath { set { _Variables.static_ApplicationPath = value; } }
+        public string input_PlugInPath { set { _Variables.static_PlugInPath = value; } }
+        public string input_PlugInFileName { set { _Variables.static_PlugInFileName = value; } }
+        public string input_PlugInFileNamePath { set { _Variables.static_PlugInFileNamePath = value; } }
+        public frmMain input_MDIContainer { set { _Variables.static_MDIContainer = value; } }
+        public string input_PlugInKey { get { return _Variables.static_PlugInKey; } set { _Variables.static_PlugInKey = value; } }
+
+        #endregion ExternalInputpParameters
+
+        #region ExternalExportParameters
+
+        public string return_ErrorMessage { get { return _Variables.static_ErrorMessage; } }
+        public string return_ErrorStackTrace { get { return _Variables.static_ErrorStackTrace; } }
+
+        public string return_PlugInType { get { return _Variables.static_PlugInType; } }
+        public string return_PlugInName
+        {
+            get
+            {
+                if (private_clsLanguages.GetText("plugin.Name", _Variables.static_LanguageNamespace, _Variables.static_PlugInName) != bradavel.languages.foundation._Variables.static_LanguageNotFoundText)
+                    return private_clsLanguages.GetText("plugin.Name", _Variables.static_LanguageNamespace, _Variables.static_PlugInName);
+                else
+                    return _Variables.static_PlugInName;
+            }
+        }
+        public string return_PlugInShortDescription { get { return _Variables.static_PlugInShortDescription; } }
+        public string return_PlugInDescription { get { return _Variables.static_PlugInDescription; } }
+        public string return_PlugInVersion { get { return _Variables.static_PlugInVersion; } }
+        public bool return_IsStandalone { get { return _Variables.static_IsStandalone; } }
+
+        public clsEnums.ConnectionTypes input_ConnectionType { set { _Variables.static_ConnectionType = value; } }
+        public clsData input_clsData { set { _Variables.static_clsData = value; } }
+        /// <summary>
+        /// The host hands every plugin its users database; the exam data stays in the database that
+        /// briraRo.data._Variables.static_Database names (the one the program's briraRo connection
+        /// was opened on), so the value is not taken over.
+        /// </summary>
+        public string input_PlugInDatabase { set { } }
+
+        public string input_PlugInHostApplication { set { _Variables.static_PlugInHostApplication = value; } }
+        public string input_PlugInCulture { set { _Variables.static_PlugInCulture = value; } }
+
+        public Bitmap return_PlugInImage { get { return _Variables.static_PlugInImage; } }
+        public string return_PlugInParentName { get { return _Variables.static_PlugInParentName; } }
+        public string return_PlugInParentKey { get { return _Variables.static_PlugInParentKey; } }
+        public string return_PlugInMainGroupName
+        {
+            get
+            {
+                if (private_clsLanguages.GetText("plugin.GroupName", _Variables.static_LanguageNamespace, _Variables.static_PlugInMainGroupName) != bradavel.languages.foundation._Variables.static_LanguageNotFoundText)
+                    return private_clsLanguages.GetText("plugin.GroupName", _Variables.static_LanguageNamespace, _Variables.static_PlugInMainGroupName);
+                else
+                    return _Variables.static_PlugInMainGroupName;
+            }
+        }
+        public string return_PlugInMainGroupKey { get { return _Variables.static_PlugInMainGroupKey; } }
+        public string return_PlugInMainIcon { get { return _Variables.static_PlugInMainIcon; } }
+        public string return_PlugInShortcut { get { return _Variables.static_PlugInShortcut; } }
+        public bool return_PlugInLoadInAppDomain { get { return _Variables.static_PlugInLoadInAppDomain; } }
+        public int return_PlugInMaxWindowCount { get { return _Variables.static_PlugInMaxWindowCount; } }
+
+        #endregion ExternalExportParameters
+
+        #region Methods
+
+        /// <summary>
+        /// Called by the host to start the plugin: opens the start window, as a child of the host's
+        /// main window when there is one.
+        /// </summary>
+        public void Load()
+        {
+            //
+            // Plugin-Startformular laden
+            //
+            briraRo.groupassign.forms.frmStart myForm = new briraRo.groupassign.forms.frmStart();
+            myForm.Tag = _Variables.static_PlugInKey;
+            if (_Variables.static_MDIContainer != null)
+                myForm.MdiParent = _Variables.static_MDIContainer;
+            myForm.Show();
+        }
+
+        public void Close()
+        {
+        }
+
+        #endregion Methods
+    }
+}

@@ -1,0 +1,204 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using bradavel.data;
+using bradavel.data.enums;
+using bradavel.users.data;
+using bradavel.windows.controls.grids;
+using bradavel.windows.interfaces;
+using briraRo.data.answer;
+using briraRo.data.chapter;
+using briraRo.data.exam;
+using briraRo.data.group;
+using briraRo.data.picture;
+using briraRo.data.question;
+
+using Xunit;
+using V = briraRo.data._Variables;
+
+namespace Manage.Tests
+{
+    /// <summary>
+    /// The management plug-ins as the administrator meets them, against the database of stubs/SqlServer; every test
+    /// makes its own group, exam and names.
+    /// </summary>
+    public class ManageTests
+    {
+        readonly string id = DateTime.Now.Ticks.ToString();
+        readonly clsData data;
+
+        public ManageTests()
+        {
+            data = new clsData(clsEnums.ConnectionTypes.SQLServer, Environment.GetEnvironmentVariable("MANAGE_TESTS_SQLSERVER") ?? "127.0.0.1,1433", "online-dorterex", "sa", "briraRo");
+            data.ConnectionCreate();
+            briraRo.foundation._Variables.static_clsData = data;
+            bradavel.users.data._Variables.current_clsUser = new clsUser(ref data, "admin");
+            // An error is written to the log instead of waiting in a dialog.
+            bradavel.windows._Variables.static_ShowError = false;
+        }
+
+        int Insert(string sql)
+        {
+            return Convert.ToInt32(data.GetValue(sql + " SELECT @@IDENTITY", 0, 0));
+        }
+
+        int NewExam(int group)
+        {
+            int category = Insert("INSERT INTO [online-dorterex].[_exam].[Categories] ([Category]) SELECT 'Category " + id + "'");
+            return new clsExams(data).CreateExam(category, group, "Exam " + id, 1, "00:10:00", "00:08:00", 0, 0, "");
+        }
+
+        int NewGroup()
+        {
+            return Insert("INSERT INTO [online-dorterex].[_exam].[Groups] ([Group]) SELECT 'Group " + id + "'");
+        }
+
+        /// <summary>Starts the plug-in as the host does and returns its window.</summary>
+        static Form Start(clsPlugInInterfaceStandard plugIn)
+        {
+            plugIn.input_PlugInKey = plugIn.GetType().Namespace;
+            plugIn.Load();
+            Application.DoEvents();
+            return Application.OpenForms.Cast<Form>().Last(f => (string)f.Tag == plugIn.GetType().Namespace);
+        }
+
+        static T Find<T>(Form form, string name) where T : Control
+        {
+            return (T)form.Controls.Find(name, true).Single();
+        }
+
+        [Fact]
+        public void Exams_AnExamWithAQuestionAndTwoAnswersIsShownInTheWindow()
+        {
+            int exam = NewExam(NewGroup());
+            int question = new clsQuestions(data).CreateQuestion(exam, "Question " + id, 1, "");
+            new clsAnswers(data).CreateAnswer(question, "Right", 1, 1, "");
+            new clsAnswers(data).CreateAnswer(question, "Wrong", 2, 0, "");
+
+            using (Form form = Start(new briraRo.exams.clsStart()))
+            {
+                DataSet shown = Find<ctlGridDataSet>(form, "ctlGridDataSet_Exams").input_DataSet;
+                Assert.Equal("Exam " + id, shown.Tables[V.static_table_Exams].Select("ID = " + exam).Single()["Exam"]);
+                Assert.Equal("Question " + id, shown.Tables[V.static_table_Questions].Select("FK_Exam = " + exam).Single()["Question"]);
+                Assert.Equal(new[] { "Right:1", "Wrong:0" }, shown.Tables[V.static_table_Answers].Select("FK_Question = " + question, "Order").Select(a => a["Answer"] + ":" + a["IsCorrect"]));
+            }
+        }
+
+        [Fact]
+        public void Chapters_AQuestionIsAssignedToAChapterAndRemoved()
+        {
+            int chapter = Insert("INSERT INTO [online-dorterex].[_exam].[Chapters] ([Chapter]) SELECT 'Chapter " + id + "'");
+            int question = new clsQuestions(data).CreateQuestion(NewExam(NewGroup()), "Question " + id, 1, "");
+            clsChapters chapters = new clsChapters(data);
+
+            chapters.AddQuestionToChapter(question, chapter);
+            using (Form form = Start(new briraRo.chapters.clsStart()))
+            {
+                DataSet shown = Find<ctlGridDataSet>(form, "ctlGridDataSet_Chapters").input_DataSet;
+                Assert.Equal("Question " + id, shown.Tables[V.static_table_Questions].Select("FK_Chapter = " + chapter).Single()["Question"]);
+            }
+
+            chapters.RemoveQuestionFromChapter(question, chapter);
+            Assert.Empty(chapters.GetQuestionsInbound(chapter));
+            Assert.Contains(question, chapters.GetQuestionsOutbound(chapter).Select(q => q.Key));
+        }
+
+        [Fact]
+        public void GroupAssign_AnExamAndAUserAreTickedAndSavedIntoTheGroup()
+        {
+            int group = NewGroup(), exam = NewExam(NewGroup());
+            int user = Insert("INSERT INTO [_BRADAVEL].[_user].[Users] ([User], [IsAdmin], [IsLocked], [IsOnline]) SELECT 'User " + id + "', 0, 0, 0");
+
+            using (Form form = Start(new briraRo.groupassign.clsStart()))
+            {
+                ctlGridDataTable groups = Find<ctlGridDataTable>(form, "ctlGridDataTable_Groups");
+                groups.ActiveRow = groups.Rows.Cast<Infragistics.Win.UltraWinGrid.UltraGridRow>().Single(r => Convert.ToInt32(r.Cells["ID"].Value) == group);
+                foreach (string list in new[] { "DataGridView_Exams", "DataGridView_Users" })
+                {
+                    DataTable items = (DataTable)Find<DataGridView>(form, list).DataSource;
+                    Assert.False((bool)items.Select("Key = " + (list == "DataGridView_Exams" ? exam : user)).Single()["Select"]);
+                    items.Select("Key = " + (list == "DataGridView_Exams" ? exam : user)).Single()["Select"] = true;
+                }
+                Find<Button>(form, "ctlButton_Left").PerformClick();
+            }
+
+            Assert.Equal(new[] { exam }, new clsExams(data).GetExamsInbound(group).Select(e => e.Key));
+            Assert.Equal(new[] { user }, new briraRo.data.user.clsUsers(data).GetUsersInbound(group).Select(u => u.Key));
+        }
+
+        string File(string text)
+        {
+            string file = Path.Combine(Path.GetTempPath(), "import-" + id + ".csv");
+            System.IO.File.WriteAllText(file, text);
+            return file;
+        }
+
+        const string Header = "Exam;CountAnswersToPass;EstimatedTime;EstimatedTimeWarning;CreditCost;IsDemo;Question;Answer;IsCorrect";
+
+        [Fact]
+        public void Importer_ATwoRowFileBecomesAnExamWithAQuestionAndTwoAnswers()
+        {
+            string exam = "Imported " + id;
+            using (briraRo.importer.forms.frmStart form = new briraRo.importer.forms.frmStart())
+            {
+                form.LoadFile(File(Header + "\n" + exam + ";1;00:10:00;00:08:00;0;0;Which is " + id + "?;this;1\n" + exam + ";1;00:10:00;00:08:00;0;0;Which is " + id + "?;that;0\n"));
+                Assert.Equal(2, Find<ctlGridDataTable>(form, "ctlGridDataTable_File").input_DataTable.Rows.Count);
+                form.Import(Insert("INSERT INTO [online-dorterex].[_exam].[Categories] ([Category]) SELECT 'Category " + id + "'"), NewGroup());
+            }
+
+            clsExam imported = new clsExam(data, exam);
+            Assert.Equal("Which is " + id + "?", imported.Questions.Single().Question);
+            Assert.Equal(new[] { "this", "that" }, imported.Questions[0].Answers.Select(a => a.Answer));
+            Assert.Equal(new[] { true, false }, imported.Questions[0].Answers.Select(a => a.IsCorrect));
+        }
+
+        [Fact]
+        public void Importer_AFileWithoutAColumnIsRefused()
+        {
+            using (briraRo.importer.forms.frmStart form = new briraRo.importer.forms.frmStart())
+            {
+                Exception refused = Assert.ThrowsAny<Exception>(() => form.LoadFile(File(Header.Replace(";IsCorrect", "") + "\nx;1;00:10:00;00:08:00;0;0;q;a\n")));
+                Assert.Equal("The file lacks the columns: IsCorrect", refused.Message);
+            }
+        }
+
+        [Fact]
+        public void MyExams_ThePastSessionIsListedAndOpensInTheAnalysis()
+        {
+            int exam = NewExam(NewGroup());
+            int question = new clsQuestions(data).CreateQuestion(exam, "Question " + id, 1, "");
+            new clsAnswers(data).CreateAnswer(question, "Right", 1, 1, "");
+            string session = data.GetValue("INSERT INTO [online-dorterex].[_log].[Exams] ([FK_Exam], [FK_User], [Start], [End]) SELECT " + exam + ", "
+                + bradavel.users.data._Variables.current_clsUser.UserID + ", getdate(), getdate() SELECT [SessionID] FROM [online-dorterex].[_log].[Exams] WHERE [ID] = @@IDENTITY", 0, 0).ToString();
+            data.ExecuteQuery("INSERT INTO [online-dorterex].[_log].[Questions] ([SessionID], [FK_Question], [FK_User], [Start], [End]) SELECT '" + session + "', " + question + ", "
+                + bradavel.users.data._Variables.current_clsUser.UserID + ", getdate(), getdate()");
+
+            using (Form form = Start(new briraRo.myexams.clsStart()))
+            {
+                ctlGridDataSet sessions = Find<ctlGridDataSet>(form, "ctlGridDataSet_MyExams");
+                Assert.Equal(exam, Convert.ToInt32(sessions.input_DataSet.Tables["Exams"].Select("SessionID = '" + session + "'").Single()["ExamID"]));
+
+                sessions.ActiveRow = sessions.Rows.Cast<Infragistics.Win.UltraWinGrid.UltraGridRow>().Single(r => r.Cells["SessionID"].Value.ToString() == session);
+                Find<Button>(form, "ctlButton_Left").PerformClick();
+                using (briraRo.windows.forms.frmExamAnalyse analyse = Application.OpenForms.OfType<briraRo.windows.forms.frmExamAnalyse>().Single())
+                {
+                    Assert.Equal(session, analyse.input_clsExam.SessionID);
+                    Assert.Equal(exam, analyse.input_clsExam.ID);
+                }
+            }
+        }
+
+        [Fact]
+        public void Pictures_APictureOfAnExamGoesByFtpToTheWebSite()
+        {
+            int exam = NewExam(NewGroup());
+            new clsPictures(data).Create(V.static_attribute_Pictures_FK_Exam, exam, new System.Drawing.Bitmap(1024, 768), "picture.png");
+
+            string url = new clsExam(data, exam).Pictures.Single().PictureURLComplete;
+            using (System.Drawing.Image shown = System.Drawing.Image.FromStream(new MemoryStream(new System.Net.WebClient().DownloadData(url))))
+                Assert.Equal(800, shown.Width);
+        }
+    }
+}

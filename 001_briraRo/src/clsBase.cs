@@ -33,10 +33,9 @@ namespace briraRo
 				// copy renamed to another .exe reads its own .xml; an extension in mixed case is
 				// left unchanged.
 				briraRo.foundation._Variables.static_ConfigFile = Path.GetFileName(Assembly.GetExecutingAssembly().GetName().CodeBase).Replace(".exe", ".xml").Replace(".EXE", ".xml");
-                // CodeBase is a URI, so the "file:\\" prefix left by GetDirectoryName is stripped
-                // to get a plain local path; a network-share location would keep other URI parts.
-                briraRo.foundation._Variables.static_ConfigPathFile = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase).Replace("file:\\", "") + "\\" + briraRo.foundation._Variables.static_ConfigFile;
-                briraRo.foundation._Variables.static_ConfigPath = Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase).Replace("file:\\", "") + "\\";
+                // CodeBase is a URI; its LocalPath is the plain local path of the executable.
+                briraRo.foundation._Variables.static_ConfigPathFile = Path.GetDirectoryName(new Uri(Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath) + "\\" + briraRo.foundation._Variables.static_ConfigFile;
+                briraRo.foundation._Variables.static_ConfigPath = Path.GetDirectoryName(new Uri(Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath) + "\\";
 
                 // An empty setting falls back to the built-in default; each value is read twice,
                 // once to test it and once to assign it.

@@ -16,7 +16,7 @@ namespace Windows.Tests
         /// Against the SQL Server stand-in (stubs/SqlServer, started by test.sh) with the program's
         /// schema. WINDOWS_TESTS_SQLSERVER points elsewhere.
         /// </summary>
-        private static clsData Connect()
+        internal static clsData Connect()
         {
             string server = Environment.GetEnvironmentVariable("WINDOWS_TESTS_SQLSERVER") ?? "127.0.0.1,1433";
             clsData data = new clsData(clsEnums.ConnectionTypes.SQLServer, server, "_BRADAVEL", "sa", "briraRo");

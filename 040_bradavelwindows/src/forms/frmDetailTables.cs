@@ -188,7 +188,9 @@ private void ctlButton_Right_Click(object sender, EventArgs e)
 		{
 			// Column names in clsDetailTables are stored with square brackets, so the brackets are
 			// removed before a name is used as a grid cell key. The ID is cached because the three
-			// InitializeRow handlers below read it as the default foreign key for new rows.
+			// InitializeRow handlers below read it as the default foreign key for new rows. The add
+			// row and a key row not saved yet have no ID, and nothing to load.
+			if (this.ctlGridOnline_DetailKeys.ActiveRow.Cells[this.input_clsDetailTables.input_DetailKeys_Column_ID.Replace("[", "").Replace("]", "")].Value.ToString() == "") { return; }
 			this.private_SelectedDetailKeyID = System.Convert.ToInt32(this.ctlGridOnline_DetailKeys.ActiveRow.Cells[this.input_clsDetailTables.input_DetailKeys_Column_ID.Replace("[", "").Replace("]", "")].Value.ToString());
 			this.Load_DetailKeyTexts(this.private_SelectedDetailKeyID);
 			this.Load_DetailKeyValues(this.private_SelectedDetailKeyID);

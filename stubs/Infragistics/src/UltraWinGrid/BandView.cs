@@ -10,6 +10,21 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinGrid
 {
+    /// <summary>
+    /// Mono's DataGridView moves the selection to the cell under a right click after the MouseDown handlers ran;
+    /// the grid leaves the selection to those handlers (which select the row a context menu acts on).
+    /// </summary>
+    internal sealed class RightClickView : DataGridView
+    {
+        internal MouseEventHandler RightDown;
+
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            if (e.Button == MouseButtons.Right && RightDown != null) RightDown(this, e);
+            else base.OnMouseDown(e);
+        }
+    }
+
     internal class BandView
     {
         private const int ButtonWidth = 18;
@@ -21,12 +36,13 @@ namespace Infragistics.Win.UltraWinGrid
         private UltraGridColumn sortColumn;
         private bool sortDescending;
         private UltraGridRow lastActiveRow;
+        private bool rebuilding;
 
         internal BandView(UltraGrid grid, UltraGridBand band)
         {
             this.grid = grid;
             Band = band;
-            View = new DataGridView();
+            View = new RightClickView();
             grid.Forward(View);
             View.VirtualMode = true;
             View.ReadOnly = true;
@@ -174,7 +190,8 @@ namespace Infragistics.Win.UltraWinGrid
         internal void Rebuild(bool initialize)
         {
             grid.Editor.Commit();
-            UltraGridRow current = ActiveRow;
+            // The row last activated, not the one now at the current cell's index: showing the add row on top shifts the rows.
+            UltraGridRow current = lastActiveRow ?? ActiveRow;
             int currentColumn = View.CurrentCell != null ? View.CurrentCell.ColumnIndex : -1;
             display.Clear();
             HashSet<object> seen = new HashSet<object>();
@@ -193,6 +210,7 @@ namespace Infragistics.Win.UltraWinGrid
             foreach (object k in gone) rowsByKey.Remove(k);
             SortDisplay();
             int count = display.Count + (AddRowShown ? 1 : 0);
+            rebuilding = true;
             try
             {
                 if (View.RowCount != count)
@@ -202,10 +220,17 @@ namespace Infragistics.Win.UltraWinGrid
                 }
             }
             catch (InvalidOperationException) { }
+            finally { rebuilding = false; }
             ApplyRows();
             View.Invalidate();
             if (initialize) InitializeNewRows();
             if (current != null && current.Key != null && display.Contains(current)) Activate(current, currentColumn >= 0 && currentColumn < View.Columns.Count ? View.Columns[currentColumn].Tag as UltraGridColumn : null);
+            else if (ActiveRow != null && ActiveRow.Key == null && (current == null || current.Key != null))
+            {
+                // Only the user or AddNew enters the add row: the first data row becomes active, or none.
+                if (display.Count > 0) Activate(display[0], null);
+                else try { View.CurrentCell = null; } catch (InvalidOperationException) { }
+            }
             SyncActiveRow();
         }
 
@@ -246,6 +271,8 @@ namespace Infragistics.Win.UltraWinGrid
         {
             foreach (UltraGridRow r in display.ToArray())
                 if (!r.Initialized) grid.RaiseInitializeRow(r, false);
+            // The template add row is initialised too: handlers set the defaults of new rows there.
+            if (AddRowShown && !Template.Initialized) grid.RaiseInitializeRow(Template, false);
         }
 
         /// <summary>Applies the stored heights and hidden flags to the DataGridView rows.</summary>
@@ -265,7 +292,8 @@ namespace Infragistics.Win.UltraWinGrid
             if (vi < 0 || vi >= View.Rows.Count) return;
             if (r.StoredHeight <= 0 && !r.Hidden && View.Rows.SharedRow(vi).Visible) return;
             DataGridViewRow vr = View.Rows[vi];
-            if (r.StoredHeight > 0 && vr.Height != r.StoredHeight) vr.Height = Math.Max(vr.MinimumHeight, r.StoredHeight);
+            // A row is never made lower than its text needs.
+            if (r.StoredHeight > 0 && vr.Height != r.StoredHeight) vr.Height = Math.Max(Math.Max(vr.MinimumHeight, View.Font.Height + 4), r.StoredHeight);
             if (vr.Visible == r.Hidden)
             {
                 if (r.Hidden && View.CurrentCell != null && View.CurrentCell.RowIndex == vi)
@@ -521,6 +549,8 @@ namespace Infragistics.Win.UltraWinGrid
         private void OnCurrentCellChanged(object sender, EventArgs e)
         {
             UltraGridRow now = ActiveRow;
+            // The DataGridView puts its current cell on the first row it gets, which may be the add row.
+            if (rebuilding && now != null && now.Key == null) return;
             if (now == lastActiveRow) return;
             UltraGridRow before = lastActiveRow;
             lastActiveRow = now;

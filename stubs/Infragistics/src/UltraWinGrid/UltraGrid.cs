@@ -448,7 +448,9 @@ namespace Infragistics.Win.UltraWinGrid
 
         internal void Forward(Control part)
         {
-            part.MouseDown += (s, e) => OnMouseDown(Translate(part, e));
+            MouseEventHandler down = (s, e) => OnMouseDown(Translate(part, e));
+            part.MouseDown += down;
+            if (part is RightClickView) ((RightClickView)part).RightDown = down;
             part.MouseUp += (s, e) => OnMouseUp(Translate(part, e));
             part.MouseMove += (s, e) => OnMouseMove(Translate(part, e));
             part.Click += (s, e) => OnClick(e);
@@ -588,6 +590,10 @@ namespace Infragistics.Win.UltraWinGrid
             IBindingList bl = v.List as IBindingList;
             if (bl == null || !bl.AllowNew) return null;
             object item = bl.AddNew();
+            // A new row takes the DefaultCellValue of its bound columns.
+            foreach (UltraGridColumn c in v.Band.Columns)
+                if (c.DefaultCellValue != null && c.Descriptor != null && !c.Descriptor.IsReadOnly)
+                    try { c.Descriptor.SetValue(item, c.DefaultCellValue); } catch (ArgumentException) { } catch (FormatException) { } catch (InvalidCastException) { }
             UltraGridRow row = v.RowFor(item);
             row.Editing = item is IEditableObject;
             if (!v.Display.Contains(row)) v.Rebuild(false);

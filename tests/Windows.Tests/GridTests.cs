@@ -83,6 +83,28 @@ namespace Windows.Tests
         }
 
         [Fact]
+        public void ContextMenuExportsPdfAndXpsDocumentsWithTheVisibleColumns()
+        {
+            using (Form form = new Form())
+            {
+                ctlGridDataTable grid = Show(form, Exams());
+                string pdf = Path.Combine(Path.GetTempPath(), "Windows.Tests.menu.pdf"), xps = Path.ChangeExtension(pdf, "xps");
+                Export(grid, "ToPDF", pdf);
+                Export(grid, "ToXPS", xps);
+                string text = System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(pdf));
+                Assert.StartsWith("%PDF-1.4", text);
+                Assert.Contains("(Name) Tj", text);
+                using (System.IO.Compression.ZipArchive zip = System.IO.Compression.ZipFile.OpenRead(xps))
+                {
+                    Assert.NotNull(zip.GetEntry("FixedDocumentSequence.fdseq"));
+                    Assert.Contains("UnicodeString=\"Geometry\"", new StreamReader(zip.GetEntry("Documents/1/Pages/1.fpage").Open()).ReadToEnd());
+                }
+                File.Delete(pdf);
+                File.Delete(xps);
+            }
+        }
+
+        [Fact]
         public void ExportToAFolderThatCannotBeWrittenFailsWithTheFileSystemError()
         {
             using (Form form = new Form())

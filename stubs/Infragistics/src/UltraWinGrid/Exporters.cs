@@ -1,4 +1,6 @@
-// Stand-in for the Infragistics grid exporters: UltraGridExcelExporter writes the grid's rows to a workbook through NPOI; UltraGridDocumentExporter (Word/PDF/XPS) is a document renderer and is a plain stand-in that refuses to export.
+// Stand-in for the Infragistics grid exporters: UltraGridExcelExporter writes the grid's rows to a workbook through NPOI;
+// UltraGridDocumentExporter writes the grid's visible columns and rows as a plain text table into a PDF or XPS document
+// (no Infragistics layout, styles or report sections).
 using System;
 using System.ComponentModel;
 using System.Globalization;
@@ -75,16 +77,50 @@ namespace Infragistics.Win.UltraWinGrid.DocumentExport
 {
     public enum GridExportFileFormat { PDF, XPS }
 
-    /// <summary>Plain stand-in: the Word/PDF/XPS renderer is not rebuilt, so Export refuses.</summary>
     public class UltraGridDocumentExporter : Component
     {
         public UltraGridDocumentExporter() { }
 
         public UltraGridDocumentExporter(IContainer container) { if (container != null) container.Add(this); }
 
+        /// <summary>Writes the header captions and the visible rows of the grid's first band as lines of a text table.</summary>
         public void Export(UltraGrid grid, string fileName, GridExportFileFormat format)
         {
-            throw new NotSupportedException("Exporting a grid to " + format + " is not available in this build.");
+            if (grid == null) throw new ArgumentNullException("grid");
+            UltraGridBand band = grid.DisplayLayout.Bands[0];
+            System.Collections.Generic.List<UltraGridColumn> columns = new System.Collections.Generic.List<UltraGridColumn>();
+            foreach (UltraGridColumn c in band.Columns) if (!c.Hidden) columns.Add(c);
+            columns.Sort((a, b) => (a.GridColumn == null ? a.Index : a.GridColumn.DisplayIndex).CompareTo(b.GridColumn == null ? b.Index : b.GridColumn.DisplayIndex));
+
+            System.Collections.Generic.List<string[]> table = new System.Collections.Generic.List<string[]>();
+            table.Add(columns.ConvertAll(c => c.Header.Caption ?? "").ToArray());
+            foreach (UltraGridRow row in grid.Rows)
+            {
+                if (row.Hidden) continue;
+                table.Add(columns.ConvertAll(c =>
+                {
+                    UltraGridCell gc = row.Cells[c];
+                    return gc.Value is byte[] || gc.Value is System.Drawing.Image ? "" : gc.Text;
+                }).ToArray());
+            }
+
+            // Each column is as wide as its widest text; control characters (line breaks, tabs) become spaces.
+            int[] widths = new int[columns.Count];
+            foreach (string[] cells in table)
+                for (int i = 0; i < cells.Length; i++)
+                {
+                    cells[i] = new string(Array.ConvertAll((cells[i] ?? "").ToCharArray(), ch => char.IsControl(ch) ? ' ' : ch));
+                    widths[i] = Math.Max(widths[i], cells[i].Length);
+                }
+            System.Collections.Generic.List<string> lines = table.ConvertAll(cells =>
+            {
+                System.Text.StringBuilder line = new System.Text.StringBuilder();
+                for (int i = 0; i < cells.Length; i++) line.Append(cells[i].PadRight(widths[i] + 2));
+                return line.ToString().TrimEnd();
+            });
+
+            if (format == GridExportFileFormat.XPS) TextDocuments.WriteXps(lines, fileName);
+            else TextDocuments.WritePdf(lines, fileName);
         }
     }
 }

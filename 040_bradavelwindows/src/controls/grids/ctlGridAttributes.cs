@@ -742,9 +742,8 @@ namespace bradavel.windows.controls.grids
                 }
 
             }
-            // Every fragment ends with ", " plus NewLine, which is 4 characters on Windows. This
-            // removes the last separator.
-            strQuery = strQuery.Substring(0, strQuery.Length - 4) + System.Environment.NewLine;
+            // Every fragment ends with ", " plus NewLine. This removes the last separator.
+            strQuery = strQuery.Substring(0, strQuery.Length - (2 + System.Environment.NewLine.Length)) + System.Environment.NewLine;
             if (input_ID != 0)
             {
                 strQuery = strQuery + "WHERE [" + input_Attribute_ID.Replace("[", "").Replace("]", "") + "] = " + input_ID + "";

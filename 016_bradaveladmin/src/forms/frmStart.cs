@@ -22,6 +22,7 @@ namespace bradavel.admin.forms
     using System.Data;
     using System.IO;
     using System.Windows.Forms;
+    using _Variables = bradavel.admin._Variables;
 
     #endregion
 

@@ -299,7 +299,15 @@ namespace bradavel.users.forms
 		{
 			try
             {
-                
+                if (this.ctlGridDataSet_Users.ActiveRow != null)
+                {
+                    if (MessageBox.Show(private_clsLanguages.GetText("frmStart.ToolStripMenuItem_DeleteUser_Click.Question", bradavel.users.foundation._Variables.static_LanguageNamespace, "Are you sure you like to delete the selected user ?") + Environment.NewLine + this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_User.Replace("[", "").Replace("]", "")].Value.ToString(), bradavel.foundation._Variables.static_Product, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) == DialogResult.Yes)
+                    {
+                        new bradavel.users.data.clsUsers(bradavel.data._Variables.current_clsData).DeleteUser(Convert.ToInt32(this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_ID.Replace("[", "").Replace("]", "")].Value.ToString()));
+                        //LOAD GRID
+                        Load_ctlGridDataSet_Users();
+                    }
+                }
             }
             catch (Exception ex) { clsMessaging.ShowError(ex, this); }
 		}
@@ -365,7 +373,22 @@ namespace bradavel.users.forms
 		{
 			try
             {
-                
+                if (this.ctlGridDataSet_Users.ActiveRow != null)
+                {
+                    // The address is kept as the user's setting "Address".
+                    bradavel.users.data.clsUser obj_clsUser = new bradavel.users.data.clsUser(ref bradavel.data._Variables.current_clsData, Convert.ToInt32(this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_ID.Replace("[", "").Replace("]", "")].Value.ToString()));
+                    bradavel.windows.forms.frmInput obj_frmInput = new bradavel.windows.forms.frmInput();
+                    obj_frmInput.input_Parent = this;
+                    obj_frmInput.input_DoCenterForm = true;
+                    obj_frmInput.input_Description = private_clsLanguages.GetText("global.UserAddress", bradavel.users.foundation._Variables.static_LanguageNamespace, "User Address") + " " + this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_User.Replace("[", "").Replace("]", "")].Value.ToString();
+                    obj_frmInput.input_Text = obj_clsUser.GetSetting("Address");
+                    if (obj_frmInput.ShowDialog() == DialogResult.OK)
+                    {
+                        obj_clsUser.SetSetting("Address", obj_frmInput.return_Text);
+                        //LOAD GRID
+                        Load_ctlGridDataSet_Users();
+                    }
+                }
             }
             catch (Exception ex) { clsMessaging.ShowError(ex, this); }
 		}
@@ -374,7 +397,18 @@ namespace bradavel.users.forms
 		{
 			try
             {
-                
+                if (this.ctlGridDataSet_Users.ActiveRow != null)
+                {
+                    bradavel.windows.forms.frmInput obj_frmInput = new bradavel.windows.forms.frmInput();
+                    obj_frmInput.input_Parent = this;
+                    obj_frmInput.input_DoCenterForm = true;
+                    obj_frmInput.input_PasswordChar = "*";
+                    obj_frmInput.input_Description = private_clsLanguages.GetText("global.SetUserPassword", bradavel.users.foundation._Variables.static_LanguageNamespace, "Set User password") + " " + this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_User.Replace("[", "").Replace("]", "")].Value.ToString();
+                    if (obj_frmInput.ShowDialog() == DialogResult.OK)
+                    {
+                        new bradavel.users.data.clsUser(ref bradavel.data._Variables.current_clsData, Convert.ToInt32(this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_ID.Replace("[", "").Replace("]", "")].Value.ToString())).SetUserPassword(obj_frmInput.return_Text);
+                    }
+                }
             }
             catch (Exception ex) { clsMessaging.ShowError(ex, this); }
 		}
@@ -411,7 +445,25 @@ namespace bradavel.users.forms
 		{
 			try
             {
-                
+                if (this.ctlGridDataSet_Users.ActiveRow != null)
+                {
+                    bradavel.users.data.clsUser obj_clsUser = new bradavel.users.data.clsUser(ref bradavel.data._Variables.current_clsData, Convert.ToInt32(this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_ID.Replace("[", "").Replace("]", "")].Value.ToString()));
+                    // Only the groups the user is not in are offered.
+                    bradavel.windows.forms.frmListSelector obj_frmListSelector = new bradavel.windows.forms.frmListSelector();
+                    obj_frmListSelector.input_Parent = this;
+                    obj_frmListSelector.input_DoCenterForm = true;
+                    obj_frmListSelector.input_Description = private_clsLanguages.GetText("global.AddUserGroup", bradavel.users.foundation._Variables.static_LanguageNamespace, "Add user group") + " " + this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_User.Replace("[", "").Replace("]", "")].Value.ToString();
+                    foreach (string lGroup in obj_clsUser.GetUserGroups(true))
+                    {
+                        obj_frmListSelector.input_List.Add(new string[] { obj_clsUser.GetGroupID(lGroup).ToString(), lGroup });
+                    }
+                    if (obj_frmListSelector.ShowDialog() == DialogResult.OK && obj_frmListSelector.return_ID != 0)
+                    {
+                        obj_clsUser.AddUserGroup(obj_frmListSelector.return_ID);
+                        //LOAD GRID
+                        Load_ctlGridDataSet_Users();
+                    }
+                }
             }
             catch (Exception ex) { clsMessaging.ShowError(ex, this); }
 		}
@@ -420,7 +472,25 @@ namespace bradavel.users.forms
 		{
 			try
             {
-                
+                if (this.ctlGridDataSet_Users.ActiveRow != null)
+                {
+                    bradavel.users.data.clsUser obj_clsUser = new bradavel.users.data.clsUser(ref bradavel.data._Variables.current_clsData, Convert.ToInt32(this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_ID.Replace("[", "").Replace("]", "")].Value.ToString()));
+                    // Only the groups the user is in are offered.
+                    bradavel.windows.forms.frmListSelector obj_frmListSelector = new bradavel.windows.forms.frmListSelector();
+                    obj_frmListSelector.input_Parent = this;
+                    obj_frmListSelector.input_DoCenterForm = true;
+                    obj_frmListSelector.input_Description = private_clsLanguages.GetText("global.RemoveUserGroup", bradavel.users.foundation._Variables.static_LanguageNamespace, "Remove user group") + " " + this.ctlGridDataSet_Users.ActiveRow.Cells[bradavel.users.data._Variables.static_attribute_User.Replace("[", "").Replace("]", "")].Value.ToString();
+                    foreach (string lGroup in obj_clsUser.GetUserGroups(false))
+                    {
+                        obj_frmListSelector.input_List.Add(new string[] { obj_clsUser.GetGroupID(lGroup).ToString(), lGroup });
+                    }
+                    if (obj_frmListSelector.ShowDialog() == DialogResult.OK && obj_frmListSelector.return_ID != 0)
+                    {
+                        obj_clsUser.RemoveUserGroup(obj_frmListSelector.return_ID);
+                        //LOAD GRID
+                        Load_ctlGridDataSet_Users();
+                    }
+                }
             }
             catch (Exception ex) { clsMessaging.ShowError(ex, this); }
 		}

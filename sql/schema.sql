@@ -308,7 +308,7 @@ CREATE TABLE [_processing].[Processes] (
     [Description] NVARCHAR(MAX) NULL,
     [IsLocked] INT NOT NULL DEFAULT 0,
     [IsEnabled] INT NOT NULL DEFAULT 1,
-    [ORDER] INT NULL
+    [Order] INT NULL
 );
 CREATE TABLE [_processing].[Parameters] (
     [ID] INT IDENTITY(1,1) NOT NULL PRIMARY KEY,

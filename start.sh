@@ -3,7 +3,7 @@
 # build when bin/briraRo.exe is missing, then the program on $DISPLAY, or under Xvfb when there is
 # no display. Log in with connection SQLServer, server 127.0.0.1, user admin, password admin.
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all FONTCONFIG_FILE="$PWD/fonts.conf"
 for s in stubs/*/start.sh; do [ -f "$s" ] && { bash "$s" || exit 1; }; done
 if [ ! -f bin/briraRo.exe ]; then
     dotnet build briraRo.sln -nologo -v q || exit 1

@@ -2,7 +2,7 @@
 # Builds every project of briraRo.sln and runs its tests under Mono and Xvfb.
 # Ends with the line "N passed, N failed".
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all FONTCONFIG_FILE="$PWD/fonts.conf"
 # The native stand-in is linked into the build; the servers start after it (the SQL Server
 # stand-in seeds the first login with the program's own bradavel.foundation.dll).
 bash stubs/native/start.sh || exit 1

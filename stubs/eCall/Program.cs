@@ -4,6 +4,7 @@
 // Usage: eCall <port> <folder>
 using System;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Text;
 using System.Xml.Linq;
@@ -25,11 +26,7 @@ class Program
             try
             {
                 string request = new StreamReader(context.Request.InputStream, Encoding.UTF8).ReadToEnd();
-                XElement call = null;
-                foreach (XElement body in XDocument.Parse(request).Descendants())
-                {
-                    if (body.Name.LocalName == "Body") { foreach (XElement first in body.Elements()) { call = first; break; } break; }
-                }
+                XElement call = XDocument.Parse(request).Descendants().FirstOrDefault(e => e.Name.LocalName == "Body")?.Elements().FirstOrDefault();
                 if (call == null) throw new FormatException("no SOAP body");
 
                 string name = DateTime.UtcNow.ToString("yyyyMMddHHmmssfff") + "_" + call.Name.LocalName + "_" + Guid.NewGuid().ToString("N");

@@ -177,9 +177,6 @@ namespace bradavel.external.FastColoredTextBox
     {
         public MarkerStyle(Brush backgroundBrush)
         {
-            BackgroundBrush = backgroundBrush;
         }
-
-        public Brush BackgroundBrush { get; set; }
     }
 }

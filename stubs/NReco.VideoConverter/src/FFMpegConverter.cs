@@ -44,10 +44,10 @@ namespace NReco.VideoConverter
                 ffmpeg.WaitForExit();
 
                 if (ffmpeg.ExitCode != 0)
-                    throw new FFMpegException(ffmpeg.ExitCode, errors.Result);
+                    throw new FFMpegException(errors.Result);
                 // ffmpeg ends without error and without a frame when the time lies past the end.
                 if (jpeg.Length == 0)
-                    throw new FFMpegException(0, "ffmpeg wrote no frame for '" + inputFile + "'");
+                    throw new FFMpegException("ffmpeg wrote no frame for '" + inputFile + "'");
 
                 jpeg.Position = 0;
                 jpeg.CopyTo(outputJpegStream);
@@ -57,11 +57,8 @@ namespace NReco.VideoConverter
 
     public class FFMpegException : Exception
     {
-        public FFMpegException(int errCode, string message) : base(message)
+        public FFMpegException(string message) : base(message)
         {
-            ErrorCode = errCode;
         }
-
-        public int ErrorCode { get; private set; }
     }
 }

@@ -463,7 +463,7 @@ namespace Infragistics.Win.UltraWinGrid
                     UltraGrid.ApplyStyle(e.CellStyle, cell.Peek("ActiveAppearance"), false);
                 UltraGrid.ApplyStyle(e.CellStyle, cell.Peek("SelectedAppearance"), true);
             }
-            if (grid.EffectiveActivation(r.Cells[c]) == Activation.Disabled) e.CellStyle.ForeColor = SystemColors.GrayText;
+            if (r.Cells[c].Activation == Activation.Disabled) e.CellStyle.ForeColor = SystemColors.GrayText;
             if (View.Columns[e.ColumnIndex] is DataGridViewTextBoxColumn)
             {
                 string text = grid.DisplayText(r.Cells[c], e.Value, false);

@@ -59,6 +59,15 @@ namespace Infragistics.Win.UltraWinGrid
 
         internal void SetIndex(int index) { Index = index; }
 
+        /// <summary>The columns not hidden, in the order they are shown (the exporters write these).</summary>
+        internal List<UltraGridColumn> ShownColumns()
+        {
+            List<UltraGridColumn> columns = new List<UltraGridColumn>();
+            foreach (UltraGridColumn c in Columns) if (!c.Hidden) columns.Add(c);
+            columns.Sort((a, b) => (a.GridColumn == null ? a.Index : a.GridColumn.DisplayIndex).CompareTo(b.GridColumn == null ? b.Index : b.GridColumn.DisplayIndex));
+            return columns;
+        }
+
         public string Key { get; private set; }
 
         public ColumnsCollection Columns { get; private set; }
@@ -150,7 +159,6 @@ namespace Infragistics.Win.UltraWinGrid
         private int width = -1, maxWidth;
         private string format;
         private DefaultableBoolean cellMultiLine;
-        private Activation cellActivation;
         private SortIndicator sortIndicator;
         private ColumnStyle style;
         private IValueList valueList;
@@ -206,7 +214,6 @@ namespace Infragistics.Win.UltraWinGrid
 
         public DefaultableBoolean CellMultiLine { get { return cellMultiLine; } set { cellMultiLine = value; Apply(); } }
 
-        public Activation CellActivation { get { return cellActivation; } set { cellActivation = value; Band.Grid.InvalidateView(); } }
 
         public CellClickAction CellClickAction { get; set; }
 

@@ -27,9 +27,7 @@ namespace Infragistics.Win.UltraWinGrid.ExcelExport
             foreach (char c in new[] { '\\', '/', '?', '*', '[', ']', ':' }) name = name.Replace(c, '_');
             ISheet sheet = book.CreateSheet(name.Length > 31 ? name.Substring(0, 31) : name);
 
-            System.Collections.Generic.List<UltraGridColumn> columns = new System.Collections.Generic.List<UltraGridColumn>();
-            foreach (UltraGridColumn c in band.Columns) if (!c.Hidden) columns.Add(c);
-            columns.Sort((a, b) => (a.GridColumn == null ? a.Index : a.GridColumn.DisplayIndex).CompareTo(b.GridColumn == null ? b.Index : b.GridColumn.DisplayIndex));
+            System.Collections.Generic.List<UltraGridColumn> columns = band.ShownColumns();
 
             IFont bold = book.CreateFont();
             bold.IsBold = true;
@@ -87,10 +85,7 @@ namespace Infragistics.Win.UltraWinGrid.DocumentExport
         public void Export(UltraGrid grid, string fileName, GridExportFileFormat format)
         {
             if (grid == null) throw new ArgumentNullException("grid");
-            UltraGridBand band = grid.DisplayLayout.Bands[0];
-            System.Collections.Generic.List<UltraGridColumn> columns = new System.Collections.Generic.List<UltraGridColumn>();
-            foreach (UltraGridColumn c in band.Columns) if (!c.Hidden) columns.Add(c);
-            columns.Sort((a, b) => (a.GridColumn == null ? a.Index : a.GridColumn.DisplayIndex).CompareTo(b.GridColumn == null ? b.Index : b.GridColumn.DisplayIndex));
+            System.Collections.Generic.List<UltraGridColumn> columns = grid.DisplayLayout.Bands[0].ShownColumns();
 
             System.Collections.Generic.List<string[]> table = new System.Collections.Generic.List<string[]>();
             table.Add(columns.ConvertAll(c => c.Header.Caption ?? "").ToArray());

@@ -1,21 +1,20 @@
 // Part of the stand-in for the Infragistics document exporter: writes lines of text as a plain PDF
 // (Courier, no embedded font) or XPS (a system TrueType font) document, A4 landscape pages.
-// The PDF is written as the ReportViewer stand-in writes its reports.
+// The PDF is written by PlainPdf, shared with the ReportViewer stand-in.
 using System;
 using System.Collections.Generic;
 using System.IO;
 using System.IO.Compression;
 using System.Security;
 using System.Text;
+using StandIns;
+using static StandIns.PlainPdf;
 
 namespace Infragistics.Win.UltraWinGrid.DocumentExport
 {
     internal static class TextDocuments
     {
-        // A4 landscape in points, half-inch margins; a monospace character is 0.6 em wide.
-        private const double PageWidth = 842, PageHeight = 595, Margin = 36;
-
-        /// <summary>The font size (9 pt, smaller for wide lines) and how many lines fit on a page.</summary>
+        /// <summary>The font size (9 pt, smaller for wide lines; a monospace character is 0.6 em wide) and how many lines fit on a page.</summary>
         private static void Layout(List<string> lines, out double size, out int perPage)
         {
             int longest = 1;
@@ -26,45 +25,10 @@ namespace Infragistics.Win.UltraWinGrid.DocumentExport
 
         public static void WritePdf(List<string> lines, string fileName)
         {
-            // WinAnsiEncoding is Windows code page 1252; characters outside it are written as "?".
-            Encoding ansi = Encoding.GetEncoding(1252, new EncoderReplacementFallback("?"), new DecoderReplacementFallback("?"));
             double size; int perPage;
             Layout(lines, out size, out perPage);
-            string f = size.ToString(System.Globalization.CultureInfo.InvariantCulture), leading = (size * 1.2).ToString("0.##", System.Globalization.CultureInfo.InvariantCulture);
-            List<string> objects = new List<string>();
-            List<string> kids = new List<string>();
-
-            // Object numbers: 1 catalog, 2 page tree, 3 font, then a page and its content per page.
-            objects.Add("<< /Type /Catalog /Pages 2 0 R >>");
-            objects.Add(null);
-            objects.Add("<< /Type /Font /Subtype /Type1 /BaseFont /Courier /Encoding /WinAnsiEncoding >>");
-            for (int start = 0; start == 0 || start < lines.Count; start += perPage)
-            {
-                StringBuilder content = new StringBuilder("BT /F1 " + f + " Tf " + leading + " TL " + Margin + " " + (PageHeight - Margin - size).ToString("0.##", System.Globalization.CultureInfo.InvariantCulture) + " Td\n");
-                for (int i = start; i < Math.Min(lines.Count, start + perPage); i++)
-                    content.Append('(').Append(lines[i].Replace("\\", "\\\\").Replace("(", "\\(").Replace(")", "\\)")).Append(") Tj T*\n");
-                content.Append("ET");
-                kids.Add((objects.Count + 1) + " 0 R");
-                objects.Add("<< /Type /Page /Parent 2 0 R /MediaBox [0 0 " + PageWidth + " " + PageHeight + "] /Resources << /Font << /F1 3 0 R >> >> /Contents " + (objects.Count + 2) + " 0 R >>");
-                objects.Add("<< /Length " + ansi.GetByteCount(content.ToString()) + " >>\nstream\n" + content + "\nendstream");
-            }
-            objects[1] = "<< /Type /Pages /Kids [" + string.Join(" ", kids) + "] /Count " + kids.Count + " >>";
-
             using (FileStream pdf = new FileStream(fileName, FileMode.Create, FileAccess.Write))
-            {
-                List<long> offsets = new List<long>();
-                Action<string> write = text => { byte[] bytes = ansi.GetBytes(text); pdf.Write(bytes, 0, bytes.Length); };
-                write("%PDF-1.4\n");
-                for (int i = 0; i < objects.Count; i++)
-                {
-                    offsets.Add(pdf.Position);
-                    write((i + 1) + " 0 obj\n" + objects[i] + "\nendobj\n");
-                }
-                long xref = pdf.Position;
-                write("xref\n0 " + (objects.Count + 1) + "\n0000000000 65535 f \n");
-                foreach (long offset in offsets) write(offset.ToString("D10") + " 00000 n \n");
-                write("trailer\n<< /Size " + (objects.Count + 1) + " /Root 1 0 R >>\nstartxref\n" + xref + "\n%%EOF\n");
-            }
+                PlainPdf.Write(pdf, lines, size, perPage);
         }
 
         public static void WriteXps(List<string> lines, string fileName)

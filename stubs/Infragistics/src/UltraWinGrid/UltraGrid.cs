@@ -764,14 +764,9 @@ namespace Infragistics.Win.UltraWinGrid
             InvalidateView();
         }
 
-        internal Activation EffectiveActivation(UltraGridCell cell)
-        {
-            return (Activation)Math.Max((int)cell.Activation, (int)cell.Column.CellActivation);
-        }
-
         internal bool CanEdit(UltraGridCell cell)
         {
-            if (EffectiveActivation(cell) != Activation.AllowEdit) return false;
+            if (cell.Activation != Activation.AllowEdit) return false;
             if (cell.Column.Descriptor != null && cell.Column.Descriptor.IsReadOnly) return false;
             BandView v = ViewFor(cell.Row.Band);
             if (cell.Row.Key == null) return v != null && v.AddRowShown;

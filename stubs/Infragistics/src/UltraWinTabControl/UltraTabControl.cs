@@ -24,7 +24,7 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTabPageControl TabPage
         {
             get { return tabPage; }
-            set { tabPage = value; if (value != null) value.Tab = this; if (Control != null) Control.PerformLayout(); }
+            set { tabPage = value; if (Control != null) Control.PerformLayout(); }
         }
 
         public override string ToString() { return Text; }
@@ -33,7 +33,6 @@ namespace Infragistics.Win.UltraWinTabControl
     /// <summary>The page that a tab shows.</summary>
     public class UltraTabPageControl : Panel
     {
-        public UltraTab Tab { get; internal set; }
     }
 
     /// <summary>Controls shared by all pages; shown under the selected page when it holds controls.</summary>

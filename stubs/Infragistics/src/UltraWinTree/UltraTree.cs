@@ -19,8 +19,7 @@ namespace Infragistics.Win.UltraWinTree
 
     public class SelectEventArgs : EventArgs
     {
-        internal SelectEventArgs(SelectedNodesCollection newSelections) { NewSelections = newSelections; }
-        public SelectedNodesCollection NewSelections { get; private set; }
+        internal SelectEventArgs() { }
     }
 
     public class CancelableNodeEventArgs : CancelEventArgs
@@ -74,7 +73,7 @@ namespace Infragistics.Win.UltraWinTree
             SelectedNodes = new SelectedNodesCollection(this);
             Override = new Override(RefreshAppearances);
             appearance = new AppearanceProperty(this, a => { a.ApplyTo(view); });
-            view.AfterSelect += (s, e) => { RefreshAppearances(); AfterSelect?.Invoke(this, new SelectEventArgs(SelectedNodes)); };
+            view.AfterSelect += (s, e) => { RefreshAppearances(); AfterSelect?.Invoke(this, new SelectEventArgs()); };
             view.BeforeExpand += (s, e) =>
             {
                 UltraTreeNode n = UltraTreeNode.Of(e.Node);

@@ -71,11 +71,11 @@ namespace bradavel.foundation.office.excel
                             }
                             else if (_Value is DateTime)
                             {
-                                WriteCell(_XmlWriter, _ss, "DateTime", ((DateTime)_Value).ToString("yyyy-MM-dd'T'HH:mm:ss.fff", CultureInfo.InvariantCulture));
+                                WriteCell(_XmlWriter, _ss, "DateTime", new datetime.clsDateTime().GetSQLDateTime((DateTime)_Value));
                             }
                             else if (_Value is bool)
                             {
-                                WriteCell(_XmlWriter, _ss, "Boolean", (bool)_Value ? "1" : "0");
+                                WriteCell(_XmlWriter, _ss, "Boolean", new convert.clsConvert().ToString((bool)_Value));
                             }
                             else if (_Value is byte || _Value is short || _Value is int || _Value is long || _Value is float || _Value is double || _Value is decimal)
                             {

@@ -36,10 +36,6 @@ namespace briraRo.groupassign
 
         #region ExternalExportParameters
 
-        public string return_ErrorMessage { get { return _Variables.static_ErrorMessage; } }
-        public string return_ErrorStackTrace { get { return _Variables.static_ErrorStackTrace; } }
-
-        public string return_PlugInType { get { return _Variables.static_PlugInType; } }
         public string return_PlugInName
         {
             get
@@ -50,9 +46,6 @@ namespace briraRo.groupassign
                     return _Variables.static_PlugInName;
             }
         }
-        public string return_PlugInShortDescription { get { return _Variables.static_PlugInShortDescription; } }
-        public string return_PlugInDescription { get { return _Variables.static_PlugInDescription; } }
-        public string return_PlugInVersion { get { return _Variables.static_PlugInVersion; } }
         public bool return_IsStandalone { get { return _Variables.static_IsStandalone; } }
 
         public clsEnums.ConnectionTypes input_ConnectionType { set { _Variables.static_ConnectionType = value; } }

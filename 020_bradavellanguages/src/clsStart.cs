@@ -74,28 +74,6 @@ namespace bradavel.languages
 				_Variables.static_PlugInKey = value;
 			}
 		}
-		public string return_ErrorMessage
-		{
-			get
-			{
-				return _Variables.static_ErrorMessage;
-			}
-		}
-		public string return_ErrorStackTrace
-		{
-			get
-			{
-				return _Variables.static_ErrorStackTrace;
-			}
-		}
-
-		public string return_PlugInType
-		{
-			get
-			{		
-				return _Variables.static_PlugInType;
-			}
-		}
 		public string return_PlugInName
 		{
 			get
@@ -109,27 +87,6 @@ namespace bradavel.languages
 				{
 					return _Variables.static_PlugInName;
 				}
-			}
-		}
-		public string return_PlugInShortDescription
-		{
-			get
-			{
-				return _Variables.static_PlugInShortDescription;
-			}
-		}
-		public string return_PlugInDescription
-		{
-			get
-			{		
-				return _Variables.static_PlugInDescription;
-			}
-		}
-		public string return_PlugInVersion
-		{
-			get
-			{
-				return _Variables.static_PlugInVersion;
 			}
 		}
 		public bool return_IsStandalone

@@ -9,8 +9,6 @@ INSERT INTO [_user].[Users] ([User], [Password], [IsAdmin], [IsLocked], [IsOnlin
 INSERT INTO [_user].[Settings] ([FK_User], [Key], [Value]) SELECT [ID], 'Credits', '1000' FROM [_user].[Users] WHERE [User] = 'admin';
 GO
 
-USE [online-dorterex]
-GO
 -- Exam media: uploaded to FTP_URL + WebFilePathAbsolute, shown from website + WebFilePathRelative.
 INSERT INTO [_sys].[Settings] ([Key], [Value]) VALUES
     ('website', 'http://127.0.0.1:8080/'),
@@ -38,8 +36,6 @@ INSERT INTO [_sys].[Settings] ([Key], [Value]) VALUES
     ('AutoTranslateSourceCulture', 'de-DE');
 GO
 
-USE [_BRADAVEL]
-GO
 -- Reporting: the data type of the setting keys, the keys a report reads (031 clsReport), the export
 -- types the Export menu offers (per culture; '' is the invariant culture of a run under LANG=C.UTF-8)
 -- and one sample report, ReportsInGroups.rdlc, that ships in the program folder (Path 'local').
@@ -70,8 +66,6 @@ INNER JOIN (SELECT 'Path' AS [Key], 'local' AS [Value], NULL AS [Filter01]
 WHERE r.[Report] = 'Reports in groups';
 GO
 
-USE [online-dorterex]
-GO
 -- The demo exam a new user sees (IsDemo = 1 shows it to every user): two categories, one exam with a single-answer
 -- and a multiple-answer question, a chapter, a picture and a help for the exam and for its first question, and a
 -- video for the exam. The media files are made and served by stubs/WebSite/start.sh.

@@ -1,10 +1,13 @@
 -- Database schema of briraRo and bradavel for SQL Server (T-SQL): every table, view and table-valued function the
--- code reads or writes. [online-dorterex] holds the exams (briraRo.data), [_BRADAVEL] the users, processing and
--- reporting (bradavel). Applied by stubs/SqlServer/start.sh; rows for a first login are in rows.sql.
+-- code reads or writes, all in [_BRADAVEL]: the exams (briraRo.data, whose plug-ins take the database the host hands
+-- them), the users, processing and reporting (bradavel). [online-dorterex], the database the program's briraRo
+-- connection opens on at the login, stays empty. Applied by stubs/SqlServer/start.sh; first rows are in rows.sql.
 
 CREATE DATABASE [online-dorterex]
 GO
-USE [online-dorterex]
+CREATE DATABASE [_BRADAVEL]
+GO
+USE [_BRADAVEL]
 GO
 CREATE SCHEMA [_exam]
 GO
@@ -215,13 +218,7 @@ INNER JOIN [_exam].[Questions] q ON q.[ID] = lq.[FK_Question]
 INNER JOIN [_exam].[Answers] a ON a.[FK_Question] = q.[ID]
 GO
 
-CREATE DATABASE [_BRADAVEL]
-GO
-USE [_BRADAVEL]
-GO
 CREATE SCHEMA [_user]
-GO
-CREATE SCHEMA [_sys]
 GO
 CREATE SCHEMA [_processing]
 GO

@@ -51,11 +51,10 @@ namespace briraRo.myexams
         public clsEnums.ConnectionTypes input_ConnectionType { set { _Variables.static_ConnectionType = value; } }
         public clsData input_clsData { set { _Variables.static_clsData = value; } }
         /// <summary>
-        /// The host hands every plugin its users database; the exam data stays in the database that
-        /// briraRo.data._Variables.static_Database names (the one the program's briraRo connection
-        /// was opened on), so the value is not taken over.
+        /// The database name goes into the data layer's own _Variables, not this plugin's, so data
+        /// code reads it from there.
         /// </summary>
-        public string input_PlugInDatabase { set { } }
+        public string input_PlugInDatabase { set { briraRo.data._Variables.static_Database = value; } }
 
         public string input_PlugInHostApplication { set { _Variables.static_PlugInHostApplication = value; } }
         public string input_PlugInCulture { set { _Variables.static_PlugInCulture = value; } }

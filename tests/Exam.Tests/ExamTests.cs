@@ -27,6 +27,8 @@ namespace Exam.Tests
             clsData data = new clsData(clsEnums.ConnectionTypes.SQLServer, Environment.GetEnvironmentVariable("EXAM_TESTS_SQLSERVER") ?? "127.0.0.1,1433", "online-dorterex", "sa", "briraRo");
             data.ConnectionCreate();
             briraRo.foundation._Variables.static_clsData = data;
+            // The host hands the exam plug-in its database, where the exam data is read.
+            new briraRo.exam.clsStart().input_PlugInDatabase = bradavel.users.data._Variables.static_Database;
             return data;
         }
 
@@ -53,7 +55,7 @@ namespace Exam.Tests
             Assert.Single(exam.Questions[0].Pictures);
             Assert.True(exam.Questions[0].Helps.Single().IsTip);
 
-            string sessions = "SELECT COUNT(*) FROM [online-dorterex].[_log].[Exams]";
+            string sessions = "SELECT COUNT(*) FROM [_BRADAVEL].[_log].[Exams]";
             string before = data.GetValue(sessions, 0, 0).ToString();
             exam.ExamStart(user, false);
 
@@ -146,12 +148,12 @@ namespace Exam.Tests
             clsExam exam = DemoExam(data, new clsUser(ref data, "admin"));
             Func<int[], string> session = answers =>
             {
-                string id = data.GetValue("INSERT INTO [online-dorterex].[_log].[Exams] ([FK_Exam], [FK_User], [Start], [End]) SELECT " + exam.ID + ", 1, getdate(), getdate() "
-                    + "SELECT [SessionID] FROM [online-dorterex].[_log].[Exams] WHERE [ID] = @@IDENTITY", 0, 0).ToString();
+                string id = data.GetValue("INSERT INTO [_BRADAVEL].[_log].[Exams] ([FK_Exam], [FK_User], [Start], [End]) SELECT " + exam.ID + ", 1, getdate(), getdate() "
+                    + "SELECT [SessionID] FROM [_BRADAVEL].[_log].[Exams] WHERE [ID] = @@IDENTITY", 0, 0).ToString();
                 foreach (clsQuestion q in exam.Questions)
-                    data.ExecuteQuery("INSERT INTO [online-dorterex].[_log].[Questions] ([SessionID], [FK_Question], [FK_User], [Start], [End]) SELECT '" + id + "', " + q.ID + ", 1, getdate(), getdate()");
+                    data.ExecuteQuery("INSERT INTO [_BRADAVEL].[_log].[Questions] ([SessionID], [FK_Question], [FK_User], [Start], [End]) SELECT '" + id + "', " + q.ID + ", 1, getdate(), getdate()");
                 foreach (int answer in answers)
-                    data.ExecuteQuery("INSERT INTO [online-dorterex].[_log].[Answers] ([SessionID], [FK_Answer], [FK_User]) SELECT '" + id + "', " + answer + ", 1");
+                    data.ExecuteQuery("INSERT INTO [_BRADAVEL].[_log].[Answers] ([SessionID], [FK_Answer], [FK_User]) SELECT '" + id + "', " + answer + ", 1");
                 return id;
             };
 

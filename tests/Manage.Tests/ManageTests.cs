@@ -34,6 +34,8 @@ namespace Manage.Tests
             data = new clsData(clsEnums.ConnectionTypes.SQLServer, Environment.GetEnvironmentVariable("MANAGE_TESTS_SQLSERVER") ?? "127.0.0.1,1433", "online-dorterex", "sa", "briraRo");
             data.ConnectionCreate();
             briraRo.foundation._Variables.static_clsData = data;
+            // The host hands each plug-in its database, where the exam data is read and written.
+            new briraRo.exams.clsStart().input_PlugInDatabase = bradavel.users.data._Variables.static_Database;
             bradavel.users.data._Variables.current_clsUser = new clsUser(ref data, "admin");
             // An error is written to the log instead of waiting in a dialog.
             bradavel.windows._Variables.static_ShowError = false;
@@ -46,13 +48,13 @@ namespace Manage.Tests
 
         int NewExam(int group)
         {
-            int category = Insert("INSERT INTO [online-dorterex].[_exam].[Categories] ([Category]) SELECT 'Category " + id + "'");
+            int category = Insert("INSERT INTO [_BRADAVEL].[_exam].[Categories] ([Category]) SELECT 'Category " + id + "'");
             return new clsExams(data).CreateExam(category, group, "Exam " + id, 1, "00:10:00", "00:08:00", 0, 0, "");
         }
 
         int NewGroup()
         {
-            return Insert("INSERT INTO [online-dorterex].[_exam].[Groups] ([Group]) SELECT 'Group " + id + "'");
+            return Insert("INSERT INTO [_BRADAVEL].[_exam].[Groups] ([Group]) SELECT 'Group " + id + "'");
         }
 
         /// <summary>Starts the plug-in as the host does and returns its window.</summary>
@@ -89,7 +91,7 @@ namespace Manage.Tests
         [Fact]
         public void Chapters_AQuestionIsAssignedToAChapterAndRemoved()
         {
-            int chapter = Insert("INSERT INTO [online-dorterex].[_exam].[Chapters] ([Chapter]) SELECT 'Chapter " + id + "'");
+            int chapter = Insert("INSERT INTO [_BRADAVEL].[_exam].[Chapters] ([Chapter]) SELECT 'Chapter " + id + "'");
             int question = new clsQuestions(data).CreateQuestion(NewExam(NewGroup()), "Question " + id, 1, "");
             clsChapters chapters = new clsChapters(data);
 
@@ -145,7 +147,7 @@ namespace Manage.Tests
             {
                 form.LoadFile(File(Header + "\n" + exam + ";1;00:10:00;00:08:00;0;0;Which is " + id + "?;this;1\n" + exam + ";1;00:10:00;00:08:00;0;0;Which is " + id + "?;that;0\n"));
                 Assert.Equal(2, Find<ctlGridDataTable>(form, "ctlGridDataTable_File").input_DataTable.Rows.Count);
-                form.Import(Insert("INSERT INTO [online-dorterex].[_exam].[Categories] ([Category]) SELECT 'Category " + id + "'"), NewGroup());
+                form.Import(Insert("INSERT INTO [_BRADAVEL].[_exam].[Categories] ([Category]) SELECT 'Category " + id + "'"), NewGroup());
             }
 
             clsExam imported = new clsExam(data, exam);
@@ -170,9 +172,9 @@ namespace Manage.Tests
             int exam = NewExam(NewGroup());
             int question = new clsQuestions(data).CreateQuestion(exam, "Question " + id, 1, "");
             new clsAnswers(data).CreateAnswer(question, "Right", 1, 1, "");
-            string session = data.GetValue("INSERT INTO [online-dorterex].[_log].[Exams] ([FK_Exam], [FK_User], [Start], [End]) SELECT " + exam + ", "
-                + bradavel.users.data._Variables.current_clsUser.UserID + ", getdate(), getdate() SELECT [SessionID] FROM [online-dorterex].[_log].[Exams] WHERE [ID] = @@IDENTITY", 0, 0).ToString();
-            data.ExecuteQuery("INSERT INTO [online-dorterex].[_log].[Questions] ([SessionID], [FK_Question], [FK_User], [Start], [End]) SELECT '" + session + "', " + question + ", "
+            string session = data.GetValue("INSERT INTO [_BRADAVEL].[_log].[Exams] ([FK_Exam], [FK_User], [Start], [End]) SELECT " + exam + ", "
+                + bradavel.users.data._Variables.current_clsUser.UserID + ", getdate(), getdate() SELECT [SessionID] FROM [_BRADAVEL].[_log].[Exams] WHERE [ID] = @@IDENTITY", 0, 0).ToString();
+            data.ExecuteQuery("INSERT INTO [_BRADAVEL].[_log].[Questions] ([SessionID], [FK_Question], [FK_User], [Start], [End]) SELECT '" + session + "', " + question + ", "
                 + bradavel.users.data._Variables.current_clsUser.UserID + ", getdate(), getdate()");
 
             using (Form form = Start(new briraRo.myexams.clsStart()))

@@ -186,7 +186,11 @@ namespace Start.Tests
             bradavel.windows.collections.PlugInInterfaceStandardItem exam = Exam;
             // What a click on its navigation item runs.
             Program.Ui(main, () => { exam.PlugIn.Load(); return 0; });
-            Assert.Contains(Program.Ui(main, () => main.MdiChildren), f => (string)f.Tag == exam.PlugIn.input_PlugInKey);
+            Form window = Program.Ui(main, () => main.MdiChildren).First(f => (string)f.Tag == exam.PlugIn.input_PlugInKey);
+            // The exam data is read from the database the host handed the plug-in.
+            Assert.Equal(bradavel.users.data._Variables.static_Database, briraRo.data._Variables.static_Database);
+            ComboBox exams = (ComboBox)Program.Ui(main, () => window.Controls.Find("ctlComboEditor_Exams", true)[0]);
+            Assert.Contains("Demo - First steps - Demo exam", Program.Ui(main, () => exams.Items.Cast<object>().Select(exams.GetItemText).ToArray()));
         }
 
         [Fact]

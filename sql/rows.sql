@@ -37,7 +37,8 @@ INSERT INTO [_sys].[Settings] ([Key], [Value]) VALUES
 GO
 
 -- Reporting: the data type of the setting keys, the keys a report reads (031 clsReport), the export
--- types the Export menu offers (per culture; '' is the invariant culture of a run under LANG=C.UTF-8)
+-- types the Export menu offers (per culture: 'Default' after a login with no saved culture, the languages' cultures,
+-- and '' for the invariant culture of a run under LANG=C.UTF-8)
 -- and one sample report, ReportsInGroups.rdlc, that ships in the program folder (Path 'local').
 INSERT INTO [_reporting].[DataTypes] ([DataType], [Description]) VALUES ('String', 'Text');
 INSERT INTO [_reporting].[SettingKeys] ([FK_DataType], [Key], [Order], [IsMandatory], [IsMultiple], [IsShown], [Description]) VALUES
@@ -48,7 +49,7 @@ INSERT INTO [_reporting].[SettingKeys] ([FK_DataType], [Key], [Order], [IsMandat
 INSERT INTO [_reporting].[SettingKeyValues] ([FK_SettingKey], [CultureInfo], [Value])
 SELECT k.[ID], c.[CultureInfo], t.[Value]
 FROM [_reporting].[SettingKeys] k
-CROSS JOIN (SELECT 'en-US' AS [CultureInfo] UNION ALL SELECT 'de-DE' UNION ALL SELECT '') c
+CROSS JOIN (SELECT 'Default' AS [CultureInfo] UNION ALL SELECT 'en-US' UNION ALL SELECT 'de-DE' UNION ALL SELECT '') c
 CROSS JOIN (SELECT 'XLS' AS [Value] UNION ALL SELECT 'PDF' UNION ALL SELECT 'EMF' UNION ALL SELECT 'CSV') t
 WHERE k.[Key] = 'ExportType';
 INSERT INTO [_reporting].[Groups] ([Group], [Description]) VALUES ('Samples', 'Sample reports');

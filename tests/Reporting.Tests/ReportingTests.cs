@@ -25,7 +25,8 @@ namespace Reporting.Tests
             clsData data = new clsData(clsEnums.ConnectionTypes.SQLServer, Environment.GetEnvironmentVariable("REPORTING_TESTS_SQLSERVER") ?? "127.0.0.1,1433", "_BRADAVEL", "sa", "briraRo");
             data.ConnectionCreate();
             bradavel.data._Variables.current_clsData = data;
-            bradavel.languages.foundation._Variables.static_currentCulture = "en-US";
+            // The culture after a login with no saved culture (clsLogin.Start).
+            bradavel.languages.foundation._Variables.static_currentCulture = "Default";
             return data;
         }
 

@@ -50,22 +50,24 @@ namespace bradavel.users.data
         public void DeleteUser(int _UserID)
         {
             string sSQL = "";
+            string sTarget = private_clsData.GetDatabase(_Variables.static_Database) + "." + _Variables.static_Schema + ".";
 
             // The user's own rows go first; the settings and permissions hang on the user in the data set of all users.
             foreach (string sTable in new string[] { _Variables.static_table_Settings, _Variables.static_table_Permissions, _Variables.static_table_AssignGroupsUsers })
             {
-                sSQL  = " DELETE FROM " + private_clsData.GetDatabase(_Variables.static_Database) + "." + _Variables.static_Schema + "." + sTable + " ";
-                sSQL += "WHERE [FK_User] = " + _UserID.ToString() + " ";
-                private_clsData.ExecuteQuery(sSQL);
+                sSQL += " DELETE FROM " + sTarget + sTable + " WHERE [FK_User] = @UserID ";
             }
+            sSQL += " DELETE FROM " + sTarget + _Variables.static_table_Details + " WHERE [FK_Parent] = @UserID ";
+            sSQL += " DELETE FROM " + sTarget + _Variables.static_table_Users + " WHERE [ID] = @UserID ";
 
-            sSQL  = " DELETE FROM " + private_clsData.GetDatabase(_Variables.static_Database) + "." + _Variables.static_Schema + "." + _Variables.static_table_Details + " ";
-            sSQL += "WHERE [FK_Parent] = " + _UserID.ToString() + " ";
-            private_clsData.ExecuteQuery(sSQL);
-
-            sSQL  = " DELETE FROM " + private_clsData.GetDatabase(_Variables.static_Database) + "." + _Variables.static_Schema + "." + _Variables.static_table_Users + " ";
-            sSQL += "WHERE [ID] = " + _UserID.ToString() + " ";
-            private_clsData.ExecuteQuery(sSQL);
+            // clsData runs no query with parameters, so the ID goes as a parameter of the SQL Server provider's command.
+            bradavel.data.sqlserver.clsSQLServer _clsSQLServer = (bradavel.data.sqlserver.clsSQLServer)private_clsData.return_ConnectionClass;
+            _clsSQLServer.ConnectionCreate();
+            using (System.Data.SqlClient.SqlCommand _SqlCommand = new System.Data.SqlClient.SqlCommand(sSQL, _clsSQLServer.return_SqlConnection))
+            {
+                _SqlCommand.Parameters.AddWithValue("@UserID", _UserID);
+                _SqlCommand.ExecuteNonQuery();
+            }
         }
 
         public clsUser CreateUser(string _User, bool _PasswordIsEncrypted, string _Password, bool _IsAdmin, string _Description, List<KeyValuePair<string, string>> _Details)

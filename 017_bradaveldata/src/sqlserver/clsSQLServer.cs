@@ -555,7 +555,7 @@ namespace bradavel.data.sqlserver
         }
 
         /// <summary>
-        /// Updates one column of the row whose [ID] equals _ID; the value travels as a parameter.
+        /// Updates one column of the row whose [ID] equals _ID; the value and the ID travel as parameters.
         /// </summary>
         public void SaveData(int _ID, object _Value, string _Column, string _Database, string _Schema, string _Table)
         {
@@ -566,10 +566,11 @@ namespace bradavel.data.sqlserver
 
             string _Query = " UPDATE " + GetObjectName(_Database, _Schema, _Table) + " ";
             _Query += "SET [" + _Column.Replace("[", "").Replace("]", "") + "] = @Value ";
-            _Query += "WHERE [" + private_IdentityColumn + "] = " + _ID.ToString() + " ";
+            _Query += "WHERE [" + private_IdentityColumn + "] = @ID ";
 
             SqlCommand _SqlCommand = GetCommand(_Query, null);
             _SqlCommand.Parameters.AddWithValue("@Value", _Value ?? DBNull.Value);
+            _SqlCommand.Parameters.AddWithValue("@ID", _ID);
             _SqlCommand.ExecuteNonQuery();
         }
 

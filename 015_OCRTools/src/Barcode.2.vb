@@ -764,7 +764,7 @@ Partial Public NotInheritable Class Barcode
                     If RSC.BinaryValues.Trim.Length = 9 Then Exit For
                 Next
 
-                Status_2 = Translate_Binary_to_Char_CODE39(RSC)                               'Create the character in the chh_character object and set status value
+                Status_2 = Process_Code93_Character(RSC)                                      'Create the character in the chh_character object and set status value
                 If Status_2 = False Then                                                  'If the character was invalid then
                     RS.StatusCode = RSC.StatusCode                                      'Set the status code and set the status_1 to false
                     RS.StatusMessage = RSC.StatusMessage
@@ -791,7 +791,7 @@ Partial Public NotInheritable Class Barcode
 
             ' Extended conversion runs last and replaces BarcodeValue with the converted
             ' BarcodeRawValue.
-            If pBarcodeType = BarcodeTypes.Code93Extended Then RS.BarcodeValue = Code39Е_Value(RS.BarcodeRawValue)
+            If pBarcodeType = BarcodeTypes.Code93Extended Then RS.BarcodeValue = Code93_Extended_Characters(RS.BarcodeRawValue)
 
             Return Status_1                                                             'Return the status code.
 
@@ -800,6 +800,54 @@ Partial Public NotInheritable Class Barcode
             RS.StatusMessage = ex.Message
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Looks up a character's nine modules in Code93_Values; the value is also its checksum weight.
+    ''' The start/stop pattern is typed StartStopCharacter with checksum 0, as Verify_Start_Stop_CODE39
+    ''' and Verify_CheckSum_CODE39 expect. An unknown pattern keeps mErrorCharacter and returns False.
+    ''' </summary>
+    Private Function Process_Code93_Character(ByRef RSC As RowStatisticBar.Character) As Boolean
+        Dim lValue As Integer = Array.IndexOf(Code93_Values, RSC.BinaryValues)
+        RSC.CharacterUnit = mErrorCharacter
+        RSC.CheckSum = 0
+        RSC.CharacterType = CharacterTypes.DataCharacter
+        RSC.StatusCode = StatusCodeTypes.No_Error
+        If RSC.BinaryValues = Code93_Start_Stop Then
+            RSC.CharacterUnit = "*"c
+            RSC.CharacterType = CharacterTypes.StartStopCharacter
+        ElseIf lValue >= 0 Then
+            RSC.CharacterUnit = Code93_Characters(lValue)
+            RSC.CheckSum = lValue
+        Else
+            RSC.StatusCode = StatusCodeTypes.Unable_To_Translate
+            RSC.StatusMessage = Languages.Messages.msgBinarytoCharacterNotFound & RSC.BinaryValues
+            Return False
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Code 93 full ASCII: a shift symbol (Code93_Shifts) and the character after it form one of the
+    ''' Code 39 full ASCII pairs, so "dA" ((+)A) gives "a". The data characters $ % / + stand for
+    ''' themselves; a shift symbol at the end gives mErrorCharacter.
+    ''' </summary>
+    Private Function Code93_Extended_Characters(ByVal pText As String) As String
+        Dim lValue As String = ""
+        Dim I As Integer = 0
+        While I < pText.Length
+            Dim lShift As Integer = Code93_Shifts.IndexOf(pText(I))
+            If lShift < 0 Then
+                lValue &= pText(I)
+            ElseIf I + 1 < pText.Length Then
+                I += 1
+                lValue &= ASCII_Character(Code39Ecodes(lShift) & pText(I))
+            Else
+                lValue &= mErrorCharacter
+            End If
+            I += 1
+        End While
+        Return lValue
     End Function
 
 #End Region

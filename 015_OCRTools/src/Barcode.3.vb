@@ -366,7 +366,7 @@ Partial Public NotInheritable Class Barcode
 
                 'Check the start/stop and sentinal characters
                 vOK = Verify_String_EAN13(RS, pBarcodeType)
-                ' On a failed structure check the row code becomes Undefined, replacing the code
+                ' On a failed structure check the row code becomes Undefined_Barcode, replacing the code
                 ' Verify_String_EAN13 set; its message is left in place.
                 If vOK = False Then
                     RS.StatusCode = StatusCodeTypes.Undefined_Barcode

@@ -191,7 +191,7 @@ Partial Public NotInheritable Class Barcode
     Private Const DISPLAY_RAW_COUNT As String = "RAW"
 
     ''' <summary>
-    ''' Prefix characters of the Code 39 full ASCII pairs.
+    ''' Prefix characters of the Code 39 full ASCII pairs, in the order of the Code 93 shift symbols.
     ''' </summary>
     Private Const Code39Ecodes As String = "$%/+"
 
@@ -219,6 +219,23 @@ Partial Public NotInheritable Class Barcode
     Private Const Codabar_StartB_Values As String = "1001001011"
     Private Const Codabar_StartC_Values As String = "1010010011"
     Private Const Codabar_StartD_Values As String = "1010011001"
+
+    ''' <summary>
+    ''' Code 93 values 0 to 46 as Process_Code93_Iteration writes them, one digit per module: "1"
+    ''' bar, "0" space. Values 43 to 46 are the shift symbols ($), (%), (/) and (+); they show as
+    ''' "a" to "d", which no Code 93 data character is, so the extended reading can tell them from
+    ''' the data characters $ % / +.
+    ''' </summary>
+    Private Shared ReadOnly Code93_Values() As String = { _
+        "100010100", "101001000", "101000100", "101000010", "100101000", "100100100", "100100010", "101010000", _
+        "100010010", "100001010", "110101000", "110100100", "110100010", "110010100", "110010010", "110001010", _
+        "101101000", "101100100", "101100010", "100110100", "100011010", "101011000", "101001100", "101000110", _
+        "100101100", "100010110", "110110100", "110110010", "110101100", "110100110", "110010110", "110011010", _
+        "101101100", "101100110", "100110110", "100111010", "100101110", "111010100", "111010010", "111001010", _
+        "101101110", "101110110", "110101110", "100100110", "111011010", "111010110", "100110010"}
+    Private Const Code93_Shifts As String = "abcd"
+    Private Const Code93_Characters As String = "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ-. $/+%" & Code93_Shifts
+    Private Const Code93_Start_Stop As String = "101011110"
 
     ''' <summary>
     ''' 2 of 5 digits as ConvertDigits writes them, one letter per element: W wide, N narrow.

@@ -1,0 +1,40 @@
+Public Class BarcodeTests
+
+    ' A Code 93 row as the bar scan finds it, 3 pixels a module: quiet space, start, the characters,
+    ' stop and termination bar. PreProcess drops the quiet space and the termination bar.
+    Private Shared Function Read(ByVal pModules As String, ByVal pType As BarcodeTypes, ByRef pValue As String) As StatusCodeTypes
+        Dim RS As New RowStatisticBar
+        For Each lRun As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches("0101011110" & pModules & "1010111101", "1+|0+")
+            RS.Items.Add(New RowStatisticBar.Item With {.Black = lRun.Value(0) = "1"c, .Width = 3 * lRun.Length})
+        Next
+        Dim BC As New Barcode(Nothing, Nothing, Date.Now.Day * Date.Now.Month)
+        BC.Checksum = True
+        BC.StartStopCodesRequired = True
+        Assert.True(BC.PreProcess(RS, pType))
+        Dim lRead As Boolean = BC.Process_Code93(RS, pType)
+        Assert.Equal(RS.StatusCode = StatusCodeTypes.No_Error, lRead)
+        pValue = RS.BarcodeValue
+        Return RS.StatusCode
+    End Function
+
+    ' T E S T 9 3 and the check character C "+".
+    Private Const TEST93 As String = "110100110110010010110101100110100110100001010101000010101110110"
+
+    <Fact>
+    Public Sub Code93ChecksBothCheckCharacters()
+        Dim lValue As String = Nothing
+        Assert.Equal(StatusCodeTypes.No_Error, Read(TEST93 & "100100010", BarcodeTypes.Code93, lValue))
+        Assert.Equal("TEST93", lValue)
+        ' K "7" instead of "6".
+        Assert.Equal(StatusCodeTypes.Invalid_CheckSum_Value, Read(TEST93 & "101010000", BarcodeTypes.Code93, lValue))
+    End Sub
+
+    <Fact>
+    Public Sub Code93ExtendedJoinsOnlyShiftSymbolPairs()
+        ' (+) A + B, C "P", K "H".
+        Dim lValue As String = Nothing
+        Assert.Equal(StatusCodeTypes.No_Error, Read("100110010110101000101110110110100100100010110101100100", BarcodeTypes.Code93Extended, lValue))
+        Assert.Equal("a+B", lValue)
+    End Sub
+
+End Class

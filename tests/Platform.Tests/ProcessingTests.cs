@@ -107,12 +107,16 @@ namespace Platform.Tests
                 WaitFor(() => Find<UltraGrid>(form, "ctlGridOnline_Parameters").Visible);
                 foreach (string[] cells in new[] { new[] { "Parameters", "Parameter" }, new[] { "Lists", "Key" } })
                 {
-                    UltraGridRow entry = Find<UltraGrid>(form, "ctlGridOnline_" + cells[0]).DisplayLayout.Bands[0].AddNew();
-                    entry.Cells[cells[1]].Value = "Path";
-                    entry.Cells["Value"].Value = "/tmp";
-                    entry.Update();
+                    foreach (string key in new[] { "Path", "Temp" })
+                    {
+                        UltraGridRow entry = Find<UltraGrid>(form, "ctlGridOnline_" + cells[0]).DisplayLayout.Bands[0].AddNew();
+                        entry.Cells[cells[1]].Value = key;
+                        entry.Cells["Value"].Value = "/tmp";
+                        entry.Update();
+                        Application.DoEvents();
+                    }
                     string where = "FROM [_BRADAVEL].[_processing].[" + cells[0] + "] WHERE [FK_Process] = " + id;
-                    Assert.Equal("Path=/tmp", data.GetValue("SELECT [" + cells[1] + "] + '=' + [Value] " + where, 0, 0).ToString());
+                    Assert.Equal("Path,Temp=/tmp", data.GetValue("SELECT MIN([" + cells[1] + "]) + ',' + MAX([" + cells[1] + "]) + '=' + MAX([Value]) " + where, 0, 0).ToString());
                     data.ExecuteQuery("DELETE " + where);
                 }
 

@@ -32,14 +32,18 @@ namespace Platform.Tests
             ((DataTable)Find<UltraGrid>(dialog, "ctlGridAttributesOffline_User").DataSource).Select("Name = '" + name + "'").Single()["Value"] = value;
         }
 
-        /// <summary>Enters a new row into an editable grid of a dialog, which saves it.</summary>
-        static Action<Form> AddRow(string grid, params string[] cells)
+        /// <summary>Enters new rows (column, value, ...) into an editable grid of a dialog, which saves and reloads after each.</summary>
+        static Action<Form> AddRows(string grid, params string[][] rows)
         {
             return f =>
             {
-                UltraGridRow row = Find<UltraGrid>(f, grid).DisplayLayout.Bands[0].AddNew();
-                for (int i = 0; i < cells.Length; i += 2) row.Cells[cells[i]].Value = cells[i + 1];
-                row.Update();
+                foreach (string[] cells in rows)
+                {
+                    UltraGridRow row = Find<UltraGrid>(f, grid).DisplayLayout.Bands[0].AddNew();
+                    for (int i = 0; i < cells.Length; i += 2) row.Cells[cells[i]].Value = cells[i + 1];
+                    row.Update();
+                    Application.DoEvents();
+                }
                 f.Close();
             };
         }
@@ -103,16 +107,18 @@ namespace Platform.Tests
             {
                 form.Show();
                 Select(form, name);
-                Answer(() => Click(form, "ToolStripMenuItem_UserPermissions_Click"), AddRow("ctlGridOnline_UserPermissions", "Type", "PlugIn", "Value", "bradavel.users.dll"));
+                Answer(() => Click(form, "ToolStripMenuItem_UserPermissions_Click"), AddRows("ctlGridOnline_UserPermissions", new[] { "Type", "PlugIn", "Value", "bradavel.users.dll" }, new[] { "Type", "PlugIn", "Value", "briraRo.exams.dll" }));
                 Select(form, name);
-                Answer(() => Click(form, "ToolStripMenuItem_UserSettings_Click"), AddRow("ctlGridOnline_UserSettings", "Key", "Credits", "Value", "5"));
+                Answer(() => Click(form, "ToolStripMenuItem_UserSettings_Click"), AddRows("ctlGridOnline_UserSettings", new[] { "Key", "Credits", "Value", "5" }, new[] { "Key", "Level", "Value", "2" }));
                 Select(form, name);
                 Answer(() => Click(form, "ToolStripMenuItem_UserAddress_Click"), Input("Hauptstrasse 1"));
             }
             clsUser user = new clsUser(ref data, name);
             Assert.True(user.CheckPermission("PlugIn", "bradavel.users.dll"));
+            Assert.True(user.CheckPermission("PlugIn", "briraRo.exams.dll"));
             Assert.False(user.CheckPermission("PlugIn", "bradavel.admin.dll"));
             Assert.Equal("5", user.GetSetting("Credits"));
+            Assert.Equal("2", user.GetSetting("Level"));
             Assert.Equal("Hauptstrasse 1", user.GetSetting("Address"));
             new clsUsers(data).DeleteUser(user.UserID);
         }
@@ -126,7 +132,7 @@ namespace Platform.Tests
             using (frmStart form = new frmStart())
             {
                 form.Show();
-                Answer(() => Click(form, "ctlButton_Groups_Click"), AddRow("ctlGridOnline_Groups", "Group", group));
+                Answer(() => Click(form, "ctlButton_Groups_Click"), AddRows("ctlGridOnline_Groups", new[] { "Group", group }));
 
                 Select(form, name);
                 Answer(() => Click(form, "ToolStripMenuItem_UserGroupsAdd_Click"), Pick(group));

@@ -29,6 +29,19 @@ namespace Infragistics.Win.UltraWinGrid
             if (bands.Count == 0) bands.Add(new UltraGridBand(grid, 0, "", null));
         }
 
+        /// <summary>
+        /// New data of the same bands and bound columns (keys and types) keeps the bands with their settings, which
+        /// take the new data's accessors; other data replaces them. Returns the bands now in use.
+        /// </summary>
+        internal List<UltraGridBand> Rebind(List<UltraGridBand> newBands)
+        {
+            bool same = newBands.Count == bands.Count;
+            for (int i = 0; same && i < bands.Count; i++) same = bands[i].Shape() == newBands[i].Shape();
+            if (!same) { Reset(newBands); return newBands; }
+            for (int i = 0; i < bands.Count; i++) bands[i].TakeData(newBands[i]);
+            return new List<UltraGridBand>(bands);
+        }
+
         public IEnumerator GetEnumerator() { return bands.ToArray().GetEnumerator(); }
     }
 
@@ -66,6 +79,20 @@ namespace Infragistics.Win.UltraWinGrid
             foreach (UltraGridColumn c in Columns) if (!c.Hidden) columns.Add(c);
             columns.Sort((a, b) => (a.GridColumn == null ? a.Index : a.GridColumn.DisplayIndex).CompareTo(b.GridColumn == null ? b.Index : b.GridColumn.DisplayIndex));
             return columns;
+        }
+
+        /// <summary>The band's key, its parent's key and its bound columns' keys and types.</summary>
+        internal string Shape()
+        {
+            string s = Key + "<" + (ParentBand == null ? "" : ParentBand.Key);
+            foreach (UltraGridColumn c in Columns) if (c.Descriptor != null) s += "|" + c.Key + ":" + c.DataType;
+            return s;
+        }
+
+        internal void TakeData(UltraGridBand from)
+        {
+            RelationProperty = from.RelationProperty;
+            foreach (UltraGridColumn c in from.Columns) Columns.Find(c.Key).Descriptor = c.Descriptor;
         }
 
         public string Key { get; private set; }
@@ -175,7 +202,7 @@ namespace Infragistics.Win.UltraWinGrid
         }
 
         /// <summary>Null for an unbound column.</summary>
-        internal PropertyDescriptor Descriptor { get; private set; }
+        internal PropertyDescriptor Descriptor { get; set; }
 
         /// <summary>The DataGridView column that shows this column, when its band is on screen.</summary>
         internal DataGridViewColumn GridColumn { get; set; }

@@ -211,10 +211,10 @@ namespace Infragistics.Win.UltraWinGrid
             }
             else bands.Add(band0);
             for (int i = 0; i < bands.Count; i++) bands[i].SetIndex(i);
-            DisplayLayout.Bands.Reset(bands);
+            bands = DisplayLayout.Bands.Rebind(bands);
 
             // Band 0, and below it the first child band of each shown band.
-            UltraGridBand shown = band0;
+            UltraGridBand shown = bands[0];
             while (shown != null)
             {
                 BandView bv = new BandView(this, shown);
@@ -224,6 +224,10 @@ namespace Infragistics.Win.UltraWinGrid
                 foreach (UltraGridBand b in bands) if (b.ParentBand == shown) { next = b; break; }
                 shown = next;
             }
+            // Kept columns keep their sorting.
+            foreach (BandView bv in views)
+                foreach (UltraGridColumn c in bv.Band.Columns)
+                    if (c.SortIndicator == SortIndicator.Ascending || c.SortIndicator == SortIndicator.Descending) SortBy(c);
             views[0].SetList(list, false);
             // The layout is initialised after a data source is assigned, not when it is removed.
             if (dataSource != null) InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(DisplayLayout));

@@ -71,10 +71,25 @@ namespace Manage.Tests
             return (T)form.Controls.Find(name, true).Single();
         }
 
+        /// <summary>Clicks the row showing text in the exams window's view of band (under the group's row) and deletes it, answering Yes.</summary>
+        static void Delete(Form form, int group, int band, string text)
+        {
+            ctlGridDataSet grid = Find<ctlGridDataSet>(form, "ctlGridDataSet_Exams");
+            grid.ActiveRow = grid.Rows.Cast<Infragistics.Win.UltraWinGrid.UltraGridRow>().Single(r => Convert.ToInt32(r.Cells["ID"].Value) == group);
+            DataGridView view = grid.Controls.OfType<DataGridView>().ElementAt(band);
+            view.Focus();
+            view.CurrentCell = view.Rows.Cast<DataGridViewRow>().SelectMany(r => r.Cells.Cast<DataGridViewCell>()).First(c => c.Visible && text.Equals(c.Value));
+            using (Timer yes = new Timer { Interval = 200, Enabled = true })
+            {
+                yes.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => f.DialogResult = DialogResult.Yes);
+                grid.ContextMenuStrip.Items["ToolStripMenuItem_Delete"].PerformClick();
+            }
+        }
+
         [Fact]
         public void Exams_AnExamWithAQuestionAndTwoAnswersIsShownInTheWindow()
         {
-            int exam = NewExam(NewGroup());
+            int group = NewGroup(), exam = NewExam(group);
             int question = new clsQuestions(data).CreateQuestion(exam, "Question " + id, 1, "");
             new clsAnswers(data).CreateAnswer(question, "Right", 1, 1, "");
             new clsAnswers(data).CreateAnswer(question, "Wrong", 2, 0, "");
@@ -85,6 +100,14 @@ namespace Manage.Tests
                 Assert.Equal("Exam " + id, shown.Tables[V.static_table_Exams].Select("ID = " + exam).Single()["Exam"]);
                 Assert.Equal("Question " + id, shown.Tables[V.static_table_Questions].Select("FK_Exam = " + exam).Single()["Question"]);
                 Assert.Equal(new[] { "Right:1", "Wrong:0" }, shown.Tables[V.static_table_Answers].Select("FK_Question = " + question, "Order").Select(a => a["Answer"] + ":" + a["IsCorrect"]));
+
+                Delete(form, group, 3, "Wrong");
+                Assert.Equal("Right", new clsExam(data, exam).Questions.Single().Answers.Single().Answer);
+                Delete(form, group, 2, "Question " + id);
+                Assert.Empty(new clsExam(data, exam).Questions);
+                Assert.DoesNotContain(question, new clsQuestions(data).GetQuestionsOutbound("EXAM", exam).Select(q => q.Key));
+                Delete(form, group, 1, "Exam " + id);
+                Assert.False(new clsExams(data).Exists("Exam " + id));
             }
         }
 

@@ -17,6 +17,8 @@ namespace Infragistics.Win.UltraWinGrid
         private readonly Label caption;
         private readonly HashSet<UltraGridRow> initializing = new HashSet<UltraGridRow>();
         private object dataSource;
+        // The view of the band whose row was last activated, by code or by entering the view.
+        private BandView activeView;
         private bool inInit, bindPending, layoutReady, binding;
 
         public UltraGrid()
@@ -64,7 +66,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         public UltraGridRow ActiveRow
         {
-            get { BandView v = FocusedView(); return v.ActiveRow; }
+            get { BandView v = ActiveView(); return v.ActiveRow; }
             set { if (value != null) value.Activate(); }
         }
 
@@ -73,7 +75,7 @@ namespace Infragistics.Win.UltraWinGrid
             get
             {
                 if (Editor.Active) return Editor.Cell;
-                return FocusedView().ActiveCell;
+                return ActiveView().ActiveCell;
             }
             set { if (value != null) value.Activate(); }
         }
@@ -116,6 +118,7 @@ namespace Infragistics.Win.UltraWinGrid
         {
             views.Add(v);
             v.View.ContextMenuStrip = ContextMenuStrip;
+            v.View.Enter += (s, e) => activeView = v;
             Controls.Add(v.View);
             Editor.BringToFront();
         }
@@ -194,6 +197,7 @@ namespace Infragistics.Win.UltraWinGrid
                 v.View.Dispose();
             }
             views.Clear();
+            activeView = null;
 
             IList list = ListOf(dataSource);
             List<UltraGridBand> bands = new List<UltraGridBand>();
@@ -265,11 +269,10 @@ namespace Infragistics.Win.UltraWinGrid
             return null;
         }
 
-        private BandView FocusedView()
+        private BandView ActiveView()
         {
-            foreach (BandView v in views) if (v.View.ContainsFocus) return v;
             if (Editor.Active) return ViewFor(Editor.Cell.Row.Band) ?? views[0];
-            return views[0];
+            return activeView ?? views[0];
         }
 
         // ---- layout ----------------------------------------------------------------------------
@@ -547,17 +550,19 @@ namespace Infragistics.Win.UltraWinGrid
         internal bool ActivateRow(UltraGridRow row, UltraGridColumn column)
         {
             BandView v = ViewFor(row.Band);
-            return v != null && v.Activate(row, column);
+            if (v == null || !v.Activate(row, column)) return false;
+            activeView = v;
+            return true;
         }
 
         internal List<UltraGridRow> SelectedRowList()
         {
-            return FocusedView().SelectedRows();
+            return ActiveView().SelectedRows();
         }
 
         internal List<UltraGridCell> SelectedCellList()
         {
-            return FocusedView().SelectedCells();
+            return ActiveView().SelectedCells();
         }
 
         internal void ClearSelection()
@@ -585,7 +590,7 @@ namespace Infragistics.Win.UltraWinGrid
             UltraGridRow current = v.ActiveRow;
             if (current != null && current.Key != null) FinishRow(current, true);
             UltraGridRow row = CreateRow(v);
-            if (row != null) { v.Activate(row, null); v.SyncActiveRow(); }
+            if (row != null) { v.Activate(row, null); v.SyncActiveRow(); activeView = v; }
             return row;
         }
 

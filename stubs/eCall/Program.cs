@@ -1,6 +1,9 @@
 // Stand-in for the eCall SMS/FAX web service (the SOAP service that 046 bradavel.references.ecall.eCall
-// calls): accepts every SOAP call on http://127.0.0.1:<port>/, stores its request as an .xml file in a
-// folder, so a test can read it back, and answers ResponseCode 0 / ResponseText "OK".
+// calls): takes the SOAP calls on http://127.0.0.1:<port>/ of its one account briraro / ecall. A call
+// with another account, no recipient address or no message text is answered with the service's error
+// code and text as a SOAP fault (11001 PermissionDenied, 11102 AdrAdCMissing, 11200 MsgNoCharacters),
+// which the client raises as its call's error; any other call is stored as an .xml file in a folder,
+// so a test can read it back, and answered ResponseCode 0 / ResponseText "OK".
 // Usage: eCall <port> <folder>
 using System;
 using System.IO;
@@ -28,6 +31,10 @@ class Program
                 string request = new StreamReader(context.Request.InputStream, Encoding.UTF8).ReadToEnd();
                 XElement call = XDocument.Parse(request).Descendants().FirstOrDefault(e => e.Name.LocalName == "Body")?.Elements().FirstOrDefault();
                 if (call == null) throw new FormatException("no SOAP body");
+                Func<string, string> value = n => call.Elements().FirstOrDefault(e => e.Name.LocalName == n)?.Value ?? "";
+                if (value("AccountName") != "briraro" || value("AccountPassword") != "ecall") throw new ArgumentException("11001 PermissionDenied");
+                if (value("Address") == "") throw new ArgumentException("11102 AdrAdCMissing");
+                if (value("Message") == "") throw new ArgumentException("11200 MsgNoCharacters");
 
                 string name = DateTime.UtcNow.ToString("yyyyMMddHHmmssfff") + "_" + call.Name.LocalName + "_" + Guid.NewGuid().ToString("N");
                 File.WriteAllText(Path.Combine(folder, name + ".tmp"), request, Encoding.UTF8);

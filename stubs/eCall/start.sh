@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Starts the eCall web service stand-in on 127.0.0.1:8125 unless it already runs; it stores each
-# SOAP call it receives as an .xml file in var/ecall/ of the work tree and runs until the machine
+# SOAP call it accepts as an .xml file in var/ecall/ of the work tree and runs until the machine
 # stops.
 cd "$(dirname "$0")"
 port=8125

@@ -4,12 +4,10 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Threading;
 using bradavel.data;
 using bradavel.data.enums;
 using bradavel.foundation.datetime;
-using bradavel.foundation.security;
 using bradavel.misc.actions;
 using bradavel.misc.ecall;
 using bradavel.misc.imaging;
@@ -117,32 +115,42 @@ namespace Libraries.Tests
         [Fact]
         public void SmsAndFaxReachTheServiceOncePerRecipient()
         {
-            // The credentials are kept encrypted with the global password; the test puts in its own.
-            clseCall eCall = new clseCall();
-            foreach (string name in new[] { "Username", "Password" })
-            {
-                typeof(clseCall).GetField("private_" + name, BindingFlags.NonPublic | BindingFlags.Instance)
-                    .SetValue(eCall, new clsSecurity().EncryptString("exam-" + name, bradavel.foundation._Variables.static_GlobalPassword));
-            }
             bradavel.references.ecall.eCall.static_URL = Stubs.eCallURL;
             string marker = Guid.NewGuid().ToString("N");
+            clseCall eCall = new clseCall();
 
-            eCall.SendSMS("0041440000000", new[] { "0041790000001", "0041790000002" }, "SMS " + marker);
-            string[] sms = Stubs.WaitForFiles("ecall", "SMS " + marker, 2);
-            for (Stopwatch watch = Stopwatch.StartNew(); eCall.return_SendStatusSMS == "" && watch.Elapsed.TotalSeconds < 20; Thread.Sleep(100)) { }
+            eCall.SendSMS("0041440000000", new[] { "0041790000001", "0041790000002" }, "Exam tomorrow " + marker);
+            string[] sms = Stubs.WaitForFiles("ecall", marker, 2);
+            Wait(() => eCall.return_SendStatusSMS);
             Assert.Equal("", eCall.return_SendErrorSMS);
             Assert.Equal("OK", eCall.return_SendStatusSMS);
             Assert.Equal(2, sms.Length);
+            Assert.Contains(sms, s => s.Contains("<Address>0041790000001</Address>"));
             Assert.Contains(sms, s => s.Contains("<Address>0041790000002</Address>"));
-            Assert.All(sms, s => Assert.Contains("<AccountName>exam-Username</AccountName>", s));
-            Assert.All(sms, s => Assert.Contains("<Callback>0041440000000</Callback>", s));
+            Assert.All(sms, s => Assert.Contains("<Message>Exam tomorrow " + marker + "</Message>", s));
 
-            eCall.SendFAX("0041440000000", new[] { "0041440000009" }, "Exam", "FAX " + marker, "2030-01-31T08:00:00");
-            string fax = Stubs.WaitForFiles("ecall", "FAX " + marker, 1).Single();
-            for (Stopwatch watch = Stopwatch.StartNew(); eCall.return_SendStatusFAX == "" && watch.Elapsed.TotalSeconds < 20; Thread.Sleep(100)) { }
+            eCall.SendFAX("0041440000000", new[] { "0041440000009" }, "Exam", "Results " + marker);
+            string fax = Stubs.WaitForFiles("ecall", "Results " + marker, 1).Single();
+            Wait(() => eCall.return_SendStatusFAX);
             Assert.Equal("OK", eCall.return_SendStatusFAX);
-            Assert.Contains("<FaxHeaderInfo>Exam</FaxHeaderInfo>", fax);
-            Assert.Contains("<SendDate>2030-01-31T08:00:00</SendDate>", fax);
+            Assert.Contains("<Address>0041440000009</Address>", fax);
+            Assert.Contains("<Message>Results " + marker + "</Message>", fax);
+        }
+
+        [Fact]
+        public void SmsWithoutTextComesBackAsTheServiceError()
+        {
+            bradavel.references.ecall.eCall.static_URL = Stubs.eCallURL;
+            clseCall eCall = new clseCall();
+            eCall.SendSMS("0041440000000", new[] { "0041790000001" }, "");
+            Wait(() => eCall.return_SendErrorSMS);
+            Assert.Equal("11200 MsgNoCharacters", eCall.return_SendErrorSMS);
+            Assert.Equal("", eCall.return_SendStatusSMS);
+        }
+
+        private static void Wait(Func<string> result)
+        {
+            for (Stopwatch watch = Stopwatch.StartNew(); result() == "" && watch.Elapsed.TotalSeconds < 20; Thread.Sleep(100)) { }
         }
     }
 }

@@ -9,8 +9,8 @@ namespace bradavel.misc.ecall
         /// <summary>
         /// Credentials are stored encrypted and decrypted on every send with the global password.
         /// </summary>
-        private string private_Username = "ENCRYPTED_USERNAME_PLACEHOLDER";
-        private string private_Password = "ENCRYPTED_PASSWORD_PLACEHOLDER";
+        private string private_Username = "gIZe2yiSuylpUR8cQUKd0ZwVDYHPaqoAGurxJEgg/Pk=";
+        private string private_Password = "smurs4Ozp+vJwi601MUF3lWgHc1LXx2q3GwwZu58vAs=";
 
         /// <summary>
         /// These hold only the outcome of the last completion to arrive. With several recipients,

@@ -29,6 +29,10 @@ namespace bradavel.references.ecall
             this.Url = static_URL;
         }
 
+        /// <summary>
+        /// SendSMSBasic and SendFaxBasic are not called directly, yet they are needed: InvokeAsync finds
+        /// the SOAP message of an ...Async call by its method name in these signatures and attributes.
+        /// </summary>
         [SoapDocumentMethod("http://www.ecall.ch/SendSMSBasic", RequestNamespace = "http://www.ecall.ch/", ResponseNamespace = "http://www.ecall.ch/")]
         public Response SendSMSBasic(string AccountName, string AccountPassword, string Address, string Message, string JobID, string Callback,
             string Notification, string Answer, string SendDate, string MsgType, string NoLog, string AlwaysNotification)

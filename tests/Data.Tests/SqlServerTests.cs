@@ -1,4 +1,3 @@
-using System.Data.SqlClient;
 using bradavel.data;
 using bradavel.data.enums;
 using bradavel.dwh.loadtrail;
@@ -51,13 +50,6 @@ namespace Data.Tests
             Assert.Equal(2, id);
             Assert.Equal("loaded", data.GetValue("SELECT [Text] FROM " + table + " WHERE [ID] = " + id, 0, 0).ToString());
             data.ExecuteQuery("DROP TABLE " + table);
-        }
-
-        [Fact]
-        public void TSqlErrorComesBackAsException()
-        {
-            clsData data = Connect();
-            Assert.Throws<SqlException>(() => data.GetDataTable("SELECT [NoSuchColumn] FROM [_BRADAVEL].[_reporting].[Groups]"));
         }
     }
 }

@@ -101,6 +101,14 @@ namespace Libraries.Tests
         }
 
         [Fact]
+        public void OffsetFreeScheduleGivesTheNextQuarterAndYear()
+        {
+            DateTime last = new DateTime(2024, 1, 31, 8, 30, 0);
+            Assert.Equal("20240430 08:30:00", Day(new clsPeriodicities().GetNextSchedule(last, F.quarter, 1, 0)));
+            Assert.Equal("20250131 08:30:00", Day(new clsPeriodicities().GetNextSchedule(last, F.year, 1, 0)));
+        }
+
+        [Fact]
         public void SqlActionRunsTheStatementThroughClsData()
         {
             string group = "libraries-tests " + Guid.NewGuid().ToString("N");

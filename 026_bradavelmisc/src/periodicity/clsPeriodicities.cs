@@ -182,8 +182,8 @@ namespace bradavel.misc.periodicity
 
         /// <summary>
         /// Offset-free overload. Any nonzero offset is rejected, and each unit is used as its own
-        /// offset unit. There is no day branch here, so daily schedules must use the overload with
-        /// DayFrequency.
+        /// offset unit (quarter and year: month). There is no day branch here, so daily schedules
+        /// must use the overload with DayFrequency.
         /// </summary>
         public DateTime GetNextSchedule(
             DateTime _LastSchedule, 
@@ -235,13 +235,13 @@ namespace bradavel.misc.periodicity
             }
             else if (_Frequency == clsEnums.Frequencies.quarter)
             {
-                this.return_NextScheduleWithoutOffset = GetNext_quarter(_LastSchedule, _Frequency, _Series, 0, clsEnums.Frequencies.quarter);
-                return GetNext_quarter(_LastSchedule, _Frequency, _Series, _Offset, clsEnums.Frequencies.quarter);
+                this.return_NextScheduleWithoutOffset = GetNext_quarter(_LastSchedule, _Frequency, _Series, 0, clsEnums.Frequencies.month);
+                return GetNext_quarter(_LastSchedule, _Frequency, _Series, _Offset, clsEnums.Frequencies.month);
             }
             else if (_Frequency == clsEnums.Frequencies.year)
             {
-                this.return_NextScheduleWithoutOffset = GetNext_year(_LastSchedule, _Frequency, _Series, 0, clsEnums.Frequencies.year);
-                return GetNext_year(_LastSchedule, _Frequency, _Series, _Offset, clsEnums.Frequencies.year);
+                this.return_NextScheduleWithoutOffset = GetNext_year(_LastSchedule, _Frequency, _Series, 0, clsEnums.Frequencies.month);
+                return GetNext_year(_LastSchedule, _Frequency, _Series, _Offset, clsEnums.Frequencies.month);
             }
             else
                 throw new NotImplementedException();

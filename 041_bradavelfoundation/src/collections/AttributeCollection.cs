@@ -3,13 +3,14 @@ using System.Collections.Generic;
 namespace bradavel.foundation.collections
 {
     /// <summary>
-    /// Attributes (columns) of a data object: name and .NET type name, in the order added.
+    /// Attributes (columns) of a data object, in the order added. Only the name is kept; callers
+    /// pass the .NET type name too, for example "System.Int32".
     /// </summary>
     public class AttributeCollection : List<AttributeCollectionItem>
     {
         public void Add(string _AttributeName, string _AttributeType)
         {
-            Add(new AttributeCollectionItem(_AttributeName, _AttributeType));
+            Add(new AttributeCollectionItem(_AttributeName));
         }
     }
 
@@ -17,15 +18,9 @@ namespace bradavel.foundation.collections
     {
         public string return_AttributeName;
 
-        /// <summary>
-        /// Full name of the .NET type, for example "System.Int32".
-        /// </summary>
-        public string return_AttributeType;
-
-        public AttributeCollectionItem(string _AttributeName, string _AttributeType)
+        public AttributeCollectionItem(string _AttributeName)
         {
             return_AttributeName = _AttributeName;
-            return_AttributeType = _AttributeType;
         }
     }
 }

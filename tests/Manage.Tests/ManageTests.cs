@@ -71,19 +71,49 @@ namespace Manage.Tests
             return (T)form.Controls.Find(name, true).Single();
         }
 
-        /// <summary>Clicks the row showing text in the exams window's view of band (under the group's row) and deletes it, answering Yes.</summary>
-        static void Delete(Form form, int group, int band, string text)
+        static System.Collections.Generic.IEnumerable<Control> All(Control parent)
+        {
+            return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
+        }
+
+        /// <summary>
+        /// Clicks the row showing text in the exams window's view of band (under the group's row), then the context menu
+        /// item, and answers the dialogs it opens in turn.
+        /// </summary>
+        static void Menu(Form form, int group, int band, string text, string item, params Action<Form>[] answers)
         {
             ctlGridDataSet grid = Find<ctlGridDataSet>(form, "ctlGridDataSet_Exams");
             grid.ActiveRow = grid.Rows.Cast<Infragistics.Win.UltraWinGrid.UltraGridRow>().Single(r => Convert.ToInt32(r.Cells["ID"].Value) == group);
             DataGridView view = grid.Controls.OfType<DataGridView>().ElementAt(band);
             view.Focus();
             view.CurrentCell = view.Rows.Cast<DataGridViewRow>().SelectMany(r => r.Cells.Cast<DataGridViewCell>()).First(c => c.Visible && text.Equals(c.Value));
-            using (Timer yes = new Timer { Interval = 200, Enabled = true })
+            var queue = new System.Collections.Generic.Queue<Action<Form>>(answers);
+            var done = new System.Collections.Generic.HashSet<Form>();
+            using (Timer timer = new Timer { Interval = 200, Enabled = true })
             {
-                yes.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => f.DialogResult = DialogResult.Yes);
-                grid.ContextMenuStrip.Items["ToolStripMenuItem_Delete"].PerformClick();
+                timer.Tick += (s, e) =>
+                {
+                    Form top = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible && !done.Contains(f));
+                    if (top != null && done.Add(top)) { if (queue.Count > 0) queue.Dequeue()(top); else top.Close(); }
+                };
+                grid.ContextMenuStrip.Items[item].PerformClick();
             }
+            Assert.Equal(answers.Length, done.Count);
+        }
+
+        static readonly Action<Form> Yes = f => f.DialogResult = DialogResult.Yes;
+
+        /// <summary>Picks the entry of a frmListSelector that its Shown selected (the only one).</summary>
+        static readonly Action<Form> PickFirst = f => f.GetType().GetMethod("dataGridView_List_DoubleClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(f, new object[] { null, EventArgs.Empty });
+
+        /// <summary>Types the file name into Mono's open file dialog and opens it.</summary>
+        static Action<Form> OpenFile(string path)
+        {
+            return f =>
+            {
+                All(f).OfType<ComboBox>().First(c => c.DropDownStyle != ComboBoxStyle.DropDownList).Text = path;
+                All(f).OfType<Button>().First(b => b.Text == "Open").PerformClick();
+            };
         }
 
         [Fact]
@@ -101,13 +131,61 @@ namespace Manage.Tests
                 Assert.Equal("Question " + id, shown.Tables[V.static_table_Questions].Select("FK_Exam = " + exam).Single()["Question"]);
                 Assert.Equal(new[] { "Right:1", "Wrong:0" }, shown.Tables[V.static_table_Answers].Select("FK_Question = " + question, "Order").Select(a => a["Answer"] + ":" + a["IsCorrect"]));
 
-                Delete(form, group, 3, "Wrong");
+                Menu(form, group, 3, "Wrong", "ToolStripMenuItem_Delete", Yes);
                 Assert.Equal("Right", new clsExam(data, exam).Questions.Single().Answers.Single().Answer);
-                Delete(form, group, 2, "Question " + id);
+                Menu(form, group, 2, "Question " + id, "ToolStripMenuItem_Delete", Yes);
                 Assert.Empty(new clsExam(data, exam).Questions);
                 Assert.DoesNotContain(question, new clsQuestions(data).GetQuestionsOutbound("EXAM", exam).Select(q => q.Key));
-                Delete(form, group, 1, "Exam " + id);
+                Menu(form, group, 1, "Exam " + id, "ToolStripMenuItem_Delete", Yes);
                 Assert.False(new clsExams(data).Exists("Exam " + id));
+            }
+        }
+
+        [Fact]
+        public void Helps_TheHelpOfAnExamAQuestionAndAnAnswerIsEditedAndDeletedInTheWindow()
+        {
+            int group = NewGroup(), exam = NewExam(group);
+            int question = new clsQuestions(data).CreateQuestion(exam, "Question " + id, 1, "");
+            int answer = new clsAnswers(data).CreateAnswer(question, "Answer " + id, 1, 1, "");
+            var parents = new[] { Tuple.Create(1, "Exam " + id, V.static_attribute_Help_FK_Exam, exam),
+                Tuple.Create(2, "Question " + id, V.static_attribute_Help_FK_Question, question), Tuple.Create(3, "Answer " + id, V.static_attribute_Help_FK_Answer, answer) };
+            foreach (var p in parents) Insert("INSERT INTO [_BRADAVEL].[_exam].[Help] (" + p.Item3 + ", [IsTip], [Help]) SELECT " + p.Item4 + ", 0, 'Help " + id + "'");
+
+            using (Form form = Start(new briraRo.exams.clsStart()))
+            {
+                foreach (var p in parents)
+                {
+                    Menu(form, group, p.Item1, p.Item2, "ToolStripMenuItem_EditHelp", PickFirst, f =>
+                    {
+                        ((DataTable)Find<Infragistics.Win.UltraWinGrid.UltraGrid>(f, "ctlGridAttributesOffline_Help").DataSource).Select("Name = 'Help'").Single()["Value"] = "Edited " + id;
+                        Find<Button>(f, "ctlButton_Left").PerformClick();
+                    });
+                    Assert.Equal("Edited " + id, new briraRo.data.help.clsHelps(data).GetHelps(p.Item3, p.Item4).Rows.Cast<DataRow>().Single()["Help"]);
+                    Menu(form, group, p.Item1, p.Item2, "ToolStripMenuItem_DeleteHelp", PickFirst, Yes);
+                    Assert.Empty(new briraRo.data.help.clsHelps(data).GetHelps(p.Item3, p.Item4).Rows);
+                }
+            }
+        }
+
+        [Fact]
+        public void Videos_AVideoOfAnExamAndOfAQuestionGoesByFtpToTheWebSiteWithItsThumbnail()
+        {
+            int group = NewGroup(), exam = NewExam(group);
+            int question = new clsQuestions(data).CreateQuestion(exam, "Question " + id, 1, "");
+            string file = Path.Combine(Path.GetTempPath(), "manage-tests.mp4");
+            new System.Net.WebClient().DownloadFile("http://127.0.0.1:8080/media/1_Exam.mp4", file);
+
+            using (Form form = Start(new briraRo.exams.clsStart()))
+            {
+                Menu(form, group, 1, "Exam " + id, "ToolStripMenuItem_AddVideo", OpenFile(file));
+                Menu(form, group, 2, "Question " + id, "ToolStripMenuItem_AddVideo", OpenFile(file));
+            }
+            clsExam shown = new clsExam(data, exam);
+            foreach (briraRo.data.video.clsVideo video in new[] { shown.Videos.Single(), shown.Questions.Single().Videos.Single() })
+            {
+                Assert.Equal(System.IO.File.ReadAllBytes(file), new System.Net.WebClient().DownloadData(video.VideoURLComplete));
+                using (System.Drawing.Image thumbnail = System.Drawing.Image.FromStream(new MemoryStream(new System.Net.WebClient().DownloadData(video.VideoThumbnailURLComplete))))
+                    Assert.Equal(320, thumbnail.Width);
             }
         }
 

@@ -1,4 +1,5 @@
 using System;
+using System.Data;
 using System.Windows.Forms;
 using Infragistics.Win.UltraWinGrid;
 using bradavel.languages.foundation;
@@ -7,6 +8,8 @@ using bradavel.windows.forms.foundation;
 using briraRo.data.exam;
 using briraRo.data.question;
 using briraRo.data.answer;
+using briraRo.data.help;
+using briraRo.data.video;
 using briraRo.windows.forms;
 
 namespace briraRo.exams.forms
@@ -15,7 +18,7 @@ namespace briraRo.exams.forms
     /// The groups with their exams, the exams' questions and the questions' answers
     /// (clsExams.return_GridDataSet, one band each). The context menu works on the active row:
     /// create and edit exams, questions and answers, delete them, add or remove existing questions,
-    /// and attach help texts and pictures to the exam, question or answer.
+    /// attach help texts, pictures and videos to the exam, question or answer, and edit or delete its help texts.
     /// </summary>
     public class frmStart : frmStandard
     {
@@ -32,6 +35,9 @@ namespace briraRo.exams.forms
         private ToolStripMenuItem ToolStripMenuItem_QuestionsRemove;
         private ToolStripMenuItem ToolStripMenuItem_AddHelp;
         private ToolStripMenuItem ToolStripMenuItem_AddPicture;
+        private ToolStripMenuItem ToolStripMenuItem_EditHelp;
+        private ToolStripMenuItem ToolStripMenuItem_DeleteHelp;
+        private ToolStripMenuItem ToolStripMenuItem_AddVideo;
 
         public frmStart()
         {
@@ -54,13 +60,17 @@ namespace briraRo.exams.forms
             this.ToolStripMenuItem_QuestionsRemove = new ToolStripMenuItem("Remove questions", null, this.ToolStripMenuItem_QuestionsRemove_Click, "ToolStripMenuItem_QuestionsRemove");
             this.ToolStripMenuItem_AddHelp = new ToolStripMenuItem("Add help", null, this.ToolStripMenuItem_AddHelp_Click, "ToolStripMenuItem_AddHelp");
             this.ToolStripMenuItem_AddPicture = new ToolStripMenuItem("Add picture", null, this.ToolStripMenuItem_AddPicture_Click, "ToolStripMenuItem_AddPicture");
+            this.ToolStripMenuItem_EditHelp = new ToolStripMenuItem("Edit help", null, this.ToolStripMenuItem_EditHelp_Click, "ToolStripMenuItem_EditHelp");
+            this.ToolStripMenuItem_DeleteHelp = new ToolStripMenuItem("Delete help", null, this.ToolStripMenuItem_DeleteHelp_Click, "ToolStripMenuItem_DeleteHelp");
+            this.ToolStripMenuItem_AddVideo = new ToolStripMenuItem("Add video", null, this.ToolStripMenuItem_AddVideo_Click, "ToolStripMenuItem_AddVideo");
             ((System.ComponentModel.ISupportInitialize)(this.ctlGridDataSet_Exams)).BeginInit();
             this.SuspendLayout();
             this.contextMenuStrip_Start.Items.AddRange(new ToolStripItem[] {
                 this.ToolStripMenuItem_CreateExam, this.ToolStripMenuItem_CreateQuestion, this.ToolStripMenuItem_CreateAnswer,
                 this.ToolStripMenuItem_Edit, this.ToolStripMenuItem_Delete, new ToolStripSeparator(),
                 this.ToolStripMenuItem_QuestionsAdd, this.ToolStripMenuItem_QuestionsRemove, new ToolStripSeparator(),
-                this.ToolStripMenuItem_AddHelp, this.ToolStripMenuItem_AddPicture });
+                this.ToolStripMenuItem_AddHelp, this.ToolStripMenuItem_EditHelp, this.ToolStripMenuItem_DeleteHelp,
+                this.ToolStripMenuItem_AddPicture, this.ToolStripMenuItem_AddVideo });
             this.contextMenuStrip_Start.Name = "contextMenuStrip_Start";
             this.ctlGridDataSet_Exams.Anchor = ((System.Windows.Forms.AnchorStyles)((((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom)
                         | System.Windows.Forms.AnchorStyles.Left)
@@ -134,6 +144,12 @@ namespace briraRo.exams.forms
         private string CellText(string _Column)
         {
             return ctlGridDataSet_Exams.ActiveRow.Cells[_Column].Value.ToString();
+        }
+
+        // The key of a help text's parent in the active band: the exam, the question or the answer.
+        private string HelpFKAttribute
+        {
+            get { return Band == 1 ? briraRo.data._Variables.static_attribute_Help_FK_Exam : Band == 2 ? briraRo.data._Variables.static_attribute_Help_FK_Question : briraRo.data._Variables.static_attribute_Help_FK_Answer; }
         }
 
         private void ToolStripMenuItem_CreateExam_Click(object sender, EventArgs e)
@@ -259,7 +275,7 @@ namespace briraRo.exams.forms
                 if (Band < 1) return;
                 frmHelp frmHelp = new frmHelp();
                 frmHelp.input_ActionType = "ADD";
-                frmHelp.input_HelpFKAttribute = Band == 1 ? briraRo.data._Variables.static_attribute_Help_FK_Exam : Band == 2 ? briraRo.data._Variables.static_attribute_Help_FK_Question : briraRo.data._Variables.static_attribute_Help_FK_Answer;
+                frmHelp.input_HelpFKAttribute = HelpFKAttribute;
                 frmHelp.input_ParentID = CellID("ID");
                 OpenDialog(frmHelp, sender);
             }
@@ -276,6 +292,79 @@ namespace briraRo.exams.forms
                 frmPicture.input_PictureFKAttribute = Band == 1 ? briraRo.data._Variables.static_attribute_Pictures_FK_Exam : Band == 2 ? briraRo.data._Variables.static_attribute_Pictures_FK_Question : briraRo.data._Variables.static_attribute_Pictures_FK_Answer;
                 frmPicture.input_ParentID = CellID("ID");
                 OpenDialog(frmPicture, sender);
+            }
+            catch (Exception ex) { clsMessaging.ShowError(ex, this); }
+        }
+
+        /// <summary>
+        /// Lets the user pick one of the help texts of the active exam, question or answer
+        /// (clsHelps.GetHelps); returns its ID, 0 when none is picked.
+        /// </summary>
+        private int PickHelp(object _Title, string _HelpFKAttribute, int _ParentID, out string _Help)
+        {
+            bradavel.windows.forms.frmListSelector frmListSelector = new bradavel.windows.forms.frmListSelector();
+            frmListSelector.input_Parent = this;
+            frmListSelector.input_DoCenterForm = true;
+            frmListSelector.input_Description = ((ToolStripItem)_Title).Text;
+            foreach (DataRow row in new clsHelps(briraRo.foundation._Variables.static_clsData).GetHelps(_HelpFKAttribute, _ParentID).Rows)
+            {
+                frmListSelector.input_List.Add(new string[] { row[briraRo.data._Variables.static_attribute_Help_ID.Replace("[", "").Replace("]", "")].ToString(), row[briraRo.data._Variables.static_attribute_Help_Help.Replace("[", "").Replace("]", "")].ToString() });
+            }
+            _Help = "";
+            if (frmListSelector.ShowDialog() != DialogResult.OK) return 0;
+            _Help = frmListSelector.return_Text;
+            return frmListSelector.return_ID;
+        }
+
+        private void ToolStripMenuItem_EditHelp_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                if (Band < 1) return;
+                frmHelp frmHelp = new frmHelp();
+                frmHelp.input_ActionType = "UPDATE";
+                frmHelp.input_HelpFKAttribute = HelpFKAttribute;
+                frmHelp.input_ParentID = CellID("ID");
+                frmHelp.input_HelpID = PickHelp(sender, frmHelp.input_HelpFKAttribute, frmHelp.input_ParentID, out frmHelp.input_Help);
+                if (frmHelp.input_HelpID != 0) OpenDialog(frmHelp, sender);
+            }
+            catch (Exception ex) { clsMessaging.ShowError(ex, this); }
+        }
+
+        private void ToolStripMenuItem_DeleteHelp_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                if (Band < 1) return;
+                string help;
+                int helpID = PickHelp(sender, HelpFKAttribute, CellID("ID"), out help);
+                if (helpID == 0) return;
+                if (MessageBox.Show(this, private_clsLanguages.GetText("global.Delete", bradavel.foundation._Variables.static_LanguageNamespace, "Delete") + " '" + help + "' ?", bradavel.foundation._Variables.static_Name, MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes) return;
+                new clsHelps(briraRo.foundation._Variables.static_clsData).DeleteHelp(helpID);
+            }
+            catch (Exception ex) { clsMessaging.ShowError(ex, this); }
+        }
+
+        /// <summary>
+        /// Uploads a video file of the default video format, with a thumbnail of its first frame,
+        /// for the active exam, question or answer (clsVideos.Create).
+        /// </summary>
+        private void ToolStripMenuItem_AddVideo_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                if (Band < 1) return;
+                string fkAttribute = Band == 1 ? briraRo.data._Variables.static_attribute_Videos_FK_Exam : Band == 2 ? briraRo.data._Variables.static_attribute_Videos_FK_Question : briraRo.data._Variables.static_attribute_Videos_FK_Answer;
+                int parentID = CellID("ID");
+                string format = new bradavel.data.settingstable.clsSettingsTable(briraRo.foundation._Variables.static_clsData, briraRo.data._Variables.static_Database, briraRo.data._Variables.static_schema_sys, briraRo.data._Variables.static_table_Settings, true).GetSetting("DefaultVideoFormat");
+                OpenFileDialog openFileDialog = new OpenFileDialog();
+                openFileDialog.Title = ((ToolStripItem)sender).Text;
+                openFileDialog.Filter = private_clsLanguages.GetText("global.Video", bradavel.foundation._Variables.static_LanguageNamespace, "Video") + " (." + format + ")|*." + format;
+                openFileDialog.Multiselect = false;
+                if (openFileDialog.ShowDialog(this) != DialogResult.OK) return;
+                Cursor.Current = Cursors.WaitCursor;
+                new clsVideos(briraRo.foundation._Variables.static_clsData).Create(fkAttribute, parentID, openFileDialog.FileName);
+                Cursor.Current = Cursors.Default;
             }
             catch (Exception ex) { clsMessaging.ShowError(ex, this); }
         }

@@ -19,7 +19,8 @@ namespace Data.Tests
             data.ExecuteQuery("INSERT INTO [Tests].[dbo].[Items] ([Name]) VALUES ('first')");
             data.ExecuteQuery("INSERT INTO [Tests].[dbo].[Items] ([Name]) VALUES ('second')");
 
-            Rows.SaveAndCheck(data, "SELECT * FROM [Tests].[dbo].[Items]");
+            // SaveData(ref DataTable) leaves the insert to the command builder attached to its adapter.
+            Rows.SaveAndCheck(data, "SELECT * FROM [Tests].[dbo].[Items]", byRef: true);
         }
     }
 
@@ -29,7 +30,7 @@ namespace Data.Tests
     /// </summary>
     static class Rows
     {
-        public static void SaveAndCheck(clsData data, string query, string column = "Name")
+        public static void SaveAndCheck(clsData data, string query, string column = "Name", bool byRef = false)
         {
             DataTable table = data.GetDataTable(query, "Items", true);
             Assert.Equal(2, table.Rows.Count);
@@ -39,7 +40,8 @@ namespace Data.Tests
             DataRow added = table.NewRow();
             added[column] = "data-tests added";
             table.Rows.Add(added);
-            data.SaveData((object)table, query);
+            if (byRef) data.SaveData(ref table, query);
+            else data.SaveData((object)table, query);
 
             int identity = data.GetLastInsertedIdentity;
             DataTable saved = data.GetDataTable(query);

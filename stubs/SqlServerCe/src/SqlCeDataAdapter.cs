@@ -1,5 +1,6 @@
 // Stand-in for System.Data.SqlServerCe.SqlCeDataAdapter (Microsoft SQL Server Compact): Fill,
-// FillSchema and Update are the framework's DbDataAdapter working on the SQLite-backed commands.
+// FillSchema and Update are the framework's DbDataAdapter working on the SQLite-backed commands; an
+// attached SqlCeCommandBuilder supplies the command a row lacks when the adapter updates.
 using System.Data;
 using System.Data.Common;
 
@@ -23,6 +24,8 @@ namespace System.Data.SqlServerCe
         }
 
         public event SqlCeRowUpdatedEventHandler RowUpdated;
+
+        internal SqlCeCommandBuilder CommandBuilder;
 
         public new SqlCeCommand SelectCommand
         {
@@ -51,6 +54,20 @@ namespace System.Data.SqlServerCe
         protected override RowUpdatedEventArgs CreateRowUpdatedEvent(DataRow dataRow, IDbCommand command, StatementType statementType, DataTableMapping tableMapping)
         {
             return new SqlCeRowUpdatedEventArgs(dataRow, command, statementType, tableMapping);
+        }
+
+        // The adapter leaves a command supplied here unbound, so the builder gives it the row's values.
+        protected override void OnRowUpdating(RowUpdatingEventArgs value)
+        {
+            if (value.Command != null || CommandBuilder == null) return;
+            SqlCeCommand command = value.StatementType == StatementType.Insert ? CommandBuilder.GetInsertCommand()
+                : value.StatementType == StatementType.Update ? CommandBuilder.GetUpdateCommand() : CommandBuilder.GetDeleteCommand();
+            foreach (DbParameter parameter in command.Parameters)
+            {
+                object cell = value.Row[parameter.SourceColumn, parameter.SourceVersion];
+                parameter.Value = parameter.SourceColumnNullMapping ? (object)(cell == DBNull.Value ? 1 : 0) : cell;
+            }
+            value.Command = command;
         }
 
         protected override void OnRowUpdated(RowUpdatedEventArgs value)

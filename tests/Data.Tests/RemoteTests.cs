@@ -1,5 +1,7 @@
+using System;
 using System.Data;
 using System.IO;
+using System.Linq;
 using bradavel.data;
 using bradavel.data.enums;
 using Xunit;
@@ -47,7 +49,7 @@ namespace Data.Tests
         }
 
         [Fact]
-        public void ProxyDataReadsAndExecutes()
+        public void ProxyDataReadsExecutesAndSaves()
         {
             // The ProxyData type takes the database server and its login from the program's settings file.
             string settings = bradavel.foundation._Variables.static_ExecutableConfigPathFile;
@@ -56,12 +58,28 @@ namespace Data.Tests
             try
             {
                 clsData data = new clsData(clsEnums.ConnectionTypes.ProxyData, Service("data.svc"), "_BRADAVEL");
-                data.ExecuteQuery("DELETE FROM " + Groups + " WHERE [Group] = 'remote-tests proxydata'");
+                string select = "SELECT [ID], [Group] FROM " + Groups + " WHERE [Group] LIKE 'remote-tests proxydata%' ORDER BY [Group]";
+                data.ExecuteQuery("DELETE FROM " + Groups + " WHERE [Group] LIKE 'remote-tests proxydata%'");
                 data.ExecuteQuery("INSERT INTO " + Groups + " ([Group]) VALUES ('remote-tests proxydata')");
-                string select = "SELECT [Group] FROM " + Groups + " WHERE [Group] = 'remote-tests proxydata'";
-                Assert.Equal("remote-tests proxydata", data.GetDataTable(select).Rows[0]["Group"]);
+                Assert.Equal("remote-tests proxydata", data.GetValue(select, 0, 1));
                 Assert.Single(data.GetDataSet(select).Tables[0].Rows);
-                data.ExecuteQuery("DELETE FROM " + Groups + " WHERE [Group] = 'remote-tests proxydata'");
+
+                // The changes travel to the service, which saves them on the database.
+                DataTable table = data.GetDataTable(select, "Groups", true);
+                table.Rows[0]["Group"] = "remote-tests proxydata changed";
+                table.Rows.Add(null, "remote-tests proxydata added");
+                data.SaveData((object)table, select);
+                Func<object[]> groups = () => data.GetDataTable(select).AsEnumerable().Select(r => r["Group"]).ToArray();
+                Assert.Equal(new object[] { "remote-tests proxydata added", "remote-tests proxydata changed" }, groups());
+
+                // WriteDataTableToSQL updates by [ID] and inserts, and hands back the new row's identity.
+                table = data.GetDataTable(select);
+                table.Rows[0]["Group"] = "remote-tests proxydata written";
+                table.Rows.Add(null, "remote-tests proxydata written new");
+                table = data.WriteDataTableToSQL(table, "_BRADAVEL", "_reporting", "Groups", false, false, false, null);
+                Assert.Equal(new object[] { "remote-tests proxydata changed", "remote-tests proxydata written", "remote-tests proxydata written new" }, groups());
+                Assert.Equal(data.GetDataTable(select).Rows[2]["ID"], table.Rows[2]["ID"]);
+                data.ExecuteQuery("DELETE FROM " + Groups + " WHERE [Group] LIKE 'remote-tests proxydata%'");
                 Assert.Empty(data.GetDataTable(select).Rows);
             }
             finally

@@ -128,9 +128,19 @@ namespace Start.Tests
 
         private static frmMain Main { get { return Program.Open<frmMain>(f => f.Visible); } }
 
+        /// <summary>
+        /// A query on the program's one connection, run on the UI thread that uses it (from this thread it could cross
+        /// a query of the chat window's timer), or here once the program has ended.
+        /// </summary>
+        private static T Data<T>(Func<T> _Query)
+        {
+            frmMain main = Application.OpenForms.OfType<frmMain>().FirstOrDefault();
+            return main == null ? _Query() : Program.Ui(main, _Query);
+        }
+
         private static object Value(string _Query)
         {
-            return bradavel.data._Variables.current_clsData.GetValue(_Query, 0, 0);
+            return Data(() => bradavel.data._Variables.current_clsData.GetValue(_Query, 0, 0));
         }
 
         private static void Click(frmMain _Main, string _Item, string _SubItem = null)
@@ -241,11 +251,14 @@ namespace Start.Tests
             Program.Wait(() => Program.Ui(main, () => main.MdiChildren.FirstOrDefault(f => f.GetType().Name == "frmUserChat")));
             int admin = bradavel.users.data._Variables.current_clsUser.UserID;
             string read = "UPDATE [_BRADAVEL].[_user].[Chat] SET [Read] = 1 WHERE [FK_UserTO] = " + admin;
-            bradavel.data._Variables.current_clsData.ExecuteQuery(read);
-            bradavel.users.data.clsChat chat = new bradavel.users.data.clsChat(bradavel.data._Variables.current_clsData);
-            chat.WriteMessage(admin, admin, "Start.Tests", 0);
-            Assert.Equal(admin, chat.UnreadMessage(admin));
-            bradavel.data._Variables.current_clsData.ExecuteQuery(read);
+            Assert.Equal(admin, Data(() =>
+            {
+                bradavel.data._Variables.current_clsData.ExecuteQuery(read);
+                bradavel.users.data.clsChat chat = new bradavel.users.data.clsChat(bradavel.data._Variables.current_clsData);
+                chat.WriteMessage(admin, admin, "Start.Tests", 0);
+                return chat.UnreadMessage(admin);
+            }));
+            Data(() => { bradavel.data._Variables.current_clsData.ExecuteQuery(read); return 0; });
         }
 
         [Fact]
@@ -253,9 +266,13 @@ namespace Start.Tests
         {
             frmMain main = Main;
             bradavel.users.data.clsUser user = bradavel.users.data._Variables.current_clsUser;
-            bradavel.data._Variables.current_clsData.ExecuteQuery("UPDATE [_BRADAVEL].[_user].[Users] SET [IsLocked] = 1 WHERE [ID] = " + user.UserID);
-            Assert.True(user.CheckOnlineIsLocked());
-            bradavel.data._Variables.current_clsData.ExecuteQuery("UPDATE [_BRADAVEL].[_user].[Users] SET [IsLocked] = 0 WHERE [ID] = " + user.UserID);
+            Assert.True(Data(() =>
+            {
+                bradavel.data._Variables.current_clsData.ExecuteQuery("UPDATE [_BRADAVEL].[_user].[Users] SET [IsLocked] = 1 WHERE [ID] = " + user.UserID);
+                bool locked = user.CheckOnlineIsLocked();
+                bradavel.data._Variables.current_clsData.ExecuteQuery("UPDATE [_BRADAVEL].[_user].[Users] SET [IsLocked] = 0 WHERE [ID] = " + user.UserID);
+                return locked;
+            }));
 
             main.BeginInvoke((MethodInvoker)main.Close);
             Assert.True(private_Program.Thread.Join(30000));

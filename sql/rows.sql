@@ -37,8 +37,9 @@ INSERT INTO [_sys].[Settings] ([Key], [Value]) VALUES
 GO
 
 -- Reporting: the data type of the setting keys, the keys a report reads (031 clsReport), the export
--- types the Export menu offers (per culture: 'Default' after a login with no saved culture, the languages' cultures,
--- and '' for the invariant culture of a run under LANG=C.UTF-8)
+-- types the Export menu and the settings grid's list offer (the grid stores the [Key], which clsReport.Export reads;
+-- per culture: 'Default' after a login with no saved culture, the languages' cultures, and '' for the invariant
+-- culture of a run under LANG=C.UTF-8)
 -- and one sample report, ReportsInGroups.rdlc, that ships in the program folder (Path 'local').
 INSERT INTO [_reporting].[DataTypes] ([DataType], [Description]) VALUES ('String', 'Text');
 INSERT INTO [_reporting].[SettingKeys] ([FK_DataType], [Key], [Order], [IsMandatory], [IsMultiple], [IsShown], [Description]) VALUES
@@ -46,8 +47,8 @@ INSERT INTO [_reporting].[SettingKeys] ([FK_DataType], [Key], [Order], [IsMandat
     (1, 'File', 2, 1, 0, 1, 'Report file (.rdlc); {culture} stands for the current culture'),
     (1, 'ExportType', 3, 1, 0, 1, 'Format Export writes: XLS, PDF, EMF or CSV'),
     (1, 'DataSet', 4, 0, 1, 1, 'A data set of the report: Filter01 = its name, Value = its query');
-INSERT INTO [_reporting].[SettingKeyValues] ([FK_SettingKey], [CultureInfo], [Value])
-SELECT k.[ID], c.[CultureInfo], t.[Value]
+INSERT INTO [_reporting].[SettingKeyValues] ([FK_SettingKey], [CultureInfo], [Key], [Value])
+SELECT k.[ID], c.[CultureInfo], t.[Value], t.[Value]
 FROM [_reporting].[SettingKeys] k
 CROSS JOIN (SELECT 'Default' AS [CultureInfo] UNION ALL SELECT 'en-US' UNION ALL SELECT 'de-DE' UNION ALL SELECT '') c
 CROSS JOIN (SELECT 'XLS' AS [Value] UNION ALL SELECT 'PDF' UNION ALL SELECT 'EMF' UNION ALL SELECT 'CSV') t

@@ -92,10 +92,11 @@ namespace Reporting.Tests
             }
 
             clsReporting reporting = new clsReporting(ref data);
-            string[] types = reporting.GetExportTypes().Select(t => t[1]).ToArray();
-            Assert.Equal(new[] { "XLS", "PDF", "EMF", "CSV" }, types);
-            foreach (string type in types)
+            Assert.Equal(new[] { "XLS", "PDF", "EMF", "CSV" }, reporting.GetExportTypes().Select(t => t[1]));
+            foreach (string[] exportType in reporting.GetExportTypes())
             {
+                // The settings grid stores the key of the export type picked in its value list (ctlGridDetails).
+                string type = data.GetValue("SELECT [Key] FROM [_BRADAVEL].[_reporting].[SettingKeyValues] WHERE [ID] = " + exportType[0], 0, 0).ToString();
                 report.return_DataTable_Settings.Select("Key = 'ExportType'").Single()["Value"] = type;
                 string file = Path.Combine(Path.GetTempPath(), "reporting-tests." + type.ToLower()), msg;
                 report.Export(file, out msg);

@@ -8,7 +8,6 @@
 // GetValue, SaveData (the sent changes through a command builder on the query) and WriteDataTableToSQL.
 // Usage: mono DataServices.exe <port>
 using System;
-using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.Data.SqlClient;
@@ -134,8 +133,10 @@ class Program
         }
         else if (method == "WriteDataTableToSQL")
         {
-            result = Write(db, Received(call.Element(XName.Get("_DataTableSOURCE", ns))), arg("_DatabaseTARGET"), arg("_SchemaTARGET"), arg("_TableTARGET"), arg("_WithIdentityInsert") == "true",
-                arg("_WithDelete") == "true", arg("_WithDrop") == "true", call.Element(XName.Get("_ExcludedColumnsForUpdate", ns)).Elements().Select(e => e.Value.ToLower()).ToList());
+            // The service writes the table with bradavel.data's own SQL Server class.
+            result = new bradavel.data.sqlserver.clsSQLServer(db[1], (db[2] ?? "").Replace("[", "").Replace("]", ""), db[3], db[4]).WriteDataTableToSQL(
+                Received(call.Element(XName.Get("_DataTableSOURCE", ns))), arg("_DatabaseTARGET"), arg("_SchemaTARGET"), arg("_TableTARGET"), arg("_WithIdentityInsert") == "true",
+                arg("_WithDelete") == "true", arg("_WithDrop") == "true", null, call.Element(XName.Get("_ExcludedColumnsForUpdate", ns)).Elements().Select(e => e.Value).ToArray());
         }
         else if (method != "Initialize") throw new NotSupportedException(method + " is not offered by the stand-in.");
 
@@ -188,85 +189,6 @@ class Program
             ((IXmlSerializable)table).ReadXml(reader);
         }
         return table;
-    }
-
-    // As bradavel.data writes a table on SQL Server: the target is created from the columns when it is
-    // missing (after a drop with withDrop) and then gets every row, as it does after withDelete empties
-    // it. Otherwise added rows are inserted, modified rows updated by [ID] without the excluded columns
-    // and deleted rows deleted by [ID]; the new identity goes back into the row unless
-    // withIdentityInsert keeps the row's own. The table comes back with its changes accepted.
-    static DataTable Write(string[] db, DataTable source, string database, string schema, string table, bool withIdentityInsert, bool withDelete, bool withDrop, List<string> excluded)
-    {
-        Func<string, string> bare = name => name.Replace("[", "").Replace("]", "");
-        string target = "[" + bare(database) + "].[" + bare(schema) + "].[" + bare(table) + "]";
-        DataColumn id = source.Columns["ID"];
-        using (DbConnection connection = Open(db))
-        {
-            Func<string, IEnumerable<object>, object> run = (sql, values) =>
-            {
-                using (DbCommand command = connection.CreateCommand())
-                {
-                    command.CommandText = sql;
-                    foreach (object v in values ?? new object[0])
-                    {
-                        DbParameter parameter = command.CreateParameter();
-                        parameter.ParameterName = "@p" + command.Parameters.Count;
-                        parameter.Value = v;
-                        command.Parameters.Add(parameter);
-                    }
-                    return command.ExecuteScalar();
-                }
-            };
-            bool exists = Convert.ToInt32(run("SELECT COUNT(*) FROM [" + bare(database) + "].[INFORMATION_SCHEMA].[TABLES] WHERE [TABLE_SCHEMA] = @p0 AND [TABLE_NAME] = @p1", new[] { bare(schema), bare(table) })) > 0;
-            if (exists && withDrop)
-            {
-                run("DROP TABLE " + target, null);
-                exists = false;
-            }
-            if (!exists)
-            {
-                run("CREATE TABLE " + target + " (" + string.Join(", ", source.Columns.Cast<DataColumn>().Select(c => "[" + c.ColumnName + "] " + SqlType(c.DataType) + " NULL")) + ")", null);
-            }
-            if (withDelete) run("DELETE FROM " + target, null);
-            bool byId = exists && id != null, keepId = !byId || withIdentityInsert;
-            foreach (DataRow row in source.Rows.Cast<DataRow>().ToList())
-            {
-                if (row.RowState == DataRowState.Deleted)
-                {
-                    if (byId && !withDelete) run("DELETE FROM " + target + " WHERE [ID] = @p0", new[] { row[id, DataRowVersion.Original] });
-                }
-                else if (!byId || withDelete || row.RowState == DataRowState.Added)
-                {
-                    List<DataColumn> columns = source.Columns.Cast<DataColumn>().Where(c => keepId || c != id).ToList();
-                    string insert = "INSERT INTO " + target + " (" + string.Join(", ", columns.Select(c => "[" + c.ColumnName + "]")) + ") VALUES (" + string.Join(", ", columns.Select((c, i) => "@p" + i)) + ")";
-                    if (byId && withIdentityInsert) insert = "SET IDENTITY_INSERT " + target + " ON; " + insert + "; SET IDENTITY_INSERT " + target + " OFF";
-                    run(insert, columns.Select(c => row[c]));
-                    if (!keepId)
-                    {
-                        id.ReadOnly = false;
-                        row[id] = run("SELECT @@IDENTITY", null);
-                    }
-                }
-                else if (row.RowState == DataRowState.Modified && byId)
-                {
-                    List<DataColumn> columns = source.Columns.Cast<DataColumn>().Where(c => c != id && !excluded.Contains(c.ColumnName.ToLower())).ToList();
-                    if (columns.Count > 0) run("UPDATE " + target + " SET " + string.Join(", ", columns.Select((c, i) => "[" + c.ColumnName + "] = @p" + i)) + " WHERE [ID] = @p" + columns.Count, columns.Select(c => row[c]).Concat(new[] { row[id, DataRowVersion.Original] }));
-                }
-            }
-        }
-        source.AcceptChanges();
-        return source;
-    }
-
-    static string SqlType(Type type)
-    {
-        if (type == typeof(int) || type == typeof(short) || type == typeof(byte)) return "INT";
-        if (type == typeof(long)) return "BIGINT";
-        if (type == typeof(decimal)) return "DECIMAL(28,8)";
-        if (type == typeof(double) || type == typeof(float)) return "FLOAT";
-        if (type == typeof(bool)) return "BIT";
-        if (type == typeof(DateTime)) return "DATETIME";
-        return "NVARCHAR(MAX)";
     }
 
     // db: connection type, server, database (bracketed or not), user, password.

@@ -248,6 +248,9 @@ namespace bradavel.data.sqlserver
             }
             DataTable _DataTable = (_DataTableSchema != "" && _DataTableSchema != null) ? new DataTable(_DataTableName, _DataTableSchema) : new DataTable(_DataTableName);
 
+            // The program shares one instance between its UI and its chat and check threads, and one
+            // connection runs one command at a time, so each command holds the instance while it runs.
+            lock (this)
             using (SqlDataAdapter _SqlDataAdapter = new SqlDataAdapter(_SqlCommand))
             {
                 _DataTable.BeginLoadData();
@@ -319,6 +322,7 @@ namespace bradavel.data.sqlserver
             }
             DataSet _DataSet = (_DataSetName == null) ? new DataSet() : new DataSet(_DataSetName);
 
+            lock (this)
             using (SqlDataAdapter _SqlDataAdapter = new SqlDataAdapter(GetCommand(_Query, _SqlTransaction)))
             {
                 // A query with several result sets adds further tables named after the first with
@@ -571,7 +575,7 @@ namespace bradavel.data.sqlserver
             SqlCommand _SqlCommand = GetCommand(_Query, null);
             _SqlCommand.Parameters.AddWithValue("@Value", _Value ?? DBNull.Value);
             _SqlCommand.Parameters.AddWithValue("@ID", _ID);
-            _SqlCommand.ExecuteNonQuery();
+            lock (this) _SqlCommand.ExecuteNonQuery();
         }
 
         private static string GetSQLType(Type _Type)
@@ -686,12 +690,12 @@ namespace bradavel.data.sqlserver
         /// </summary>
         public void ExecuteQuery(string _Query)
         {
-            GetCommand(_Query, null).ExecuteNonQuery();
+            lock (this) GetCommand(_Query, null).ExecuteNonQuery();
         }
 
         public void ExecuteQuery(string _Query, SqlTransaction _SqlTransaction)
         {
-            GetCommand(_Query, _SqlTransaction).ExecuteNonQuery();
+            lock (this) GetCommand(_Query, _SqlTransaction).ExecuteNonQuery();
         }
 
         /// <summary>

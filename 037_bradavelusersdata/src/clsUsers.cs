@@ -66,7 +66,8 @@ namespace bradavel.users.data
             using (System.Data.SqlClient.SqlCommand _SqlCommand = new System.Data.SqlClient.SqlCommand(sSQL, _clsSQLServer.return_SqlConnection))
             {
                 _SqlCommand.Parameters.AddWithValue("@UserID", _UserID);
-                _SqlCommand.ExecuteNonQuery();
+                // Like the provider's own commands, it holds the provider while it runs on the shared connection.
+                lock (_clsSQLServer) _SqlCommand.ExecuteNonQuery();
             }
         }
 

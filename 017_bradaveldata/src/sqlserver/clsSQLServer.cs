@@ -690,7 +690,7 @@ namespace bradavel.data.sqlserver
         /// </summary>
         public void ExecuteQuery(string _Query)
         {
-            lock (this) GetCommand(_Query, null).ExecuteNonQuery();
+            ExecuteQuery(_Query, null);
         }
 
         public void ExecuteQuery(string _Query, SqlTransaction _SqlTransaction)

@@ -203,13 +203,13 @@ namespace briraRo.data.picture
 			MemoryStream v_PictureOriginal = v_clsImaging.GetConvertedAsMemoryStream(_Picture, v_clsSettingsTable.GetSetting("DefaultPictureFormat"));
 			MemoryStream v_PictureThumbnail = v_clsImaging.GetThumbnailAsMemoryStream(_Picture, v_clsSettingsTable.GetSetting("DefaultPictureFormat"), Convert.ToInt32(v_clsSettingsTable.GetSetting("PictureThumbnailHeight")), Convert.ToInt32(v_clsSettingsTable.GetSetting("PictureThumbnailWidth")));
 
-			string v_PicturePath = v_clsSettingsTable.GetSetting("FTP_URL") + v_clsSettingsTable.GetSetting("WebFilePathAbsolute") + _PictureID.ToString() + "_" + _FKAttribute.Replace("[", "").Replace("]", "").Replace("FK_", "") + "." + v_clsSettingsTable.GetSetting("DefaultPictureFormat");
+			string v_PicturePath = v_clsSettingsTable.GetSetting("FTP_URL") + v_clsSettingsTable.GetSetting("WebFilePathAbsolute") + _PictureID.ToString() + "_" + _FKAttribute.Replace("[", "").Replace("]", "").Replace("FK_", "") + v_clsSettingsTable.GetSetting("PictureSuffix") + "." + v_clsSettingsTable.GetSetting("DefaultPictureFormat");
 			string v_PicturePathOriginal = v_clsSettingsTable.GetSetting("FTP_URL") + v_clsSettingsTable.GetSetting("WebFilePathAbsolute") + _PictureID.ToString() + "_" + _FKAttribute.Replace("[", "").Replace("]", "").Replace("FK_", "") + v_clsSettingsTable.GetSetting("PictureSuffixOriginal") + "." + v_clsSettingsTable.GetSetting("DefaultPictureFormat");
 			string v_PicturePathThumbnail = v_clsSettingsTable.GetSetting("FTP_URL") + v_clsSettingsTable.GetSetting("WebFilePathAbsolute") + _PictureID.ToString() + "_" + _FKAttribute.Replace("[", "").Replace("]", "").Replace("FK_", "") + v_clsSettingsTable.GetSetting("PictureSuffixThumbnail") + "." + v_clsSettingsTable.GetSetting("DefaultPictureFormat");
 
 			// Web paths stored in the row, built from WebFilePathRelative with the same name parts
 			// as the FTP paths above.
-			string v_PictureURL = v_clsSettingsTable.GetSetting("WebFilePathRelative") + _PictureID.ToString() + "_" + _FKAttribute.Replace("[", "").Replace("]", "").Replace("FK_", "") + "." + v_clsSettingsTable.GetSetting("DefaultPictureFormat");
+			string v_PictureURL = v_clsSettingsTable.GetSetting("WebFilePathRelative") + _PictureID.ToString() + "_" + _FKAttribute.Replace("[", "").Replace("]", "").Replace("FK_", "") + v_clsSettingsTable.GetSetting("PictureSuffix") + "." + v_clsSettingsTable.GetSetting("DefaultPictureFormat");
 			string v_PictureURLOriginal = v_clsSettingsTable.GetSetting("WebFilePathRelative") + _PictureID.ToString() + "_" + _FKAttribute.Replace("[", "").Replace("]", "").Replace("FK_", "") + v_clsSettingsTable.GetSetting("PictureSuffixOriginal") + "." + v_clsSettingsTable.GetSetting("DefaultPictureFormat");
 			string v_PictureURLThumbnail = v_clsSettingsTable.GetSetting("WebFilePathRelative") + _PictureID.ToString() + "_" + _FKAttribute.Replace("[", "").Replace("]", "").Replace("FK_", "") + v_clsSettingsTable.GetSetting("PictureSuffixThumbnail") + "." + v_clsSettingsTable.GetSetting("DefaultPictureFormat");
 			

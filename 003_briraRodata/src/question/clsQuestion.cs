@@ -331,7 +331,7 @@ namespace briraRo.data.question
                 {
                     foreach (clsAnswer clsAnswer in Answers)
                     {
-                        if (clsAnswer.IsCorrect && !clsAnswer.IsSelected)
+                        if (clsAnswer.IsCorrect != clsAnswer.IsSelected)
                         {
                             return false;
                         }

@@ -454,6 +454,16 @@ namespace briraRo.data.question
 
             private_clsData.ExecuteQuery(SQL);
 
+            // Remove from chapters ...
+            SQL
+                = " DELETE FROM " + _Variables.static_Database + "." + _Variables.static_schema_exam + "." + _Variables.static_table_AssignQuestionsChapters + " " + Environment.NewLine;
+
+            SQL
+               = SQL
+                   + "WHERE " + _Variables.static_attribute_AssignQuestionsChapters_FK_Question + " = " + _QuestionID.ToString() + " " + Environment.NewLine;
+
+            private_clsData.ExecuteQuery(SQL);
+
             // Delete question ...
             SQL
                 = " DELETE FROM " + _Variables.static_Database + "." + _Variables.static_schema_exam + "." + _Variables.static_table_Questions + " " + Environment.NewLine;

@@ -68,7 +68,7 @@ namespace briraRo.windows.forms
 			try
 			{
 				// The handlers are only attached at runtime, so the designer never subscribes to
-				// static events. They are not detached in FormClosing.
+				// static events. They are detached in FormClosing.
 				if (bradavel.windows._Variables.static_IsRuntime)
 				{
 					clsLanguages.LanguageChanged += clsLanguages_LanguageChanged;
@@ -92,6 +92,8 @@ namespace briraRo.windows.forms
 		{
 			try
 			{
+				clsLanguages.LanguageChanged -= clsLanguages_LanguageChanged;
+				clsLogin.ContextSwitched -= clsLogin_ContextSwitched;
 			}
 			catch (Exception ex)
 			{

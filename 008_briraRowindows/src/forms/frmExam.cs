@@ -76,8 +76,8 @@ namespace briraRo.windows.forms
                 // Subscribing only at runtime keeps the designer from hooking the static events.
                 if (bradavel.windows._Variables.static_IsRuntime)
                 {
-                    // These are static events, so the handlers stay attached to this form instance
-                    // after it closes.
+                    // These are static events, so the handlers are detached again in
+                    // FormClosing.
                     bradavel.languages.foundation.clsLanguages.LanguageChanged += new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(this.clsLanguages_LanguageChanged);
                     bradavel.users.windows.login.clsLogin.ContextSwitched      += new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(this.clsLogin_ContextSwitched);
                 }
@@ -100,6 +100,8 @@ namespace briraRo.windows.forms
         {
             try
             {
+                bradavel.languages.foundation.clsLanguages.LanguageChanged -= new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(this.clsLanguages_LanguageChanged);
+                bradavel.users.windows.login.clsLogin.ContextSwitched      -= new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(this.clsLogin_ContextSwitched);
             }
             catch (Exception ex)
             {

@@ -375,14 +375,14 @@ namespace briraRo.windows.forms
                             // default look.
                             if (count == 0)
                             {
-                                if (private_CurrentQuestionButton.BackColor != _Variables.static_ExamRun_QuestionMarkedBackColor)
+                                if (private_CurrentQuestionButton.BackColor == _Variables.static_ExamRun_QuestionMarkedBackColor)
                                 {
                                     private_CurrentQuestionButton.SetLayout();
                                 }
                             }
                             else
                             {
-                                if (private_CurrentQuestionButton.BackColor != _Variables.static_ExamRun_QuestionMarkedBackColor)
+                                if (private_CurrentQuestionButton.BackColor == _Variables.static_ExamRun_QuestionMarkedBackColor)
                                 {
                                     private_CurrentQuestionButton.BackColor = _Variables.static_ExamRun_QuestionAnsweredBackColor;
                                     private_CurrentQuestionButton.ForeColor = _Variables.static_ExamRun_QuestionAnsweredForeColor;
@@ -402,14 +402,14 @@ namespace briraRo.windows.forms
 
                             if (count == 0)
                             {
-                                if (private_CurrentQuestionButton.BackColor != _Variables.static_ExamRun_QuestionMarkedBackColor)
+                                if (private_CurrentQuestionButton.BackColor == _Variables.static_ExamRun_QuestionMarkedBackColor)
                                 {
                                     private_CurrentQuestionButton.SetLayout();
                                 }
                             }
                             else
                             {
-                                if (private_CurrentQuestionButton.BackColor != _Variables.static_ExamRun_QuestionMarkedBackColor)
+                                if (private_CurrentQuestionButton.BackColor == _Variables.static_ExamRun_QuestionMarkedBackColor)
                                 {
                                     private_CurrentQuestionButton.BackColor = _Variables.static_ExamRun_QuestionAnsweredBackColor;
                                     private_CurrentQuestionButton.ForeColor = _Variables.static_ExamRun_QuestionAnsweredForeColor;
@@ -715,6 +715,11 @@ namespace briraRo.windows.forms
         #region - Dispose -
         protected override void Dispose(bool disposing)
         {
+            if (disposing)
+            {
+                bradavel.languages.foundation.clsLanguages.LanguageChanged -= new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(clsLanguages_LanguageChanged);
+                bradavel.users.windows.login.clsLogin.ContextSwitched -= new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(clsLogin_ContextSwitched);
+            }
             if (disposing && (components != null))
             {
                 components.Dispose();

@@ -47,8 +47,8 @@ namespace briraRo.windows.forms
             try
             {//subscribe events after form is shown
                 // The static language and login events are only hooked up at runtime, which keeps
-                // the designer from subscribing. They are never unsubscribed in this form, so the
-                // static events keep a reference to it after it closes.
+                // the designer from subscribing. They are unsubscribed again when the form is
+                // closing.
                 if (bradavel.windows._Variables.static_IsRuntime == true)
                 {   //Language changed
                     bradavel.languages.foundation.clsLanguages.LanguageChanged += new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(clsLanguages_LanguageChanged);
@@ -73,6 +73,11 @@ namespace briraRo.windows.forms
         {
             try
             {
+                if (bradavel.windows._Variables.static_IsRuntime == true)
+                {
+                    bradavel.languages.foundation.clsLanguages.LanguageChanged -= new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(clsLanguages_LanguageChanged);
+                    bradavel.users.windows.login.clsLogin.ContextSwitched -= new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(clsLogin_ContextSwitched);
+                }
             }
             catch (Exception error)
             {   //show error
@@ -155,10 +160,8 @@ namespace briraRo.windows.forms
             {
                 if (this.UltraExpandableGroupBox_Pictures.Expanded == true)
                 {
-                    // Integer division runs before the multiply, so the height is cut down to a
-                    // whole hundred first. With the designer panel height of 292 this gives 292 /
-                    // 100 * 80 = 160, not 233, and any panel shorter than 100 gives 0.
-                    this.UltraExpandableGroupBox_Pictures.Height = this.ctlPanel_Exam.Height / 100 * 80;
+                    // The box takes 80 percent of the panel height.
+                    this.UltraExpandableGroupBox_Pictures.Height = this.ctlPanel_Exam.Height * 80 / 100;
                     // Each box lower down is placed from the top of the one above it. An expanded
                     // box pushes the ones below it down by its height plus a 20 pixel gap.
                     this.UltraExpandableGroupBox_Videos.Top = this.UltraExpandableGroupBox_Pictures.Top + this.UltraExpandableGroupBox_Pictures.Height + 20;
@@ -186,7 +189,7 @@ namespace briraRo.windows.forms
             {
                 if (this.UltraExpandableGroupBox_Videos.Expanded == true)
                 {
-                    this.UltraExpandableGroupBox_Videos.Height = this.ctlPanel_Exam.Height / 100 * 80;
+                    this.UltraExpandableGroupBox_Videos.Height = this.ctlPanel_Exam.Height * 80 / 100;
                     // This only moves Helps. Pictures is not touched, so expanding Videos while
                     // Pictures is expanded relies on Videos already having been pushed down by the
                     // Pictures handler.
@@ -210,7 +213,7 @@ namespace briraRo.windows.forms
                 {
                     // Helps is the last box, so nothing below it has to move. When it collapses,
                     // its position and the other boxes stay as they are.
-                    this.UltraExpandableGroupBox_Helps.Height = this.ctlPanel_Exam.Height / 100 * 80;
+                    this.UltraExpandableGroupBox_Helps.Height = this.ctlPanel_Exam.Height * 80 / 100;
                 }
             }
             catch (Exception error)

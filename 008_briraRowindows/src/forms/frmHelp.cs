@@ -60,8 +60,8 @@ namespace briraRo.windows.forms
             {
                 if (bradavel.windows._Variables.static_IsRuntime)
                 {
-                    // These static events are never unsubscribed in this form, so the static
-                    // publishers keep a reference to the dialog after it closes. The subscription
+                    // These static events are unsubscribed in FormClosing, so the static
+                    // publishers do not keep a reference to the dialog after it closes. The subscription
                     // happens only at runtime, not in the designer.
                     bradavel.languages.foundation.clsLanguages.LanguageChanged += new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(this.clsLanguages_LanguageChanged);
                     bradavel.users.windows.login.clsLogin.ContextSwitched += new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(this.clsLogin_ContextSwitched);
@@ -87,6 +87,11 @@ namespace briraRo.windows.forms
         {
             try
             {
+                if (bradavel.windows._Variables.static_IsRuntime)
+                {
+                    bradavel.languages.foundation.clsLanguages.LanguageChanged -= new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(this.clsLanguages_LanguageChanged);
+                    bradavel.users.windows.login.clsLogin.ContextSwitched -= new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(this.clsLogin_ContextSwitched);
+                }
             }
             catch (Exception ex)
             {

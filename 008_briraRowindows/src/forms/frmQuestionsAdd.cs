@@ -114,6 +114,11 @@ namespace briraRo.windows.forms
         {
             try
             {
+                if (bradavel.windows._Variables.static_IsRuntime)
+                {
+                    bradavel.languages.foundation.clsLanguages.LanguageChanged -= new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(clsLanguages_LanguageChanged);
+                    bradavel.users.windows.login.clsLogin.ContextSwitched -= new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(clsLogin_ContextSwitched);
+                }
             }
             catch (Exception ex)
             {
@@ -231,12 +236,24 @@ namespace briraRo.windows.forms
 
                 if (ctlTextBox_Search.Text != "")
                 {
+                    // The row at the binding position of the grid cannot be hidden, so the first
+                    // matching row is made the current one before the others are hidden. With no
+                    // match the current row stays visible.
+                    foreach (DataGridViewRow loopDr in DataGridView_Questions.Rows)
+                    {
+                        if (loopDr.Cells["Value"].Value.ToString().Contains(ctlTextBox_Search.Text))
+                        {
+                            loopDr.Visible = true;
+                            DataGridView_Questions.CurrentCell = loopDr.Cells["Value"];
+                            break;
+                        }
+                    }
                     foreach (DataGridViewRow loopDr in DataGridView_Questions.Rows)
                     {
                         dr = loopDr;
                         // The match is case-sensitive and by ordinal substring. For example, "tcp"
                         // does not match "TCP handshake". A row that is hidden keeps its tick.
-                        if (!dr.Cells["Value"].Value.ToString().Contains(ctlTextBox_Search.Text))
+                        if (!dr.Cells["Value"].Value.ToString().Contains(ctlTextBox_Search.Text) && dr != DataGridView_Questions.CurrentRow)
                         {
                             dr.Visible = false;
                         }

@@ -99,6 +99,11 @@ namespace briraRo.windows.forms
         {
             try
             {
+                if (bradavel.windows._Variables.static_IsRuntime)
+                {
+                    bradavel.languages.foundation.clsLanguages.LanguageChanged -= new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(clsLanguages_LanguageChanged);
+                    bradavel.users.windows.login.clsLogin.ContextSwitched -= new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(clsLogin_ContextSwitched);
+                }
             }
             catch (Exception ex)
             {

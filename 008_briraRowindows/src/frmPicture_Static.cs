@@ -188,6 +188,9 @@ namespace briraRo.windows
                 }
                 catch (Exception except)
                 {
+                    WaitStop();
+                    Cursor.Current = Cursors.Default;
+
                     clsMessaging.ShowError(except, this);
                 }
             }
@@ -219,6 +222,7 @@ namespace briraRo.windows
                             // Browse is disabled while saving, so the image read by the worker
                             // thread cannot be replaced halfway through.
                             ctlButton_Browse.Enabled = false;
+                            ctlButton_Left.Enabled = false;
 
                             // The save runs on a background thread; the form is closed from
                             // CreatePicture once it finishes, not here.
@@ -246,6 +250,7 @@ namespace briraRo.windows
                     Cursor.Current = Cursors.Default;
 
                     ctlButton_Browse.Enabled = true;
+                    ctlButton_Left.Enabled = true;
 
                     clsMessaging.ShowError(except, this);
                 }
@@ -413,13 +418,22 @@ namespace briraRo.windows
                         Close();
                     };
 
-                    // Closing is posted to the UI thread; on failure the catch shows the error but
-                    // the wait state stays active.
+                    // Closing is posted to the UI thread; on failure the catch ends the wait state
+                    // and shows the error on the UI thread.
                     BeginInvoke(endWait);
                 }
                 catch (Exception except)
                 {
-                    clsMessaging.ShowError(except, this);
+                    BeginInvoke((MethodInvoker)delegate()
+                    {
+                        WaitStop();
+                        Cursor.Current = Cursors.Default;
+
+                        ctlButton_Browse.Enabled = true;
+                        ctlButton_Left.Enabled = true;
+
+                        clsMessaging.ShowError(except, this);
+                    });
                 }
             }
             #endregion

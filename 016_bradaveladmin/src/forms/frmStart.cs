@@ -448,18 +448,25 @@ namespace bradavel.admin.forms
                             // Each tick reads the whole file again from the start, so entries
                             // already shown are found through the view filter and skipped. Quotes
                             // in the ID are doubled to keep the filter expression valid.
-                            private_DataViewDebugInfo.RowFilter = "ID = '" + id.Replace("'", "''") + "'";
-                            // This check makes the ID primary key never see a duplicate on later
-                            // reads; without it Rows.Add would throw on the second pass.
-                            if (private_DataViewDebugInfo.Count == 0)
-                                private_DataTableDebugInfo.Rows.Add(new object[] { id, sort, date, time, message, details });
+                            Invoke(new MethodInvoker(delegate()
+                            {
+                                private_DataViewDebugInfo.RowFilter = "ID = '" + id.Replace("'", "''") + "'";
+                                // This check makes the ID primary key never see a duplicate on later
+                                // reads; without it Rows.Add would throw on the second pass.
+                                if (private_DataViewDebugInfo.Count == 0)
+                                    private_DataTableDebugInfo.Rows.Add(new object[] { id, sort, date, time, message, details });
+                            }));
 
                             x = 0;
                         }
                         else
                         {
                             if (x == 1)
+                            {
                                 id            = line;
+                                message       = "";
+                                details       = "";
+                            }
                             if (x == 2)
                             {
                                 // The date line is parsed with the current culture. A line that

@@ -242,6 +242,7 @@ namespace bradavel.data.detailtables
             DataTable dt = input_clsData.WriteDataTableToSQL(return_DataTable_Details, input_Database, input_Schema, input_Details_Table, false, false, false, null);
 
             return_DataTable_Details = dt;
+            return_DataView_Details = new DataView(return_DataTable_Details);
 
             string l_IDS = "";
 
@@ -276,6 +277,7 @@ namespace bradavel.data.detailtables
             l_SQL = l_SQL + "FROM " + input_Database + "." + input_Schema + "." + input_Details_Table + " " + Environment.NewLine;
             l_SQL = l_SQL + "WHERE " + input_Details_Column_FK_Parent + " = " + input_ParentID + " " + Environment.NewLine;
             return_DataTable_Details = input_clsData.GetDataTable(l_SQL, input_Details_Table, true);
+            return_DataView_Details = new DataView(return_DataTable_Details);
         }
 
 
@@ -289,6 +291,8 @@ namespace bradavel.data.detailtables
         public DataTable GetDetails(string _DetailKey)
         {
             return_DataView_DetailKeys.RowFilter = input_DetailKeys_Column_Key.Replace("[", "").Replace("]", "") + " = '" + (_DetailKey ?? "").Replace("'", "''") + "'";
+            if (return_DataView_DetailKeys.Count == 0)
+                return return_DataTable_Details.Clone();
             return_DataView_Details.RowFilter = input_Details_Column_FK_DetailKey.Replace("[", "").Replace("]", "") + " = " + return_DataView_DetailKeys[0][input_DetailKeys_Column_ID.Replace("[", "").Replace("]", "")].ToString();
             return return_DataView_Details.ToTable();
         }
@@ -296,6 +300,8 @@ namespace bradavel.data.detailtables
         public string GetDetailValue(string _DetailKey)
         {
             return_DataView_DetailKeys.RowFilter = input_DetailKeys_Column_Key.Replace("[", "").Replace("]", "") + " = '" + (_DetailKey ?? "").Replace("'", "''") + "'";
+            if (return_DataView_DetailKeys.Count == 0)
+                return "";
             return_DataView_Details.RowFilter = input_Details_Column_FK_DetailKey.Replace("[", "").Replace("]", "") + " = " + return_DataView_DetailKeys[0][input_DetailKeys_Column_ID.Replace("[", "").Replace("]", "")].ToString();
             if (return_DataView_Details.Count == 1)
             {

@@ -39,9 +39,9 @@ namespace Data.Tests
 
             DataTable table = new clsExchange().FileToDataSet(clsEnums.FileTypes.XLS, file, "", true).Tables["Items"];
 
-            Assert.Equal(3, table.Rows.Count);
-            Assert.Equal("Name", table.Rows[0][0].ToString());
-            Assert.Equal("20", table.Rows[2][1].ToString());
+            Assert.Equal(2, table.Rows.Count);
+            Assert.Equal("Name", table.Columns[0].ColumnName);
+            Assert.Equal("20", table.Rows[1][1].ToString());
         }
     }
 }

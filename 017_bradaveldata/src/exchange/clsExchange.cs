@@ -47,7 +47,7 @@ namespace bradavel.data.exchange
       if (_DelimitedType == clsEnums.FileDelimitedTypes.Delimited)
       {
         Hashtable loStrings = new Hashtable();
-        Hashtable loColumns = new Hashtable();
+        System.Collections.Specialized.OrderedDictionary loColumns = new System.Collections.Specialized.OrderedDictionary();
 
         foreach (DataColumn loColumn in _DataTable.Columns)
         {
@@ -68,8 +68,8 @@ namespace bradavel.data.exchange
         {
           if (_WithHeader)
           {
-            // Columns are written in Hashtable enumeration order, not in the DataTable's column
-            // order, so the header and every data row follow that same order.
+            // Columns are written in the DataTable's column order, so the header and every data
+            // row follow that same order.
             foreach (DictionaryEntry oColumn in loColumns)
             {
               if (_WithTextQualifier)
@@ -439,15 +439,14 @@ namespace bradavel.data.exchange
 
         foreach (Worksheet loSheet in loExcel.Worksheets)
         {
-          // A sheet is exported only when both its last used row and last used column index exceed
-          // zero, so a sheet with a single used row or a single used column is skipped, not only
-          // an empty one.
-          if (loSheet.Cells.MaxRow > 0 && loSheet.Cells.MaxColumn > 0)
+          // A sheet is exported only when it has at least one used row and one used column, so
+          // only an empty sheet is skipped.
+          if (loSheet.Cells.MaxRow >= 0 && loSheet.Cells.MaxColumn >= 0)
           {
             // MaxRow and MaxColumn are zero-based indexes, hence the plus one to turn them into
             // counts; for example MaxRow 9 and MaxColumn 4 export 10 rows by 5 columns starting at
             // cell A1.
-            DataTable loDt = loSheet.Cells.ExportDataTable(0, 0, loSheet.Cells.MaxRow + 1, loSheet.Cells.MaxColumn + 1);
+            DataTable loDt = loSheet.Cells.ExportDataTable(0, 0, loSheet.Cells.MaxRow + 1, loSheet.Cells.MaxColumn + 1, _HasHeaderRow);
             // The sheet name becomes the table name, which the FileToSQL overloads compare against
             // the table or sheet name they were given.
             loDt.TableName = loSheet.Name;
@@ -472,7 +471,13 @@ namespace bradavel.data.exchange
 
           // Whether the first line supplies column names is left to the parser through this flag.
           loParser.FirstRowHasHeader = _HasHeaderRow;
-          loParser.SetDataSource(_File);
+          if (!_File.Contains("http://") && !_File.Contains("https://"))
+            loParser.SetDataSource(_File);
+          else
+          {
+            System.Net.WebRequest loReq = System.Net.WebRequest.Create(_File);
+            loParser.SetDataSource(new System.IO.StreamReader(loReq.GetResponse().GetResponseStream()));
+          }
           loDataSet.Tables.Add(loParser.GetDataTable());
         }
       }

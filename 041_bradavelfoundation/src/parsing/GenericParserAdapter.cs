@@ -34,6 +34,15 @@ namespace bradavel.foundation.parsing.GenericParsing
         }
 
         /// <summary>
+        /// A reader that is already open, for example on a downloaded file.
+        /// </summary>
+        public void SetDataSource(TextReader _TextReader)
+        {
+            Dispose();
+            private_TextReader = _TextReader;
+        }
+
+        /// <summary>
         /// Reads the whole data source. Rows shorter than the widest row get empty values; a row
         /// wider than the header gets further columns Column(n).
         /// </summary>

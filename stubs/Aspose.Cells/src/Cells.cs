@@ -46,6 +46,21 @@ namespace Aspose.Cells
         /// </summary>
         public DataTable ExportDataTable(int firstRow, int firstColumn, int totalRows, int totalColumns)
         {
+            return ExportDataTable(firstRow, firstColumn, totalRows, totalColumns, false);
+        }
+
+        /// <summary>
+        /// As above; with exportColumnName the block's first row gives the column names (an empty
+        /// one keeps ColumnN) and the rows after it the data.
+        /// </summary>
+        public DataTable ExportDataTable(int firstRow, int firstColumn, int totalRows, int totalColumns, bool exportColumnName)
+        {
+            IRow header = exportColumnName ? sheet.GetRow(firstRow) : null;
+            if (exportColumnName)
+            {
+                firstRow++;
+                totalRows--;
+            }
             object[,] values = new object[totalRows, totalColumns];
             for (int r = 0; r < totalRows; r++)
             {
@@ -64,7 +79,8 @@ namespace Aspose.Cells
                     Type valueType = values[r, c].GetType();
                     type = type == null || type == valueType ? valueType : typeof(string);
                 }
-                table.Columns.Add("Column" + (c + 1), type ?? typeof(string));
+                object name = header == null ? null : GetValue(header.GetCell(firstColumn + c));
+                table.Columns.Add(name == null || table.Columns.Contains(name.ToString()) ? "Column" + (c + 1) : name.ToString(), type ?? typeof(string));
             }
 
             for (int r = 0; r < totalRows; r++)

@@ -549,9 +549,9 @@ namespace bradavel.data.html
 				DataTable _DataTable = new DataTable(n.Id);
 				if (n.InnerHtml.Trim() != "")
 				{
-					// Only tr elements that are direct children are read. Rows wrapped in tbody or
-					// thead are not selected here.
-					foreach (HtmlNode row in n.SelectNodes("tr"))
+					// Only tr elements that are direct children, or children of a direct tbody or
+					// thead, are read.
+					foreach (HtmlNode row in n.SelectNodes("tr|thead/tr|tbody/tr"))
 					{
 						// The first tr fills in the columns and is never added as data, whether or
 						// not it is treated as a header.
@@ -560,9 +560,10 @@ namespace bradavel.data.html
 							if (_FirstRowIsHeader)
 							{
 								// Header names are taken only up to the first cell with empty
-								// text. Later cells are then joined into the last column.
+								// text after the first cell. Later cells are then joined into
+								// the last column.
 								for (int i = 0; i < row.SelectNodes("th|td").Count; i++)
-									if (row.SelectNodes("th|td")[i].InnerText != "")
+									if (row.SelectNodes("th|td")[i].InnerText != "" || i == 0)
 									{
 										_DataTable.Columns.Add(row.SelectNodes("th|td")[i].InnerText, typeof(string));
 									}

@@ -32,7 +32,7 @@ namespace bradavel.data.mysql
         /// connection at once, changing this value later takes effect only after the connection is
         /// closed and opened again.
         /// </summary>
-        public string input_Database = "master";
+        public string input_Database = "";
 
         /// <summary>
         /// Timeouts are in seconds. 0 means wait without limit.
@@ -424,6 +424,16 @@ namespace bradavel.data.mysql
             // "Shop.dbo_Orders". This mapping depends on input_QueryIsMSSQL being set.
             string _DataSetName = "[" + _DataSet.DataSetName.Replace("[", "").Replace("[", "") + "]";
 
+            // Sends the deleted child rows first, last relation first, so that no foreign key still
+            // points to a parent row when that parent row is deleted below.
+            for (int _Index = _DataSet.Relations.Count - 1; _Index >= 0; _Index--)
+            {
+                DataTable _ChildTable = _DataSet.Relations[_Index].ChildTable;
+                string _ChildSchema = _ChildTable.Namespace != "" ? "[" + _ChildTable.Namespace.Replace("[", "").Replace("[", "") + "]" : "[dbo]";
+                string _ChildName = "[" + _ChildTable.TableName.Replace("[", "").Replace("[", "") + "]";
+                SaveDeletedRows(_ChildTable, "SELECT * FROM " + _DataSetName + "." + _ChildSchema + "." + _ChildName);
+            }
+
             List<string> _Tables = new List<string>();
             // Saves the tables that take part in relations first, parent before child, so that new
             // parent rows reach the database before the child rows that point to them. A table
@@ -496,6 +506,29 @@ namespace bradavel.data.mysql
                 _DataTable.AcceptChanges();
             }
             _DataSet.AcceptChanges();
+        }
+
+        private void SaveDeletedRows(DataTable _DataTable, string _Query)
+        {
+            DataRow[] _DeletedRows = _DataTable.Select(null, null, DataViewRowState.Deleted);
+            if (_DeletedRows.Length == 0)
+            {
+                return;
+            }
+
+            if (input_QueryIsMSSQL)
+            {
+                _Query = ReplaceInvalid(ReplaceSchema(_Query));
+            }
+
+            MySqlDataAdapter _MySqlDataAdapter = new MySqlDataAdapter(_Query, return_MySqlConnection);
+
+            MySqlCommandBuilder _MySqlCommandBuilder = new MySqlCommandBuilder(_MySqlDataAdapter);
+            _MySqlCommandBuilder.ConflictOption = ConflictOption.OverwriteChanges;
+
+            _MySqlDataAdapter.DeleteCommand = _MySqlCommandBuilder.GetDeleteCommand();
+
+            _MySqlDataAdapter.Update(_DeletedRows);
         }
 
         /// <summary>

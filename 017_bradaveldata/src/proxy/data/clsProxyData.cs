@@ -88,7 +88,7 @@ namespace bradavel.data.proxy.data
                 int _PrimaryKeyNegative = 1;
                 foreach (System.Data.DataRow dataRow in _DataTable.Rows)
                 {
-                    if (dataRow[_DataTable.PrimaryKey[0].ColumnName].ToString() == "")
+                    if (dataRow.RowState != System.Data.DataRowState.Deleted && dataRow[_DataTable.PrimaryKey[0].ColumnName].ToString() == "")
                     {
                         dataRow[_DataTable.PrimaryKey[0].ColumnName] = _PrimaryKeyNegative * (-1);
                         _PrimaryKeyNegative += 1;

@@ -106,6 +106,7 @@ namespace bradavel.data.settingstable
                 _Query += "       '" + EscapeQuotes(description) + "'          AS " + input_Column_Description + " " + System.Environment.NewLine;
 
                 input_clsData.ExecuteQuery(_Query);
+                Initialize(true);
             }
             else
             {

@@ -192,8 +192,8 @@ namespace bradavel.data.sqlce
         }
 
         /// <summary>
-        /// Splits on "].[" and prefixes every second piece with "_", so "[dbo].[Users]" becomes
-        /// "[dbo_Users]". A three-part name "[Shop].[dbo].[T]" would become "[Shop_dboT]", which is
+        /// Splits on "].[" and prefixes every piece after the first with "_", so "[dbo].[Users]" becomes
+        /// "[dbo_Users]". A three-part name "[Shop].[dbo].[T]" would become "[Shop_dbo_T]", which is
         /// why callers strip the database part first.
         /// </summary>
         public String ReplaceSchema(String _Query)
@@ -203,7 +203,7 @@ namespace bradavel.data.sqlce
 
             foreach (String _Retrun in _Query.Split(new string[] { "].[" }, StringSplitOptions.None))
             {
-                if (_QueryCount % 2 == 0)
+                if (_QueryCount > 1)
                 {
                     _Result += "_" + _Retrun;
                 }
@@ -431,6 +431,10 @@ namespace bradavel.data.sqlce
                 _PT_TableName = "[" + dr.ParentTable.TableName.Replace("[", "").Replace("]", "") + "]";
 
 
+                // Deleted child rows are sent before the parent's changes so the database key
+                // between them is still satisfied.
+                this.SaveDeletedRows(dr.ChildTable);
+
                 if (_PT_Schema != "" && _PT_TableName != "")
                 {
                     this.SaveData(dr.ParentTable, "SELECT * FROM " + _PT_Schema + "." + _PT_TableName);
@@ -567,6 +571,26 @@ namespace bradavel.data.sqlce
             // methods.
             this.ConnectionClose();
             this.ConnectionCreate();
+        }
+
+        private void SaveDeletedRows(DataTable _DataTable)
+        {
+            DataRow[] _DeletedRows = _DataTable.Select(null, null, DataViewRowState.Deleted);
+            if (_DeletedRows.Length == 0) return;
+
+            String _Schema = (_DataTable.Namespace != "") ? "[" + _DataTable.Namespace.Replace("[", "").Replace("]", "") + "]" : "[dbo]";
+            String _Query = "SELECT * FROM " + _Schema + ".[" + _DataTable.TableName.Replace("[", "").Replace("]", "") + "]";
+
+            if (this.input_QueryIsMSSQL)
+            {
+                _Query = this.ReplaceSchema(this.ReplaceDatabase((_Query)));
+            }
+
+            SqlCeDataAdapter _SqlCeDataAdapter = new SqlCeDataAdapter(_Query, this.return_SqlCeConnection);
+            SqlCeCommandBuilder _SqlCeCommandBuilder = new SqlCeCommandBuilder(_SqlCeDataAdapter);
+            _SqlCeCommandBuilder.ConflictOption = ConflictOption.OverwriteChanges;
+            _SqlCeDataAdapter.DeleteCommand = _SqlCeCommandBuilder.GetDeleteCommand();
+            _SqlCeDataAdapter.Update(_DeletedRows);
         }
 
         void _SqlCeDataAdapter_RowUpdated(object sender, SqlCeRowUpdatedEventArgs e)

@@ -188,7 +188,7 @@ namespace bradavel.data.xml
             _DataSet.ReadXml(bradavel.foundation._Variables.static_ExecutableConfigPathFile);
 
             // search in config file for key 
-            if (GetXMLConfigValue( _WriteKey) != "") // if key is found ==> change value
+            if (ContainsConfigKey(_DataSet.Tables["appSettings"], _WriteKey)) // if key is found ==> change value
             {
                 //for each row rows
                 for (_Row = 0; _Row <= _DataSet.Tables["appSettings"].Rows.Count - 1; _Row++)
@@ -246,7 +246,7 @@ namespace bradavel.data.xml
             _DataSet.ReadXml(_XMLConfigFilePath);
 
             // search in config file for key 
-            if (GetXMLConfigValue(_WriteKey, _XMLConfigFilePath) != "") // if key is found ==> change value
+            if (ContainsConfigKey(_DataSet.Tables["appSettings"], _WriteKey)) // if key is found ==> change value
             {
                 //for each row rows
                 for (_Row = 0; _Row <= _DataSet.Tables["appSettings"].Rows.Count - 1; _Row++)
@@ -265,6 +265,16 @@ namespace bradavel.data.xml
             }
 
             _DataSet.WriteXml(_XMLConfigFilePath);
+        }
+
+        private bool ContainsConfigKey(DataTable _DataTable, string _Key)
+        {
+            foreach (DataRow _DataRow in _DataTable.Rows)
+            {
+                if (_DataRow[0].ToString() == _Key)
+                    return true;
+            }
+            return false;
         }
         #endregion GetSettings
 

@@ -46,7 +46,7 @@ namespace bradavel.email.smtp
             msg.From = new MailAddress(_From);
             if (_To != "")
             {
-                string[] ToList = _To.Split(separator1);
+                string[] ToList = _To.Split(separator1, StringSplitOptions.RemoveEmptyEntries);
                 foreach (string arrayTo in ToList)
                 {
                     msg.To.Add(arrayTo);

@@ -730,7 +730,7 @@ namespace bradavel.languages.forms {
                             for( int u=this . private_DataSet.Tables[0].Rows.Count-1; u >= 0; u -- ) {
                                 // == is an exact, case-sensitive match, so every culture row of
                                 // the selected key is renamed and nothing else.
-                                if( this . private_DataSet.Tables[0].Rows[u][bradavel . languages . data . _Variables . static_attribute_File_Key].ToString() == this . ctlDataGridView_Keys .SelectedCells[0].Value.ToString() ) {
+                                if( this . private_DataSet.Tables[0].Rows[u].RowState != DataRowState.Deleted && this . private_DataSet.Tables[0].Rows[u][bradavel . languages . data . _Variables . static_attribute_File_Key].ToString() == this . ctlDataGridView_Keys .SelectedCells[0].Value.ToString() ) {
                                     this . private_DataSet.Tables[0].Rows[u][bradavel . languages . data . _Variables . static_attribute_File_Key] = ufrmInput.return_Text;
                                 }
                             }// for
@@ -776,7 +776,7 @@ namespace bradavel.languages.forms {
                         // last accept. Counting down keeps the indexes still to visit valid when
                         // that happens.
                         for( int u=this . private_DataSet.Tables[0].Rows.Count-1; u >= 0; u -- ) {
-                            if( this . private_DataSet.Tables[0].Rows[u][bradavel . languages . data . _Variables . static_attribute_File_Key].ToString() == this . ctlDataGridView_Keys .SelectedCells[0].Value.ToString() ) {
+                            if( this . private_DataSet.Tables[0].Rows[u].RowState != DataRowState.Deleted && this . private_DataSet.Tables[0].Rows[u][bradavel . languages . data . _Variables . static_attribute_File_Key].ToString() == this . ctlDataGridView_Keys .SelectedCells[0].Value.ToString() ) {
                                 // Whether Delete removes the row or only marks it deleted,
                                 // CurrentRows in Load_ctlDataGridView_Keys leaves it out of the
                                 // list and WriteXml leaves it out of the file.
@@ -994,7 +994,7 @@ namespace bradavel.languages.forms {
                 foreach( DataRow uDataRow in this . private_DataSet.Tables[0].Rows ) {
                     // A row is identified by culture and key together. The loop goes on through
                     // all rows, so every match gets the text.
-                    if( uDataRow[bradavel . languages . data . _Variables . static_attribute_File_CultureInfo].ToString() == _CultureInfo && uDataRow[bradavel . languages . data . _Variables . static_attribute_File_Key].ToString() == _Key ) {
+                    if( uDataRow.RowState != DataRowState.Deleted && uDataRow[bradavel . languages . data . _Variables . static_attribute_File_CultureInfo].ToString() == _CultureInfo && uDataRow[bradavel . languages . data . _Variables . static_attribute_File_Key].ToString() == _Key ) {
                         // set text
                         uDataRow[bradavel . languages . data . _Variables . static_attribute_File_Text] = _Text;
 

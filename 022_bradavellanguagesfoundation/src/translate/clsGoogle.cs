@@ -44,9 +44,16 @@ namespace bradavel.languages.foundation.translate
 
                 // The result is taken as the content between the first <span title="...">, after
                 // its closing '>', and the next </span>.
-                _text = _text.Substring(_text.IndexOf("<span title=\"") + "<span title=\"".Length);
-                _text = _text.Substring(_text.IndexOf(">") + 1);
-                _text = _text.Substring(0, _text.IndexOf("</span>"));
+                try
+                {
+                    _text = _text.Substring(_text.IndexOf("<span title=\"") + "<span title=\"".Length);
+                    _text = _text.Substring(_text.IndexOf(">") + 1);
+                    _text = _text.Substring(0, _text.IndexOf("</span>"));
+                }
+                catch (ArgumentOutOfRangeException)
+                {
+                    return _Text;
+                }
             }
             else
             {
@@ -62,9 +69,16 @@ namespace bradavel.languages.foundation.translate
                         webclient.Encoding = System.Text.Encoding.UTF8;
                         string part = webclient.DownloadString(url);
 
-                        part = part.Substring(part.IndexOf("<span title=\"") + "<span title=\"".Length);
-                        part = part.Substring(part.IndexOf(">") + 1);
-                        part = part.Substring(0, part.IndexOf("</span>"));
+                        try
+                        {
+                            part = part.Substring(part.IndexOf("<span title=\"") + "<span title=\"".Length);
+                            part = part.Substring(part.IndexOf(">") + 1);
+                            part = part.Substring(0, part.IndexOf("</span>"));
+                        }
+                        catch (ArgumentOutOfRangeException)
+                        {
+                            return _Text;
+                        }
 
                         _text = _text + part + Environment.NewLine;
                     }
@@ -78,7 +92,7 @@ namespace bradavel.languages.foundation.translate
             }
 
             // Trim removes the newline appended after the last line.
-            return _text.Trim();
+            return WebUtility.HtmlDecode(_text).Trim();
         }
 
         #endregion Methods

@@ -187,6 +187,7 @@ namespace bradavel.layout.forms
             {
                 // The Save button saves the file in the text box without asking and then closes.
                 Save_DataSet(this.ctlTextBox_PathFile.Text);
+                if (private_HasChanges == true) { return; }
 
                 clsStart oclsStart = new clsStart();
                 oclsStart.Close();
@@ -218,6 +219,7 @@ namespace bradavel.layout.forms
                        MessageBoxDefaultButton.Button1) == DialogResult.Yes)
                     {
                         Save_DataSet(private_PathFile);
+                        if (private_HasChanges == true) { return; }
                     }
                 }
 
@@ -379,10 +381,12 @@ namespace bradavel.layout.forms
                 {
                     if (ctlDataGridView_Properties.SelectedCells.Count == 1)
                     {
-                        // Clearing the flag before loading lets InitializeRow, which fires once
-                        // per row, reuse the cached type list instead of rebuilding it for every
-                        // row. Edits, inserts, renames and deletes set the flag again so the next
-                        // row initialization picks up the new types.
+                        // A flagged rebuild of the type list is done once here, and clearing the
+                        // flag before loading lets InitializeRow, which fires once per row, reuse
+                        // the cached type list instead of rebuilding it for every row. Loading a
+                        // file, edits, inserts, renames and deletes set the flag again so the next
+                        // load picks up the new types.
+                        this.GetTypes(private_ReloadValueLists);
                         private_ReloadValueLists = false;
                         this.Load_ctlGridDataTable_Values(ctlDataGridView_Properties.SelectedCells[0].Value.ToString());
                     }
@@ -607,6 +611,7 @@ namespace bradavel.layout.forms
                                 private_DataSet.Tables[0].Rows[i].Delete();
                             }
                         }
+                        private_DataSet.Tables[0].AcceptChanges();
 
                         private_HasChanges = true;
                         this.ctlButton_Save.BackColor = Color.LightGreen;
@@ -751,6 +756,7 @@ namespace bradavel.layout.forms
                     // All later code assumes that Tables[0] holds the property rows with the
                     // property, type and value columns.
                     private_DataSet.ReadXml(_PathFile);
+                    private_ReloadValueLists = true;
                     
                     this.Load_ctlDataGridView_Properties();
                 }

@@ -97,7 +97,7 @@ namespace bradavel.layout.windows
                     // When the first branch ran on an earlier call, the view was built by Reload
                     // or by this method, so its Table is set. Switching namespace re-points the
                     // shared view at that module's table.
-                    if (bradavel.layout.foundation._Variables.static_DataViewLayouts.Table.TableName != _Namespace)
+                    if (bradavel.layout.foundation._Variables.static_DataViewLayouts.Table == null || bradavel.layout.foundation._Variables.static_DataViewLayouts.Table.TableName != _Namespace)
                     {
                         bradavel.layout.foundation._Variables.static_DataViewLayouts = new DataView(bradavel.layout.foundation._Variables.static_DataSetLayouts.Tables[_Namespace]);
                     }

@@ -27,7 +27,7 @@ namespace bradavel.misc.actions
                         int i = 0;
                         // Expected form is "{execute}file{arguments}args". Only the first two
                         // split parts are used, so any later {arguments} segment is ignored.
-                        foreach (string s in Row.Replace("{execute}", "").Split(
+                        foreach (string s in StripSegment(Row, "{sql}", "{execute}").Replace("{execute}", "").Split(
                             new string[] { "{arguments}" }, StringSplitOptions.None))
                         {
                             if (i == 0) { File = s.Trim(); }
@@ -48,7 +48,7 @@ namespace bradavel.misc.actions
                         // Without {arguments}, the whole remainder is the file name, passed
                         // untrimmed.
                         Process.Start(
-                            Row.Replace("{execute}", ""));
+                            StripSegment(Row, "{sql}", "{execute}").Replace("{execute}", ""));
                     }
                 }
                 
@@ -60,7 +60,7 @@ namespace bradavel.misc.actions
                     int i = 0;
                     // Expected form is "{sql}query{sqlserver}connection". If {sqlserver} is
                     // absent, Connection stays empty.
-                    foreach (string s in Row.Replace("{sql}", "").Split(
+                    foreach (string s in StripSegment(Row, "{execute}", "{sql}").Replace("{sql}", "").Split(
                         new string[] { "{sqlserver}" }, StringSplitOptions.None))
                     {
                         if (i == 0) { Query = s.Trim(); }
@@ -79,6 +79,18 @@ namespace bradavel.misc.actions
                     c.ConnectionClose();
                 }
             }
+        }
+
+        /// <summary>
+        /// Removes the part of the row that starts at the given marker and runs to the
+        /// other marker, or to the end of the row if the other marker does not follow it.
+        /// </summary>
+        private static string StripSegment(string row, string marker, string other)
+        {
+            int start = row.IndexOf(marker);
+            if (start < 0) { return row; }
+            int end = row.IndexOf(other, start + marker.Length);
+            return end < 0 ? row.Substring(0, start) : row.Remove(start, end - start);
         }
     }
 }

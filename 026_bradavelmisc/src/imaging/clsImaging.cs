@@ -258,9 +258,10 @@ namespace bradavel.misc.imaging {
                         break;
                 }
 
-                // Decodes the freshly written bytes. The using block disposes the stream when the
+                // Decodes a copy of the freshly written bytes. GDI+ needs the source stream kept
+                // open for the bitmap's lifetime, and the using block disposes this one when the
                 // method returns.
-                return new Bitmap(_MemoryStream);
+                return new Bitmap(new System.IO.MemoryStream(_MemoryStream.ToArray()));
 
             }
 

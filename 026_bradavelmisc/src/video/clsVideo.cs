@@ -40,6 +40,7 @@ namespace bradavel.misc.video {
             }
             // GDI+ needs the source stream kept open for the bitmap's lifetime, so thumbStream is
             // not disposed here.
+            thumbStream.Position = 0;
             return new Bitmap(thumbStream);
         }
         public MemoryStream GetThumbnailAsMemoryStream(string _PathFile, float _VideoPosition = 0)

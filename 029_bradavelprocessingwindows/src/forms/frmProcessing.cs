@@ -65,7 +65,13 @@ namespace bradavel.processing.windows.forms
                 //Settings
                 if (this.private_clsSettings.GetSetting("int", this.GetType().FullName + ".splitContainer_Vertical.SplitterDistance").ToString() != "")
                 {
-                    this.splitContainer_Vertical.SplitterDistance = Convert.ToInt32(this.private_clsSettings.GetSetting("int", this.GetType().FullName + ".splitContainer_Vertical.SplitterDistance"));
+                    try
+                    {
+                        this.splitContainer_Vertical.SplitterDistance = Convert.ToInt32(this.private_clsSettings.GetSetting("int", this.GetType().FullName + ".splitContainer_Vertical.SplitterDistance"));
+                    }
+                    catch (Exception)
+                    {
+                    }
                 }
 
                 //Handlers
@@ -84,10 +90,16 @@ namespace bradavel.processing.windows.forms
                 if (this.private_clsSettings.GetSetting("string", this.GetType().FullName + ".splitContainer_Vertical.SplitterDistance").ToString() != "")
                 {
                     // This restore runs after the tree has loaded and before the form is marked
-                    // initialized, so the move it causes is not written back. Text that is not a
-                    // whole number throws here, and the remaining steps of this handler are
-                    // skipped.
-                    this.splitContainer_Vertical.SplitterDistance = Convert.ToInt32(this.private_clsSettings.GetSetting("string", this.GetType().FullName + ".splitContainer_Vertical.SplitterDistance").ToString());
+                    // initialized, so the move it causes is not written back. A stored value that
+                    // is not a whole number or does not fit the container is ignored, and the
+                    // splitter keeps its current position.
+                    try
+                    {
+                        this.splitContainer_Vertical.SplitterDistance = Convert.ToInt32(this.private_clsSettings.GetSetting("string", this.GetType().FullName + ".splitContainer_Vertical.SplitterDistance").ToString());
+                    }
+                    catch (Exception)
+                    {
+                    }
                 }
 
                 WaitStop();

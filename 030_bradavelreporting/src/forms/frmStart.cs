@@ -123,10 +123,15 @@ namespace bradavel.reporting.forms
                 if (private_clsSettings.GetSetting("int", base.GetType().FullName + "." + this.splitContainer_Start.Name + ".SplitterDistance").ToString() != "")
                 {
                     // Convert.ToInt32 throws on non-numeric stored text. SplitContainer can also
-                    // reject a distance that does not fit its current size. Either error jumps to
-                    // the catch and skips everything after it in this method, including the event
-                    // subscriptions and WaitStop.
-                    this.splitContainer_Start.SplitterDistance = Convert.ToInt32(private_clsSettings.GetSetting("int", base.GetType().FullName + "." + this.splitContainer_Start.Name + ".SplitterDistance"));
+                    // reject a distance that does not fit its current size. Either error leaves
+                    // the current distance in place, and the rest of this method still runs.
+                    try
+                    {
+                        this.splitContainer_Start.SplitterDistance = Convert.ToInt32(private_clsSettings.GetSetting("int", base.GetType().FullName + "." + this.splitContainer_Start.Name + ".SplitterDistance"));
+                    }
+                    catch (Exception)
+                    {
+                    }
                 }
                 
                 //Only execute if Runtime
@@ -152,7 +157,13 @@ namespace bradavel.reporting.forms
                 // it back.
                 if (private_clsSettings.GetSetting("string", base.GetType().FullName + "." + base.Name + ".splitContainer_Start.SplitterDistance").ToString() != "")
                 {
-                    splitContainer_Start.SplitterDistance = Convert.ToInt32(private_clsSettings.GetSetting("string", base.GetType().FullName + "." + base.Name + ".splitContainer_Start.SplitterDistance").ToString());
+                    try
+                    {
+                        splitContainer_Start.SplitterDistance = Convert.ToInt32(private_clsSettings.GetSetting("string", base.GetType().FullName + "." + base.Name + ".splitContainer_Start.SplitterDistance").ToString());
+                    }
+                    catch (Exception)
+                    {
+                    }
                 }
 			    
                 base.WaitStop();

@@ -266,7 +266,7 @@ namespace bradavel.reporting.data
                 _ReportViewer.ProcessingMode = ProcessingMode.Local;
                 _ReportViewer.RefreshReport();
 
-                byte[] bytes = _ReportViewer.LocalReport.Render("Image");
+                byte[] bytes = _ReportViewer.LocalReport.Render("Image", "<DeviceInfo><OutputFormat>EMF</OutputFormat></DeviceInfo>");
                 File.Delete(_ExportPathFile);
                 using (FileStream fs = new FileStream(_ExportPathFile, FileMode.Create))
                 {
@@ -467,7 +467,7 @@ namespace bradavel.reporting.data
                 _ReportViewer.ProcessingMode = ProcessingMode.Local;
                 _ReportViewer.RefreshReport();
 
-                byte[] bytes = _ReportViewer.LocalReport.Render("Image");
+                byte[] bytes = _ReportViewer.LocalReport.Render("Image", "<DeviceInfo><OutputFormat>EMF</OutputFormat></DeviceInfo>");
                 File.Delete(_ExportPathFile);
                 using (FileStream fs = new FileStream(_ExportPathFile, FileMode.Create))
                 {

@@ -92,6 +92,12 @@ namespace Microsoft.Reporting.WinForms
             Refreshed?.Invoke(this, EventArgs.Empty);
         }
 
+        // The device info (for example an image's OutputFormat) is not read: "Image" is always a TIFF.
+        public byte[] Render(string format, string deviceInfo)
+        {
+            return Render(format);
+        }
+
         public byte[] Render(string format)
         {
             switch ((format ?? "").ToUpperInvariant())

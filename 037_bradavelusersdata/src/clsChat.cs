@@ -21,7 +21,8 @@ namespace bradavel.users.data
         private int private_LocalUserID  = 0;
         private int private_RemoteUserID = 0;
 
-        private static bool private_ThreadIntervalRunning = false;
+        private bool private_ThreadIntervalRunning = false;
+        private readonly object private_ThreadIntervalLock = new object();
 
         public delegate void clsChat_MessageArrived_EventHandler(string _MessageType, int _UserLocalID, string _UserLocal, int _UserRemoteID, string _UserRemote, int _MessageID, string _Message, bool _OldMessage, DateTime _Created);
 
@@ -65,6 +66,7 @@ namespace bradavel.users.data
                         if(private_row["FK_UserTO"].ToString() == this.private_LocalUserID.ToString())
                         {
                             this.MessageArrived("RemoteUser", Convert.ToInt32(private_row["FK_UserTO"].ToString()), private_row["UserTO"].ToString(), Convert.ToInt32(private_row["FK_UserFROM"].ToString()), private_row["UserFROM"].ToString(), Convert.ToInt32(private_row["ID"].ToString()), private_row["Text"].ToString(), true, Convert.ToDateTime(private_row["Created"].ToString()));
+                            this.SetMessageRead(Convert.ToInt32(private_row["ID"].ToString()));
                         }
                         else
                         {
@@ -90,9 +92,15 @@ namespace bradavel.users.data
 
         private void ThreadInterval()
         {
-            if (private_ThreadIntervalRunning) { return; }
+            lock (this.private_ThreadIntervalLock)
+            {
+                if (private_ThreadIntervalRunning) { return; }
 
-            private_ThreadIntervalRunning  = true;
+                private_ThreadIntervalRunning  = true;
+            }
+
+            try
+            {
 
             string private_cmd = "";
 
@@ -118,7 +126,11 @@ namespace bradavel.users.data
 
             }
 
-            private_ThreadIntervalRunning = false;
+            }
+            finally
+            {
+                private_ThreadIntervalRunning = false;
+            }
 
         }
 

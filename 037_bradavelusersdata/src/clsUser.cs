@@ -553,7 +553,7 @@ namespace bradavel.users.data
             //Login Hours
             if (LoginHours != "")
             {
-                if (TimeSpan.Parse(DateTime.Now.ToShortTimeString()) < TimeSpan.Parse(LoginHours.Substring(0, 5)) || TimeSpan.Parse(DateTime.Now.ToShortTimeString()) > TimeSpan.Parse(LoginHours.Substring(6, 5)))
+                if (TimeSpan.Parse(DateTime.Now.ToString("HH:mm", CultureInfo.InvariantCulture)) < TimeSpan.Parse(LoginHours.Substring(0, 5)) || TimeSpan.Parse(DateTime.Now.ToString("HH:mm", CultureInfo.InvariantCulture)) > TimeSpan.Parse(LoginHours.Substring(6, 5)))
                     lLoginTimeOK = false;
                 else
                     lLoginTimeOK = true;
@@ -735,9 +735,9 @@ namespace bradavel.users.data
             lSQLStatement += "WHERE [ID] = " + UserID.ToString();
             private_clsData.ExecuteQuery(lSQLStatement);
 
-            LoadData(false);
-
             private_Password = _Password;
+
+            LoadData(false);
             return private_clsSecurity.EncryptString(_Password, bradavel.foundation._Variables.static_GlobalPassword);
         }
 

@@ -171,9 +171,10 @@ namespace bradavel.windows.controls{
         /// empty chat box
         /// </summary>
         public void Clear() {
-            // return_LastMessage is not reset, so the next message is placed below where the
-            // removed bubble was. The removed controls are not disposed.
+            // return_LastMessage is reset, so the next message is placed at the top again.
+            // The removed controls are not disposed.
             this.Controls.Clear();
+            this.return_LastMessage = null;
         }
         
 

@@ -316,8 +316,9 @@ namespace bradavel.windows.controls
 					}
 					else
 					{
-						foreach( UltraExplorerBarItem u_Item in u_Group.Items )
+						for( int i = u_Group.Items.Count - 1; i >= 0; i-- )
 						{
+							UltraExplorerBarItem u_Item = u_Group.Items[ i ];
 							DataView dw_Item = new DataView( input_DataSet.Tables[ this.input_ItemsTableName ] );
 
 							// An item survives only if a row matches its ID, its name and its

@@ -826,7 +826,7 @@ namespace bradavel.windows.controls.grids
             strQuery = strQuery + "INNER JOIN [" + input_Database.Replace("[", "").Replace("]", "") + "].sys.columns c " + System.Environment.NewLine;
             strQuery = strQuery + "ON t.[object_id] = c.[object_id] " + System.Environment.NewLine;
             strQuery = strQuery + "INNER JOIN [" + input_Database.Replace("[", "").Replace("]", "") + "].sys.types ty " + System.Environment.NewLine;
-            strQuery = strQuery + "ON c.[system_type_id] = ty.[system_type_id] " + System.Environment.NewLine;
+            strQuery = strQuery + "ON c.[system_type_id] = ty.[system_type_id] AND ty.[system_type_id] = ty.[user_type_id] " + System.Environment.NewLine;
             strQuery = strQuery + "WHERE t.[name] = '" + input_Table.Replace("[", "").Replace("]", "").Replace("'", "''") + "' " + System.Environment.NewLine;
             strQuery = strQuery + "AND   s.[name] = '" + input_Schema.Replace("[", "").Replace("]", "").Replace("'", "''") + "' " + System.Environment.NewLine;
             strQuery = strQuery + "ORDER BY c.[column_id] " + System.Environment.NewLine;

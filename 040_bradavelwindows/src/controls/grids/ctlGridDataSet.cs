@@ -288,12 +288,12 @@ namespace bradavel.windows.controls.grids
                     // An invalid expression throws here.
                     dataView1.RowFilter = this.input_WHERE;
 
-                    // This cast assumes the current DataSource is a DataSet. A DataView bound by
-                    // an earlier filtered load would fail the cast in the merge branch.
+                    // The merge branch needs the current DataSource to be a DataSet. A DataView
+                    // bound by an earlier filtered load is rebound to the new view instead.
                     if (this.DataSource != null)
                     {
                         // Set DataSource with other DataSource than Default
-                        if (this.input_WithDataMerge && dataView1.Count != 0)
+                        if (this.input_WithDataMerge && dataView1.Count != 0 && this.DataSource is DataSet)
                         {
                             // An empty filtered view skips the merge and rebinds to the view
                             // instead. Note that the merge below copies every table in full; the

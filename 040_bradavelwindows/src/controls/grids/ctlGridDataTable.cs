@@ -295,8 +295,8 @@ namespace bradavel.windows.controls.grids
                     DataView dataView1 = new DataView(this.input_DataTable);
                     dataView1.RowFilter = this.input_WHERE;
 
-                    // The merge casts DataSource to DataTable. After a filtered load, DataSource
-                    // holds a DataView, which would make this cast throw.
+                    // The merge goes into the table under DataSource, which holds a DataView
+                    // after a filtered load.
                     if (this.DataSource != null)
                     {
                         // Set DataSource with other DataSource than Default
@@ -310,9 +310,16 @@ namespace bradavel.windows.controls.grids
                                 this.input_DataTable.PrimaryKey = new DataColumn[] { this.input_DataTable.Columns[0] };
                             }
 
-                            ((DataTable)this.DataSource).AcceptChanges();
-                            ((DataTable)this.DataSource).Merge(this.input_DataTable, false);
-                            ((DataTable)this.DataSource).AcceptChanges();
+                            DataTable dataTable1 = this.input_DataTable.Clone();
+                            foreach (DataRowView dataRowView1 in dataView1)
+                            {
+                                dataTable1.ImportRow(dataRowView1.Row);
+                            }
+
+                            DataTable dataTable2 = GetMergeTarget();
+                            dataTable2.AcceptChanges();
+                            dataTable2.Merge(dataTable1, false);
+                            dataTable2.AcceptChanges();
                             this.Rows.Refresh(RefreshRow.RefreshDisplay, true);
                         }
                         else
@@ -338,9 +345,10 @@ namespace bradavel.windows.controls.grids
                                 this.input_DataTable.PrimaryKey = new DataColumn[] { this.input_DataTable.Columns[0] };
                             }
 
-                            ((DataTable)this.DataSource).AcceptChanges();
-                            ((DataTable)this.DataSource).Merge(this.input_DataTable, false);
-                            ((DataTable)this.DataSource).AcceptChanges();
+                            DataTable dataTable2 = GetMergeTarget();
+                            dataTable2.AcceptChanges();
+                            dataTable2.Merge(this.input_DataTable, false);
+                            dataTable2.AcceptChanges();
                         }
                         else
                         {
@@ -356,6 +364,17 @@ namespace bradavel.windows.controls.grids
             }
 
             return true;
+        }
+
+        private DataTable GetMergeTarget()
+        {
+            DataView dataView1 = this.DataSource as DataView;
+            if (dataView1 == null)
+            {
+                return (DataTable)this.DataSource;
+            }
+            dataView1.RowFilter = this.input_WHERE;
+            return dataView1.Table;
         }
 
         /// <summary>

@@ -362,13 +362,29 @@ namespace bradavel.windows.controls.grids
         {
             if (e.Row.IsAddRow)
             {
-                // Rows not yet saved get negative temporary IDs, so they cannot clash with stored
-                // positive IDs. With 3 rows in the table the new row gets ID -4 and order 4. The
-                // count includes rows marked Deleted, and LoadGrid also uses negative IDs from -1
-                // upward.
-                e.Row.Cells[return_clsDetailTables.input_Details_Column_ID.Replace("[", "").Replace("]", "")].Value = (return_clsDetailTables.return_DataTable_Details.Rows.Count + 1) * -1;
+                // Rows not yet saved get negative temporary IDs, one below the lowest ID in the
+                // table, so they cannot clash with stored positive IDs or other temporary IDs.
+                // With 3 rows in the table the new row gets order 4. The count includes rows
+                // marked Deleted, and LoadGrid also uses negative IDs from -1 upward.
+                e.Row.Cells[return_clsDetailTables.input_Details_Column_ID.Replace("[", "").Replace("]", "")].Value = GetNextTemporaryID();
                 e.Row.Cells[return_clsDetailTables.input_Details_Column_Order.Replace("[", "").Replace("]", "")].Value = (return_clsDetailTables.return_DataTable_Details.Rows.Count + 1);
             }
+        }
+
+        private int GetNextTemporaryID()
+        {
+            int minID = 0;
+            string idColumn = return_clsDetailTables.input_Details_Column_ID.Replace("[", "").Replace("]", "");
+            foreach (DataRow _DataRow in return_clsDetailTables.return_DataTable_Details.Rows)
+            {
+                DataRowVersion version = _DataRow.RowState == DataRowState.Deleted ? DataRowVersion.Original : DataRowVersion.Current;
+                object value = _DataRow[idColumn, version];
+                if (value != null && value != DBNull.Value && Convert.ToInt32(value) < minID)
+                {
+                    minID = Convert.ToInt32(value);
+                }
+            }
+            return minID - 1;
         }
 
         private void ctlGridDetails_AfterRowUpdate(object sender, RowEventArgs e)

@@ -345,7 +345,7 @@ namespace bradavel.windows.controls.grids
 
         private void ctlGridData_AfterRowUpdate(object sender, Infragistics.Win.UltraWinGrid.RowEventArgs e)
         {
-            if (input_WithCellUpdate == false)
+            if (input_WithCellUpdate == false || _IsAddRow == true)
             {
                 if (_DataSourceTypeDoSave == true)
                 {
@@ -627,7 +627,7 @@ namespace bradavel.windows.controls.grids
             {
                 // A key is needed on the ID column so that Merge can match rows by ID instead of
                 // adding them as new rows.
-                if (input_DataTable.PrimaryKey == null)
+                if (input_DataTable.PrimaryKey == null || input_DataTable.PrimaryKey.Length == 0)
                 {
                     input_DataTable.PrimaryKey = new DataColumn[] { input_DataTable.Columns[input_IDColumnName] };
                 }
@@ -708,10 +708,15 @@ namespace bradavel.windows.controls.grids
             {
                 _IsUpdateing = true;
 
-                // The whole bound table is saved, together with the query it was loaded from.
-                input_clsData.SaveData((DataTable)DataSource, _SQLQuery);
-
-                _IsUpdateing = false;
+                try
+                {
+                    // The whole bound table is saved, together with the query it was loaded from.
+                    input_clsData.SaveData((DataTable)DataSource, _SQLQuery);
+                }
+                finally
+                {
+                    _IsUpdateing = false;
+                }
 
 
                 if (input_AutoRefreshForce == true)

@@ -1,12 +1,13 @@
 /*
  * Stand-in for the Windows DLL entry points that the program calls through DllImport and that
  * Mono on Linux does not provide: Kernel32 CloseHandle, user32 CreateCaret, ShowCaret and
- * SetWindowLong. Mono's dllmap sends those calls here (win32compat.dll.config); GetWindowLong and
- * SetWindowPos stay with Mono's own libMonoSupportW.
+ * SetWindowLong, and gdi32 DeleteObject. Mono's dllmap sends those calls here
+ * (win32compat.dll.config); GetWindowLong and SetWindowPos stay with Mono's own libMonoSupportW.
  *
  * No Win32 handles or window styles exist under Mono's X11 WinForms, so these functions report
  * what Windows reports when it has nothing to act on: the handle is not closed, the custom caret is
- * not made (the text box keeps Mono's own caret) and the window style is left as it is.
+ * not made (the text box keeps Mono's own caret), the window style is left as it is and no GDI
+ * object is deleted.
  */
 #include <stdint.h>
 
@@ -33,6 +34,13 @@ BOOL CreateCaret(HWND window, HBITMAP bitmap, int32_t width, int32_t height)
 BOOL ShowCaret(HWND window)
 {
     (void)window;
+    return 0;
+}
+
+/* No GDI object handles exist here; nothing is deleted, so the result is FALSE. */
+BOOL DeleteObject(HANDLE object)
+{
+    (void)object;
     return 0;
 }
 

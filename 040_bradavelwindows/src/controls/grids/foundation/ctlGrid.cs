@@ -34,6 +34,11 @@ namespace bradavel.windows.controls.grids.foundation
         [System.Runtime.InteropServices.DllImport("User32.dll")]
         private static extern bool CreateCaret(System.IntPtr hWnd, System.IntPtr hBitmap, int nWidth, int nHeight);
 
+        [System.Runtime.InteropServices.DllImport("gdi32.dll")]
+        private static extern bool DeleteObject(System.IntPtr hObject);
+
+        private System.IntPtr private_CaretBitmap = System.IntPtr.Zero;
+
         public bool input_WithFullRowSelect = false;
 
         public bool input_WithGroupByBox = false;
@@ -651,7 +656,16 @@ namespace bradavel.windows.controls.grids.foundation
                                 graphics.FillRectangle(System.Drawing.Brushes.Yellow, p_textBox.GetPositionFromCharIndex(p_textBox.SelectionStart).X, p_textBox.GetPositionFromCharIndex(p_textBox.SelectionStart).Y, p_bitmap.Width, p_bitmap.Height);
                             }
 
-                            CreateCaret(p_textBox.Handle, p_bitmap.GetHbitmap(), p_bitmap.Height, p_bitmap.Width);
+                            System.IntPtr p_hBitmap = p_bitmap.GetHbitmap();
+                            CreateCaret(p_textBox.Handle, p_hBitmap, p_bitmap.Height, p_bitmap.Width);
+                            p_bitmap.Dispose();
+                            // The previous caret has been replaced, so its bitmap is no longer in use.
+                            if (private_CaretBitmap != System.IntPtr.Zero)
+                            {
+                                DeleteObject(private_CaretBitmap);
+                            }
+
+                            private_CaretBitmap = p_hBitmap;
                             // CreateCaret alone leaves a new caret hidden, so ShowCaret is needed
                             // for it to appear.
                             ShowCaret(p_textBox.Handle);
@@ -1015,6 +1029,16 @@ namespace bradavel.windows.controls.grids.foundation
             }
         }
 
+        private static string QuoteCsvValue(string _Value)
+        {
+            if (_Value.IndexOf(';') >= 0 || _Value.IndexOf('"') >= 0 || _Value.IndexOf('\r') >= 0 || _Value.IndexOf('\n') >= 0)
+            {
+                return "\"" + _Value.Replace("\"", "\"\"") + "\"";
+            }
+
+            return _Value;
+        }
+
         /// <summary>
         /// The type is compared without regard to case. Types other than CSV and WORD do nothing
         /// except reset the cursor.
@@ -1051,7 +1075,7 @@ namespace bradavel.windows.controls.grids.foundation
                             {
                                 // Cells are read by index in band column order. A null cell value
                                 // throws here.
-                                v_String = v_String + this.Selected.Rows[r].Cells[j].Value.ToString() + ";";
+                                v_String = v_String + QuoteCsvValue(this.Selected.Rows[r].Cells[j].Value.ToString()) + ";";
                             }
 
                             v_Stream.WriteLine(v_String.Substring(0, v_String.Length - 1));

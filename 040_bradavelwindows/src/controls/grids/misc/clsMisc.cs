@@ -148,9 +148,8 @@ namespace bradavel.windows.controls.grids.misc
 				lfrmHighlightEditor.Text = _clsLanguages.GetText("global.Enter", bradavel.foundation._Variables.static_LanguageNamespace, "Enter") + " " + _clsLanguages.GetText("global.Query", bradavel.foundation._Variables.static_LanguageNamespace, "Query");
 				lfrmHighlightEditor.input_CodeLanguage = bradavel.external.FastColoredTextBox.Language.SQL;
 				lfrmHighlightEditor.input_clsData = bradavel.data._Variables.current_clsData;
-				// The cell value is converted with ToString, so the cell must hold a non-null
-				// value before the button is clicked.
-				lfrmHighlightEditor.input_Text = _UltraGridCell.Value.ToString();
+				// The cell value is converted to a string; a null value gives an empty text.
+				lfrmHighlightEditor.input_Text = System.Convert.ToString(_UltraGridCell.Value);
 				lfrmHighlightEditor.input_DoCenterForm = true;
 				lfrmHighlightEditor.input_RegistryFormResize = true;
 				// An explicit parent form wins; for an MDI child its MDI parent is used so the
@@ -232,8 +231,8 @@ namespace bradavel.windows.controls.grids.misc
 			{
 				forms.frmHTMLEditor lfrmHTMLEditor = new forms.frmHTMLEditor();
 				lfrmHTMLEditor.Text = _clsLanguages.GetText("global.Enter", bradavel.foundation._Variables.static_LanguageNamespace, "Enter") + " HTML " + _clsLanguages.GetText("global.Text", bradavel.foundation._Variables.static_LanguageNamespace, "Text");
-				// The cell value must be non-null here, as with the SQL editor.
-				lfrmHTMLEditor.input_Text = _UltraGridCell.Value.ToString();
+				// A null cell value gives an empty text here, as with the SQL editor.
+				lfrmHTMLEditor.input_Text = System.Convert.ToString(_UltraGridCell.Value);
 				lfrmHTMLEditor.input_DoCenterForm = true;
 				lfrmHTMLEditor.input_RegistryFormResize = true;
 				// Same parent search as the SQL editor: the given form or its MDI parent first,
@@ -313,8 +312,8 @@ namespace bradavel.windows.controls.grids.misc
 			{
 				forms.frmTextEditor lfrmTextEditor = new forms.frmTextEditor();
 				lfrmTextEditor.Text = _clsLanguages.GetText("global.Enter", bradavel.foundation._Variables.static_LanguageNamespace, "Enter") + " " + _clsLanguages.GetText("global.Value", bradavel.foundation._Variables.static_LanguageNamespace, "Value");
-				// The cell value must be non-null here, as with the other editors.
-				lfrmTextEditor.input_Text = _UltraGridCell.Value.ToString();
+				// A null cell value gives an empty text here, as with the other editors.
+				lfrmTextEditor.input_Text = System.Convert.ToString(_UltraGridCell.Value);
 				lfrmTextEditor.input_DoCenterForm = true;
 				lfrmTextEditor.input_RegistryFormResize = true;
 

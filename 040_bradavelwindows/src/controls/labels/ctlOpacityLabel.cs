@@ -44,6 +44,12 @@ namespace bradavel.windows.controls.labels
             private_Form.BackColor = this.BackColor;
             // The cast needs this control to sit on a Form before its first paint; otherwise it
             // throws, or Owner is null and the handlers below fail.
+            if (private_Form.Owner != null)
+            {
+                private_Form.Owner.LocationChanged -= new EventHandler(Owner_LocationChanged);
+                private_Form.Owner.Resize -= new EventHandler(Owner_Resize);
+            }
+            private_Form.Load -= new EventHandler(Form_Load);
             private_Form.Owner = (Form)this.TopLevelControl;
             private_Form.Show();
             private_Form.Hide();
@@ -155,6 +161,11 @@ namespace bradavel.windows.controls.labels
             if (disposing && (components != null))
             {
                 components.Dispose();
+            }
+            if (disposing && private_Form.Owner != null)
+            {
+                private_Form.Owner.LocationChanged -= new EventHandler(Owner_LocationChanged);
+                private_Form.Owner.Resize -= new EventHandler(Owner_Resize);
             }
             base.Dispose(disposing);
         }

@@ -85,9 +85,9 @@ namespace bradavel.windows.controls.panels
 		protected override void OnResize(System.EventArgs e)
 		{
 			base.OnResize(e);
-            // The content origin is offset by the border width so children are not drawn beneath
+            // The display area is inset by the border width so children are not drawn beneath
             // the border.
-            this.SetDisplayRectLocation(BorderWidth, BorderWidth);
+            this.Padding = new Padding(BorderWidth);
 		}
 
 		#endregion

@@ -265,7 +265,7 @@ namespace bradavel.windows.controls.trees
         /// <summary>
         /// Set / Get the Private_AutoSelectOverride boolean value
         /// </summary>
-        private bool private_AutoSelectOverride = false;
+        private bool private_AutoSelectOverride = true;
 
         /// <summary>
         /// Set / Get the Private_AutoToolTipOverride boolean value
@@ -289,6 +289,11 @@ namespace bradavel.windows.controls.trees
         /// Set / Get the Private_CopyPasteNodes CtlTreeNode Object
         /// </summary>
         private ctlTreeNode private_CopyPasteNodes = new ctlTreeNode();
+
+        /// <summary>
+        /// Set / Get the Private_HasCopiedNodes boolean value
+        /// </summary>
+        private bool private_HasCopiedNodes = false;
 
         /// <summary>
         /// Set / Get the Private_DeletedNodesCollection
@@ -1343,6 +1348,21 @@ namespace bradavel.windows.controls.trees
         }
 
         /// <summary>
+        /// Check whether a node is the given ancestor node or lies below it.
+        /// </summary>
+        private static bool IsSameOrDescendant(UltraTreeNode _Node, UltraTreeNode _Ancestor)
+        {
+            for (UltraTreeNode current = _Node; current != null; current = current.Parent)
+            {
+                if (current == _Ancestor)
+                {
+                    return true;
+                }
+            }
+            return false;
+        }
+
+        /// <summary>
         /// Collect the data in the treeview.
         /// </summary>
         private void LoadTree()
@@ -1819,6 +1839,7 @@ namespace bradavel.windows.controls.trees
             // The selected subtree is cloned at copy time, so later edits to the tree do not
             // change what gets pasted.
             private_CopyPasteNodes = (ctlTreeNode) this.SelectedNode.Clone();
+            private_HasCopiedNodes = true;
         }
 
         /// <summary>
@@ -2481,9 +2502,9 @@ namespace bradavel.windows.controls.trees
                 }
                 if (this.input_ContextMenu_PasteNodes)
                 {
-                    // Paste is enabled only when the copied node has children, since the clipboard
+                    // Paste is enabled only after a node has been copied, since the clipboard
                     // starts as an empty new node.
-                    if (this.private_CopyPasteNodes.Nodes.Count != 0)
+                    if (this.private_HasCopiedNodes)
                     {
                         this.return_ToolStripMenuItem_PasteNodes.Enabled = true;
                     }
@@ -2743,8 +2764,8 @@ namespace bradavel.windows.controls.trees
                     dragRect.X = dragRect.X - (SystemInformation.DragSize.Width / 2);
                     dragRect.Y = dragRect.Y - (SystemInformation.DragSize.Height / 2);
                     
-                    // A drag starts only while the pointer is still inside that rectangle.
-                    if (dragRect.Contains(p))
+                    // A drag starts only once the pointer has left that rectangle.
+                    if (!dragRect.Contains(p))
                     {
                         this.DoDragDrop(this.SelectedNode, DragDropEffects.All);
                     }
@@ -2803,7 +2824,7 @@ namespace bradavel.windows.controls.trees
                             NodesPaste();
                         }
                     }
-                    else
+                    else if (!IsSameOrDescendant(private_DestinationNode, private_SourceNode))
                     {
                         if (MessageBox.Show(private_clsLanguages.GetText("ctlTreeViewOnline.DragDrop.MoveQuestion.Part1", bradavel.foundation._Variables.static_LanguageNamespace, "Are you sure you like to move node") + "\r\n'" + private_SourceNode.Text + "' " + private_clsLanguages.GetText("ctlTreeViewOnline.DragDrop.MoveQuestion.Part2", bradavel.foundation._Variables.static_LanguageNamespace, "to") + " '" + private_DestinationNode.Text + "' " + private_clsLanguages.GetText("ctlTreeViewOnline.DragDrop.MoveQuestion.Part3", bradavel.foundation._Variables.static_LanguageNamespace, "") + " ?", bradavel.foundation._Variables.static_Name, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) == DialogResult.Yes)
                         {

@@ -77,10 +77,19 @@ public partial class frmDetailTables : bradavel.windows.forms.foundation.frmStan
 			// stays. A stored value that is not an integer makes Convert.ToInt32 throw, and
 			// ShowError then reports it. The divider is restored in Shown rather than Load because
 			// the container has its final size by then.
-			if (this.private_clsSettings.GetSetting("string","bradavel.windows.forms.frmDetailTables.splitContainer_DetailTables.SplitterDistance").ToString() != "") { this.splitContainer_DetailTables.SplitterDistance = System.Convert.ToInt32(this.private_clsSettings.GetSetting("string", "bradavel.windows.forms.frmDetailTables.splitContainer_DetailTables.SplitterDistance").ToString()); }
+			try
+			{
+				if (this.private_clsSettings.GetSetting("string","bradavel.windows.forms.frmDetailTables.splitContainer_DetailTables.SplitterDistance").ToString() != "") { this.splitContainer_DetailTables.SplitterDistance = System.Convert.ToInt32(this.private_clsSettings.GetSetting("string", "bradavel.windows.forms.frmDetailTables.splitContainer_DetailTables.SplitterDistance").ToString()); }
+			}
+			catch (ArgumentOutOfRangeException)
+			{
+			}
+			catch (InvalidOperationException)
+			{
+			}
 
-			// This ends the wait state started in Load. If the splitter restore above throws,
-			// these lines are skipped.
+			// This ends the wait state started in Load. A stored distance that does not fit the
+			// container is ignored, so these lines still run.
 			this.WaitStop();
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default;
 

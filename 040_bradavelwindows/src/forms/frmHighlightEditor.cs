@@ -98,9 +98,9 @@ namespace bradavel.windows.forms
             try
             {
                 // This runs on every close, including the title-bar close box and both buttons,
-                // and it always stores the current editor text, whatever the buttons set before
-                // calling Close.
-                return_Text = ctlHighlightEditor_Code.Text;
+                // and it stores the current editor text unless the dialog was cancelled, in which
+                // case the original text is returned.
+                return_Text = (DialogResult == DialogResult.Cancel) ? input_Text : ctlHighlightEditor_Code.Text;
             }
             catch (System.Exception ex)
             {

@@ -91,7 +91,7 @@ namespace bradavel.windows.messaging
 
 
         /// <summary>
-        /// Remembers the last confirmed entry per description, e.g. description "Server" is stored
+        /// Remembers the last confirmed unmasked entry per description, e.g. description "Server" is stored
         /// under "GetInput.Server.DefaultInput". The stored value is offered only when the caller
         /// passes an empty default. Cancel returns "" and keeps the stored value, so callers get ""
         /// both on Cancel and on a confirmed empty entry.
@@ -123,7 +123,8 @@ namespace bradavel.windows.messaging
             if (frmInputObject.DialogResult == DialogResult.OK)
             {
                 // Store registry setting
-                privateSettings.SetSetting("string", "GetInput." + _DescriptionText + ".DefaultInput", frmInputObject.return_Text);
+                if (input_PasswordChar == "")
+                    privateSettings.SetSetting("string", "GetInput." + _DescriptionText + ".DefaultInput", frmInputObject.return_Text);
 
                 // Return
                 return frmInputObject.return_Text;
@@ -168,7 +169,8 @@ namespace bradavel.windows.messaging
             if (frmInputObject.DialogResult == DialogResult.OK)
             {
                 // Store registry setting
-                privateSettings.SetSetting("string", "GetInput." + _DescriptionText + ".DefaultInput", frmInputObject.return_Text);
+                if (input_PasswordChar == "")
+                    privateSettings.SetSetting("string", "GetInput." + _DescriptionText + ".DefaultInput", frmInputObject.return_Text);
 
                 // Return
                 return frmInputObject.return_Text;

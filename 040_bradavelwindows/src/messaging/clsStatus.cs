@@ -79,9 +79,8 @@ namespace bradavel.windows.messaging
                         this.private_frmOpacityLabel.Show();
                         this.private_frmOpacityLabel.Size = new Size(0, 0);
 
-                        // Only these five border styles get a position and size; any other style
-                        // keeps the overlay at 0,0 with zero size.
-                        if (this.input_Form.FormBorderStyle == FormBorderStyle.FixedDialog || this.input_Form.FormBorderStyle == FormBorderStyle.Sizable)
+                        // Every border style gets a position and size below.
+                        if (this.input_Form.FormBorderStyle == FormBorderStyle.FixedDialog || this.input_Form.FormBorderStyle == FormBorderStyle.Sizable || this.input_Form.FormBorderStyle == FormBorderStyle.FixedSingle || this.input_Form.FormBorderStyle == FormBorderStyle.Fixed3D)
                         {
                             if (this.input_Form.IsMdiChild == true)
                             {
@@ -167,7 +166,7 @@ namespace bradavel.windows.messaging
                         this.private_frmOpacityLabel.Show();
                         this.private_frmOpacityLabel.Size = new Size(0, 0);
 
-                        if (this.input_Form.FormBorderStyle == FormBorderStyle.FixedDialog || this.input_Form.FormBorderStyle == FormBorderStyle.Sizable)
+                        if (this.input_Form.FormBorderStyle == FormBorderStyle.FixedDialog || this.input_Form.FormBorderStyle == FormBorderStyle.Sizable || this.input_Form.FormBorderStyle == FormBorderStyle.FixedSingle || this.input_Form.FormBorderStyle == FormBorderStyle.Fixed3D)
                         {
                             if (this.input_Form.IsMdiChild == true)
                             {

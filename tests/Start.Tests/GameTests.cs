@@ -14,7 +14,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void J9_ThreeInARowWinsAndEndsTheGame()
+        public void ThreeInARowWinsAndEndsTheGame()
         {
             // Loaded as frmMain's Ctrl+Shift+G does.
             new bradavel.windows.@dynamic.clsDynamic().ShowForm(bradavel.foundation._Variables.static_ExecutablePath + "bradavel.games.dll", "bradavel.games.tictactoe", "frmTicTacToe", false);
@@ -29,7 +29,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void J9_FullBoardWithoutALineIsADraw()
+        public void FullBoardWithoutALineIsADraw()
         {
             using (frmTicTacToe _Game = new frmTicTacToe())
             {

@@ -154,7 +154,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void Step1_J1_MainReadsTheSettingsBesideTheExeAndShowsTheLogin()
+        public void Step1_MainReadsTheSettingsBesideTheExeAndShowsTheLogin()
         {
             // Shown sets the accept button, after Load filled the form.
             frmLogin login = Program.Open<frmLogin>(f => f.AcceptButton != null);
@@ -163,7 +163,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void Step2_J2_AnEmptyServerOrAWrongPasswordKeepsTheLoginTheRightOneShowsTheMainWindow()
+        public void Step2_AnEmptyServerOrAWrongPasswordKeepsTheLoginTheRightOneShowsTheMainWindow()
         {
             bool loggedIn = false;
             clsLogin.Loggedin += () => loggedIn = true;
@@ -190,7 +190,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void Step3_J3_ThePlugInsAreListedAndOneOpensAsAWindowOfTheMainWindow()
+        public void Step3_ThePlugInsAreListedAndOneOpensAsAWindowOfTheMainWindow()
         {
             frmMain main = Main;
             bradavel.windows.collections.PlugInInterfaceStandardItem exam = Exam;
@@ -204,7 +204,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void Step4_J4_AlignVerticalPutsTheWindowsSideBySide()
+        public void Step4_AlignVerticalPutsTheWindowsSideBySide()
         {
             frmMain main = Main;
             bradavel.windows.collections.PlugInInterfaceStandardItem exam = Exam;
@@ -217,7 +217,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void Step5_J5_SetLanguageToLoadsTheTextsOfThatCulture()
+        public void Step5_SetLanguageToLoadsTheTextsOfThatCulture()
         {
             frmMain main = Main;
             bradavel.languages.foundation.clsLanguages languages = new bradavel.languages.foundation.clsLanguages();
@@ -230,7 +230,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void Step6_J6_ChangeUserContextLogsInAgainAndTellsTheOpenWindows()
+        public void Step6_ChangeUserContextLogsInAgainAndTellsTheOpenWindows()
         {
             frmMain main = Main;
             bool switched = false;
@@ -244,7 +244,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void Step7_J7_ChatOpensTheChatWindowAndAMessageWaitsUnread()
+        public void Step7_ChatOpensTheChatWindowAndAMessageWaitsUnread()
         {
             frmMain main = Main;
             Click(main, "ToolStripMenuItem_Chat");
@@ -262,7 +262,7 @@ namespace Start.Tests
         }
 
         [Fact]
-        public void Step8_J8_ALockedUserFailsTheSessionCheckAndClosingLogsOff()
+        public void Step8_ALockedUserFailsTheSessionCheckAndClosingLogsOff()
         {
             frmMain main = Main;
             bradavel.users.data.clsUser user = bradavel.users.data._Variables.current_clsUser;

@@ -236,7 +236,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
 
     public class UltraExplorerBar : ScrollableControl, ISupportInitialize
     {
-        private const int HeaderHeight = 26, ItemHeight = 22, Gap = 8, Margin8 = 8;
+        private const int HeaderHeight = 26, ItemHeight = 22, Gap = 8, SideMargin = 8;
         private readonly AppearanceProperty appearance;
         private readonly ToolTip toolTip = new ToolTip();
         private readonly List<Tuple<Rectangle, UltraExplorerBarGroup, UltraExplorerBarItem>> parts = new List<Tuple<Rectangle, UltraExplorerBarGroup, UltraExplorerBarItem>>();
@@ -302,11 +302,11 @@ namespace Infragistics.Win.UltraWinExplorerBar
         {
             parts.Clear();
             int y = Gap;
-            int width = Math.Max(0, ClientSize.Width - 2 * Margin8);
+            int width = Math.Max(0, ClientSize.Width - 2 * SideMargin);
             foreach (UltraExplorerBarGroup g in Groups)
             {
                 int top = y;
-                Rectangle header = new Rectangle(Margin8, y, width, HeaderHeight);
+                Rectangle header = new Rectangle(SideMargin, y, width, HeaderHeight);
                 parts.Add(Tuple.Create(header, g, (UltraExplorerBarItem)null));
                 y += HeaderHeight;
                 if (g.Expanded)
@@ -315,7 +315,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
                     int indent = ItemSettings.Indent >= 0 ? ItemSettings.Indent : 8;
                     foreach (UltraExplorerBarItem i in g.Items)
                     {
-                        parts.Add(Tuple.Create(new Rectangle(Margin8 + indent, y, Math.Max(0, width - indent - 4), ItemHeight), g, i));
+                        parts.Add(Tuple.Create(new Rectangle(SideMargin + indent, y, Math.Max(0, width - indent - 4), ItemHeight), g, i));
                         y += ItemHeight;
                     }
                     y += 4;

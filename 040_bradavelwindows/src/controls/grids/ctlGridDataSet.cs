@@ -296,11 +296,20 @@ namespace bradavel.windows.controls.grids
                         if (this.input_WithDataMerge && dataView1.Count != 0 && this.DataSource is DataSet)
                         {
                             // An empty filtered view skips the merge and rebinds to the view
-                            // instead. Note that the merge below copies every table in full; the
-                            // filter does not limit it.
+                            // instead. The first table is merged with only the rows that pass
+                            // the filter; the other tables are merged in full.
                             foreach (object dataTable2 in this.input_DataSet.Tables)
                             {
                                 DataTable dataTable1 = (DataTable)dataTable2;
+                                if (dataTable1 == dataView1.Table)
+                                {
+                                    dataTable1 = dataTable1.Clone();
+                                    foreach (DataRowView dataRowView1 in dataView1)
+                                    {
+                                        dataTable1.ImportRow(dataRowView1.Row);
+                                    }
+                                }
+
                                 if (dataTable1.PrimaryKey == null || dataTable1.PrimaryKey.Length == 0)
                                 {
                                     // Merge matches rows by primary key. Without one, rows would
@@ -337,7 +346,7 @@ namespace bradavel.windows.controls.grids
                     if (this.DataSource != null)
                     {
                         // Set DataSource with other DataSource than Default
-                        if (this.input_WithDataMerge && this.input_DataSet != null)
+                        if (this.input_WithDataMerge && this.input_DataSet != null && this.DataSource is DataSet)
                         {
                             foreach (object dataTable2 in this.input_DataSet.Tables)
                             {

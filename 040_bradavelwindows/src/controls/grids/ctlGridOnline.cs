@@ -747,8 +747,14 @@ namespace bradavel.windows.controls.grids
             if (input_SQLQuery == "")
             {
                 _IsUpdateing = true;
-                input_clsData.SaveData(_ID, _Value, _Column, _Database, _Schema, _Table);
-                _IsUpdateing = false;
+                try
+                {
+                    input_clsData.SaveData(_ID, _Value, _Column, _Database, _Schema, _Table);
+                }
+                finally
+                {
+                    _IsUpdateing = false;
+                }
             }
         }
 

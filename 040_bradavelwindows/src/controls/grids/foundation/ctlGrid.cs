@@ -556,9 +556,8 @@ namespace bradavel.windows.controls.grids.foundation
             {
                 bradavel.windows.forms.frmTextEditor p_frmTextEditor = new bradavel.windows.forms.frmTextEditor();
                 p_frmTextEditor.Text = private_clsLanguages.GetText("global.Enter", bradavel.foundation._Variables.static_LanguageNamespace, "Enter") + " " + private_clsLanguages.GetText("global.Value", bradavel.foundation._Variables.static_LanguageNamespace, "Value");
-                // A null cell value would throw here, so a cell with a button needs a non-null
-                // value before the button is clicked.
-                p_frmTextEditor.input_Text = e.Cell.Value.ToString();
+                // A null cell value gives an empty text.
+                p_frmTextEditor.input_Text = System.Convert.ToString(e.Cell.Value);
                 if (this.Parent != null)
                 {
                     // The owning form is searched up to three levels above the grid. A cast to

@@ -157,9 +157,13 @@ namespace bradavel.languages.forms {
                 // settings
                 if( ( ( string ) this . private_clsSettings . GetSetting( "string" , this . GetType() . FullName + "." + this . Name + ".splitContainer_Languages.SplitterDistance" ) ) . ToString() != "" ) {
                     // This runs before private_IsLoaded is set, so the SplitterMoved raised by
-                    // restoring the value does not store it again. The stored string must hold a
-                    // whole number.
-                    this . splitContainer_Languages . SplitterDistance = Convert . ToInt32( ( ( string ) this . private_clsSettings . GetSetting( "string" , this . GetType() . FullName + "." + this . Name + ".splitContainer_Languages.SplitterDistance" ) ) . ToString() );
+                    // restoring the value does not store it again. A stored value that is not a
+                    // whole number or does not fit the container is ignored.
+                    try {
+                        this . splitContainer_Languages . SplitterDistance = Convert . ToInt32( ( ( string ) this . private_clsSettings . GetSetting( "string" , this . GetType() . FullName + "." + this . Name + ".splitContainer_Languages.SplitterDistance" ) ) . ToString() );
+                    }
+                    catch( Exception ) {
+                    }
                 }// if_settings
 
                 // wait
@@ -258,8 +262,9 @@ namespace bradavel.languages.forms {
             try {
                 // This is the form's Save button (see SetTexts). It writes to the path in the box
                 // whether or not anything changed. Save_DataSet shows its own errors and does not
-                // rethrow, so the steps below still run.
+                // rethrow; unsaved changes that it could not write keep the form open.
                 this . Save_DataSet( this . ctlTextBox_PathFile . Text );
+                if( this . private_HasChanges ) { return; }
 
                 // create an instance of the clsStart class
                 clsStart uclsStart = new clsStart();
@@ -295,9 +300,10 @@ namespace bradavel.languages.forms {
                 // unsaved edits, and it saves to private_PathFile, the loaded file, not to
                 // whatever the path box holds now.
                 if( this . private_HasChanges && this . private_PathFile != "" ) {
-                    // Answering No drops the edits; the form closes either way.
+                    // Answering No drops the edits; a failed save keeps the form open.
                     if( MessageBox.Show( this . private_clsLanguages . GetText( "frmStart.ctlTextBox_PathFile_TextChanged.private_HasChanges" , _Variables . static_LanguageNamespace , "Would you like to save the changes in current language file ?" ) + Environment.NewLine + this . private_PathFile , bradavel . foundation . _Variables . static_Product , MessageBoxButtons.YesNo , MessageBoxIcon.Question , MessageBoxDefaultButton.Button1 ) == System.Windows.Forms.DialogResult.Yes ) {
                         this . Save_DataSet( this . private_PathFile );
+                        if( this . private_HasChanges ) { return; }
                     }
                 }
 

@@ -126,7 +126,15 @@ namespace bradavel.layout.forms
                 }
                 if (private_clsSettings.GetSetting("string", this.GetType().FullName + "." + this.Name + ".splitContainer_Languages.SplitterDistance").ToString() != "")
                 {
-                    this.splitContainer_Languages.SplitterDistance = Convert.ToInt32(private_clsSettings.GetSetting("string", this.GetType().FullName + "." + this.Name + ".splitContainer_Languages.SplitterDistance").ToString());
+                    // A stored value that is not a whole number or does not fit the container is
+                    // ignored.
+                    try
+                    {
+                        this.splitContainer_Languages.SplitterDistance = Convert.ToInt32(private_clsSettings.GetSetting("string", this.GetType().FullName + "." + this.Name + ".splitContainer_Languages.SplitterDistance").ToString());
+                    }
+                    catch (Exception)
+                    {
+                    }
                 }
 
                 base.WaitStop();

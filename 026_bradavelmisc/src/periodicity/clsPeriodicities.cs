@@ -4,6 +4,7 @@ using bradavel.misc.enums;
 using bradavel.foundation.datetime;
 using System.Reflection;
 using System.Data;
+using System.Globalization;
 using System.IO;
 using bradavel.foundation;
 
@@ -850,11 +851,10 @@ namespace bradavel.misc.periodicity
                         // The filtered view must now hold a row, or [0] throws. The DatPer text is
                         // parsed with the YYYYMMDD pattern.
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        // The time of day goes through ToLongTimeString and TimeSpan.Parse. This
-                        // drops milliseconds and depends on the current culture's time format. The
-                        // recursion repeats the lookup until the result falls within the
-                        // tolerance.
-                        return GetNext_day(tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString())), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
+                        // The time of day goes through an invariant "HH:mm:ss" text and
+                        // TimeSpan.Parse, which drops milliseconds. The recursion repeats the
+                        // lookup until the result falls within the tolerance.
+                        return GetNext_day(tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture))), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
                     }
 
                     // Schedule every _Series days at _Offset time
@@ -932,7 +932,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                         // The hour offset is added on top of the last run's time of day. For
                         // example, a 08:00 last run with offset 2 gives 10:00 on the chosen day.
                         return GetNext_day(tmpDate.AddHours(_Offset), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
@@ -1022,7 +1022,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        return GetNext_day(tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString())), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
+                        return GetNext_day(tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture))), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
                     }
 
                     // Schedule every _Series days at _Offset time
@@ -1085,7 +1085,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                         return GetNext_day(tmpDate.AddHours(_Offset), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
                     }
                 }
@@ -1153,7 +1153,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        return GetNext_day(tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString())), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
+                        return GetNext_day(tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture))), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
                     }
 
                     // Schedule every _Series days at _Offset time
@@ -1214,7 +1214,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                         return GetNext_day(tmpDate.AddHours(_Offset), _Frequency, _Series, _Offset, _OffsetFrequency, _DayFrequency, _Weekdays, _OnlyWorkdays, _OnlyWhenPreviousDayIsWorkday);
                     }
                 }
@@ -1387,7 +1387,7 @@ namespace bradavel.misc.periodicity
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
                         // Returned directly, with no check against now, so with RunMissedDates on
                         // the result may be in the past.
-                        return tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        return tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                     }
 
                     // Schedule every _Series days at _Offset time
@@ -1453,7 +1453,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                         return tmpDate.AddHours(_Offset);
                     }
                 }
@@ -1512,7 +1512,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        return tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        return tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                     }
 
                     // Schedule every _Series days at _Offset time
@@ -1566,7 +1566,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                         return tmpDate.AddHours(_Offset);
                     }
                 }
@@ -1625,7 +1625,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        return tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        return tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                     }
 
                     // Schedule every _Series days at _Offset time
@@ -1679,7 +1679,7 @@ namespace bradavel.misc.periodicity
                         this.private_CalendarDataView.RowFilter = "ID = " + tmpID;
 
                         DateTime tmpDate = new clsDateTime().GetDateTimeFromDateFormated("YYYYMMDD", this.private_CalendarDataView[0]["DatPer"].ToString());
-                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToLongTimeString()));
+                        tmpDate = tmpDate.Add(TimeSpan.Parse(_LastSchedule.ToString("HH:mm:ss", CultureInfo.InvariantCulture)));
                         return tmpDate.AddHours(_Offset);
                     }
                 }

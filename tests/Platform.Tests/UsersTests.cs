@@ -1,6 +1,8 @@
 using System;
 using System.Data;
+using System.Globalization;
 using System.Linq;
+using System.Threading;
 using System.Windows.Forms;
 using bradavel.data;
 using bradavel.users.data;
@@ -144,6 +146,19 @@ namespace Platform.Tests
             }
             new clsUsers(data).DeleteUser(new clsUser(ref data, name).UserID);
             data.ExecuteQuery("DELETE FROM [_BRADAVEL].[_user].[Groups] WHERE [Group] = '" + group + "'");
+        }
+
+        [Fact]
+        public void LoginHours_AUserWithinTheHoursMayLogInUnderATwelveHourClock()
+        {
+            clsData data = Connect();
+            int id = new clsUsers(data).CreateUser(NewName("user"), false, "pw", false, "", null).UserID;
+            data.ExecuteQuery("INSERT INTO [_BRADAVEL].[_user].[Settings] ([FK_User], [Key], [Value]) SELECT " + id + ", 'LoginHours', '00:00-23:59'");
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
+            try { Assert.True(new clsUser(ref data, id).CheckLoginHoursDays()); }
+            finally { Thread.CurrentThread.CurrentCulture = culture; }
+            new clsUsers(data).DeleteUser(id);
         }
     }
 }

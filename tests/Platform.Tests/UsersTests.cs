@@ -160,5 +160,18 @@ namespace Platform.Tests
             finally { Thread.CurrentThread.CurrentCulture = culture; }
             new clsUsers(data).DeleteUser(id);
         }
+
+        [Fact]
+        public void SetUserPassword_AUserLoggedInWithAPasswordKeepsTheAccountAfterChangingIt()
+        {
+            clsData data = Connect();
+            string name = NewName("user");
+            new clsUsers(data).CreateUser(name, false, "pw", false, "", null);
+            clsUser user = new clsUser(ref data, name, "pw");
+            int id = user.UserID;
+            user.SetUserPassword("secret");
+            Assert.Equal(id, user.UserID);
+            new clsUsers(data).DeleteUser(id);
+        }
     }
 }

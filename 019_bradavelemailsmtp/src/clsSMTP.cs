@@ -58,7 +58,7 @@ namespace bradavel.email.smtp
             }
             if (_Cc != "")
             {
-                string[] CcList = _Cc.Split(separator1);
+                string[] CcList = _Cc.Split(separator1, StringSplitOptions.RemoveEmptyEntries);
                 foreach (string arrayCc in CcList)
                 {
                     msg.CC.Add(arrayCc);
@@ -66,7 +66,7 @@ namespace bradavel.email.smtp
             }
             if (_Bcc != "")
             {
-                string[] BccList = _Bcc.Split(separator1);
+                string[] BccList = _Bcc.Split(separator1, StringSplitOptions.RemoveEmptyEntries);
                 foreach (string arrayBcc in BccList)
                 {
                     msg.Bcc.Add(arrayBcc);

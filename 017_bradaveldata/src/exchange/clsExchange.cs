@@ -116,7 +116,7 @@ namespace bradavel.data.exchange
       if (_DelimitedType == clsEnums.FileDelimitedTypes.Fixed)
       {
         Hashtable loStrings = new Hashtable();
-        Hashtable loColumns = new Hashtable();
+        System.Collections.Specialized.OrderedDictionary loColumns = new System.Collections.Specialized.OrderedDictionary();
         Hashtable loColumnWidth = new Hashtable();
         // Fixed-width columns are padded with spaces.
         Char lcFill = Convert.ToChar(" ");

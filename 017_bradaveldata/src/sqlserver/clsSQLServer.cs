@@ -550,6 +550,20 @@ namespace bradavel.data.sqlserver
                 if (!_Tables.Contains(_DataTable)) { _Tables.Add(_DataTable); }
             }
 
+            // Deleted rows go first, the tables in reverse order, so that a child row is deleted
+            // before the parent row its foreign key points to.
+            for (int _Index = _Tables.Count - 1; _Index >= 0; _Index--)
+            {
+                DataRow[] _DeletedRows = _Tables[_Index].Select(null, null, DataViewRowState.Deleted);
+                if (_DeletedRows.Length == 0) { continue; }
+                string _Schema = _Tables[_Index].Namespace != "" ? _Tables[_Index].Namespace : "dbo";
+                SqlDataAdapter _SqlDataAdapter = new SqlDataAdapter(GetCommand("SELECT * FROM " + GetObjectName(_DataSet.DataSetName, _Schema, _Tables[_Index].TableName), null));
+                SqlCommandBuilder _SqlCommandBuilder = new SqlCommandBuilder(_SqlDataAdapter);
+                _SqlCommandBuilder.ConflictOption = ConflictOption.OverwriteChanges;
+                _SqlDataAdapter.DeleteCommand = _SqlCommandBuilder.GetDeleteCommand();
+                _SqlDataAdapter.Update(_DeletedRows);
+            }
+
             foreach (DataTable _DataTable in _Tables)
             {
                 string _Schema = _DataTable.Namespace != "" ? _DataTable.Namespace : "dbo";

@@ -1,3 +1,4 @@
+using System.Data;
 using bradavel.data;
 using bradavel.data.enums;
 using Xunit;
@@ -31,6 +32,32 @@ namespace Data.Tests
 
             Rows.SaveAndCheck(data, "SELECT * FROM [datatests].[dbo].[Items]");
             setup.ExecuteQuery("DROP DATABASE datatests");
+        }
+
+        [Fact]
+        public void DeletedParentAndChildRowsOfADataSetAreSaved()
+        {
+            clsData setup = Connect("mysql");
+            setup.ExecuteQuery("DROP DATABASE IF EXISTS datatestsset");
+            setup.ExecuteQuery("CREATE DATABASE datatestsset");
+
+            clsData data = Connect("datatestsset");
+            data.ExecuteQuery("CREATE TABLE [datatestsset].[dbo].[Parents] ([ID] INT PRIMARY KEY)");
+            data.ExecuteQuery("CREATE TABLE [datatestsset].[dbo].[Children] ([ID] INT PRIMARY KEY, [FK_Parent] INT NOT NULL, FOREIGN KEY ([FK_Parent]) REFERENCES [datatestsset].[dbo].[Parents] ([ID]))");
+            data.ExecuteQuery("INSERT INTO [datatestsset].[dbo].[Parents] ([ID]) VALUES (1), (2)");
+            data.ExecuteQuery("INSERT INTO [datatestsset].[dbo].[Children] ([ID], [FK_Parent]) VALUES (1, 1), (2, 2)");
+
+            // The data set is named after the database; deleting a parent deletes its children with it.
+            DataSet set = new DataSet("datatestsset");
+            set.Tables.Add(data.GetDataTable("SELECT * FROM [datatestsset].[dbo].[Parents]", "Parents", true));
+            set.Tables.Add(data.GetDataTable("SELECT * FROM [datatestsset].[dbo].[Children]", "Children", true));
+            set.Relations.Add(set.Tables["Parents"].Columns["ID"], set.Tables["Children"].Columns["FK_Parent"]);
+            set.Tables["Parents"].Rows[0].Delete();
+            data.SaveData(ref set);
+
+            Assert.Equal("2", data.GetValue("SELECT MIN([ID]) FROM [datatestsset].[dbo].[Parents]", 0, 0).ToString());
+            Assert.Equal("1", data.GetValue("SELECT COUNT(*) FROM [datatestsset].[dbo].[Children]", 0, 0).ToString());
+            setup.ExecuteQuery("DROP DATABASE datatestsset");
         }
     }
 }

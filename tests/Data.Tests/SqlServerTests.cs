@@ -1,3 +1,4 @@
+using System.Data;
 using bradavel.data;
 using bradavel.data.enums;
 using bradavel.dwh.loadtrail;
@@ -50,6 +51,33 @@ namespace Data.Tests
             Assert.Equal(2, id);
             Assert.Equal("loaded", data.GetValue("SELECT [Text] FROM " + table + " WHERE [ID] = " + id, 0, 0).ToString());
             data.ExecuteQuery("DROP TABLE " + table);
+        }
+
+        [Fact]
+        public void DeletedParentAndChildRowsOfADataSetAreSaved()
+        {
+            clsData data = Connect();
+            string parents = "[_BRADAVEL].[_sys].[DataTestsParents]";
+            string children = "[_BRADAVEL].[_sys].[DataTestsChildren]";
+            data.ExecuteQuery("DROP TABLE IF EXISTS " + children);
+            data.ExecuteQuery("DROP TABLE IF EXISTS " + parents);
+            data.ExecuteQuery("CREATE TABLE " + parents + " ([ID] INT PRIMARY KEY)");
+            data.ExecuteQuery("CREATE TABLE " + children + " ([ID] INT PRIMARY KEY, [FK_Parent] INT NOT NULL, FOREIGN KEY ([FK_Parent]) REFERENCES " + parents + " ([ID]))");
+            data.ExecuteQuery("INSERT INTO " + parents + " ([ID]) VALUES (1), (2)");
+            data.ExecuteQuery("INSERT INTO " + children + " ([ID], [FK_Parent]) VALUES (1, 1), (2, 2)");
+
+            // The data set is named after the database; deleting a parent deletes its children with it.
+            DataSet set = new DataSet("_BRADAVEL");
+            set.Tables.Add(data.GetDataTable("SELECT * FROM " + parents, "DataTestsParents", "_sys", true));
+            set.Tables.Add(data.GetDataTable("SELECT * FROM " + children, "DataTestsChildren", "_sys", true));
+            set.Relations.Add(set.Tables["DataTestsParents"].Columns["ID"], set.Tables["DataTestsChildren"].Columns["FK_Parent"]);
+            set.Tables["DataTestsParents"].Rows[0].Delete();
+            data.SaveData(ref set);
+
+            Assert.Equal("2", data.GetValue("SELECT MIN([ID]) FROM " + parents, 0, 0).ToString());
+            Assert.Equal("1", data.GetValue("SELECT COUNT(*) FROM " + children, 0, 0).ToString());
+            data.ExecuteQuery("DROP TABLE " + children);
+            data.ExecuteQuery("DROP TABLE " + parents);
         }
     }
 }

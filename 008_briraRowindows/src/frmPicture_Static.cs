@@ -149,7 +149,7 @@ namespace briraRo.windows
                 try
                 {
                     // The static language and login events are only hooked at runtime, not in the
-                    // designer; nothing shown unhooks them when the form closes.
+                    // designer; FormClosing unhooks them again.
                     if (bradavel.windows._Variables.static_IsRuntime == true)
                     {
                         clsLanguages.LanguageChanged += new clsLanguages.clsLanguages_LanguageChanged_EventHandler(clsLanguages_LanguageChanged);
@@ -199,6 +199,11 @@ namespace briraRo.windows
             {
                 try
                 {
+                    if (bradavel.windows._Variables.static_IsRuntime == true)
+                    {
+                        clsLanguages.LanguageChanged -= new clsLanguages.clsLanguages_LanguageChanged_EventHandler(clsLanguages_LanguageChanged);
+                        clsLogin.ContextSwitched -= new clsLogin.clsLogin_ContextSwitched_EventHandler(clsLogin_ContextSwitched);
+                    }
                 }
                 catch (Exception except)
                 {
@@ -402,7 +407,7 @@ namespace briraRo.windows
                 try
                 {
                     // Progress texts from clsPictures are forwarded to the wait display only while
-                    // Create runs; an exception in Create skips the unsubscribe.
+                    // Create runs; on an exception the catch unsubscribes.
                     clsPictures.GetState += new clsPictures.clsPictures_State_EventHandler(clsPictures_GetState);
                     // A copy of the displayed image is handed to Create, so the picture box keeps
                     // its own image.
@@ -424,6 +429,8 @@ namespace briraRo.windows
                 }
                 catch (Exception except)
                 {
+                    clsPictures.GetState -= new clsPictures.clsPictures_State_EventHandler(clsPictures_GetState);
+
                     BeginInvoke((MethodInvoker)delegate()
                     {
                         WaitStop();

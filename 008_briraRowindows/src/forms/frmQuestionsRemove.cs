@@ -221,12 +221,24 @@ namespace briraRo.windows.forms
 
                 if (ctlTextBox_Search.Text != "")
                 {
+                    // The row at the binding position of the grid cannot be hidden, so the first
+                    // matching row is made the current one before the others are hidden. With no
+                    // match the current row stays visible.
+                    foreach (DataGridViewRow loopDr in DataGridView_Questions.Rows)
+                    {
+                        if (loopDr.Cells["Value"].Value.ToString().Contains(ctlTextBox_Search.Text))
+                        {
+                            loopDr.Visible = true;
+                            DataGridView_Questions.CurrentCell = loopDr.Cells["Value"];
+                            break;
+                        }
+                    }
                     foreach (DataGridViewRow loopDr in DataGridView_Questions.Rows)
                     {
                         dr = loopDr;
                         // The match is a case-sensitive substring test. A row that is hidden keeps
                         // its tick and is still acted on when the user confirms.
-                        if (!dr.Cells["Value"].Value.ToString().Contains(ctlTextBox_Search.Text))
+                        if (!dr.Cells["Value"].Value.ToString().Contains(ctlTextBox_Search.Text) && dr != DataGridView_Questions.CurrentRow)
                         {
                             dr.Visible = false;
                         }

@@ -34,6 +34,17 @@ namespace briraRo.windows.controls
             private_ParentClassType = _ParentClass.GetType().FullName;
 
             // Removes thumbnails of the previous parent before new ones are loaded.
+            for (int i = Controls.Count - 1; i >= 0; i--)
+            {
+                PictureBox _OldPictureBox = Controls[i] as PictureBox;
+                if (_OldPictureBox != null && _OldPictureBox.Image != null)
+                {
+                    Image _OldImage = _OldPictureBox.Image;
+                    _OldPictureBox.Image = null;
+                    _OldImage.Dispose();
+                }
+                Controls[i].Dispose();
+            }
             Controls.Clear();
 
             clsVideo _clsVideo = null;

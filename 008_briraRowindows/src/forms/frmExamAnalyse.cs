@@ -334,6 +334,11 @@ namespace briraRo.windows.forms
         #region - Dispose -
         protected override void Dispose(bool disposing)
         {
+            if (disposing)
+            {
+                bradavel.languages.foundation.clsLanguages.LanguageChanged -= new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(clsLanguages_LanguageChanged);
+                bradavel.users.windows.login.clsLogin.ContextSwitched -= new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(clsLogin_ContextSwitched);
+            }
             if (disposing && (components != null))
             {
                 components.Dispose();

@@ -54,6 +54,7 @@ namespace briraRo.windows.forms
             this.Text = "frmVideo";
             this.Load += new System.EventHandler(this.frmVideo_Load);
             this.Shown += new System.EventHandler(this.frmVideo_Shown);
+            this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.frmVideo_FormClosing);
             this.Controls.SetChildIndex(this.pictureBox_Video, 0);
             ((System.ComponentModel.ISupportInitialize)(this.pictureBox_Video)).EndInit();
             this.ResumeLayout(false);

@@ -54,6 +54,7 @@ namespace briraRo.windows.forms
             this.Text = "frmHelpShow";
             this.Load += new System.EventHandler(this.frmHelpShow_Load);
             this.Shown += new System.EventHandler(this.frmHelpShow_Shown);
+            this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.frmHelpShow_FormClosing);
             this.Controls.SetChildIndex(this.FlowLayoutPanel_Helps, 0);
             this.ResumeLayout(false);
 

@@ -69,6 +69,22 @@ namespace briraRo.windows.forms
             }
         }
 
+        private void frmHelpShow_FormClosing(object sender, FormClosingEventArgs e)
+        {
+            try
+            {
+                if (bradavel.windows._Variables.static_IsRuntime)
+                {
+                    bradavel.languages.foundation.clsLanguages.LanguageChanged -= new bradavel.languages.foundation.clsLanguages.clsLanguages_LanguageChanged_EventHandler(this.clsLanguages_LanguageChanged);
+                    bradavel.users.windows.login.clsLogin.ContextSwitched -= new bradavel.users.windows.login.clsLogin.clsLogin_ContextSwitched_EventHandler(this.clsLogin_ContextSwitched);
+                }
+            }
+            catch (Exception ex)
+            {
+                bradavel.windows.messaging.clsMessaging.ShowError(ex, this);
+            }
+        }
+
         private void ctlButton_Right_Click(object sender, EventArgs e)
         {
             try

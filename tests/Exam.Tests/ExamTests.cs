@@ -133,12 +133,16 @@ namespace Exam.Tests
             single.Answers.First(a => !a.IsCorrect).IsSelected = true;
             Assert.False(single.IsAnsweredCorrect);
             single.Answers.First(a => a.IsCorrect).IsSelected = true;
+            Assert.False(single.IsAnsweredCorrect);
+            single.Answers.First(a => !a.IsCorrect).IsSelected = false;
             Assert.True(single.IsAnsweredCorrect);
 
             multiple.Answers.First(a => a.IsCorrect).IsSelected = true;
             Assert.False(multiple.IsAnsweredCorrect);
             multiple.Answers.Last(a => a.IsCorrect).IsSelected = true;
             Assert.True(multiple.IsAnsweredCorrect);
+            multiple.Answers.First(a => !a.IsCorrect).IsSelected = true;
+            Assert.False(multiple.IsAnsweredCorrect);
         }
 
         [Fact]

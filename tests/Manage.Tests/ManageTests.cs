@@ -123,6 +123,7 @@ namespace Manage.Tests
             int question = new clsQuestions(data).CreateQuestion(exam, "Question " + id, 1, "");
             new clsAnswers(data).CreateAnswer(question, "Right", 1, 1, "");
             new clsAnswers(data).CreateAnswer(question, "Wrong", 2, 0, "");
+            new clsChapters(data).AddQuestionToChapter(question, Insert("INSERT INTO [_BRADAVEL].[_exam].[Chapters] ([Chapter]) SELECT 'Chapter " + id + "'"));
 
             using (Form form = Start(new briraRo.exams.clsStart()))
             {
@@ -136,6 +137,7 @@ namespace Manage.Tests
                 Menu(form, group, 2, "Question " + id, "ToolStripMenuItem_Delete", Yes);
                 Assert.Empty(new clsExam(data, exam).Questions);
                 Assert.DoesNotContain(question, new clsQuestions(data).GetQuestionsOutbound("EXAM", exam).Select(q => q.Key));
+                Assert.Equal("0", data.GetValue("SELECT COUNT(*) FROM [_BRADAVEL].[_exam].[AssignQuestionsChapters] WHERE [FK_Question] = " + question, 0, 0).ToString());
                 Menu(form, group, 1, "Exam " + id, "ToolStripMenuItem_Delete", Yes);
                 Assert.False(new clsExams(data).Exists("Exam " + id));
             }

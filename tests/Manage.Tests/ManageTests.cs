@@ -144,6 +144,27 @@ namespace Manage.Tests
         }
 
         [Fact]
+        public void QuestionsAdd_TheSearchLeavesOnlyTheQuestionsWithTheTextVisible()
+        {
+            int group = NewGroup(), exam = NewExam(group);
+            clsQuestions questions = new clsQuestions(data);
+            questions.RemoveFromExam(questions.CreateQuestion(exam, "A question " + id, 1, ""), exam);
+            questions.RemoveFromExam(questions.CreateQuestion(exam, "Question " + id, 2, ""), exam);
+
+            using (Form form = Start(new briraRo.exams.clsStart()))
+            {
+                string[] shown = null;
+                Menu(form, group, 1, "Exam " + id, "ToolStripMenuItem_QuestionsAdd", f =>
+                {
+                    Find<TextBox>(f, "ctlTextBox_Search").Text = "Question " + id;
+                    shown = Find<DataGridView>(f, "DataGridView_Questions").Rows.Cast<DataGridViewRow>().Where(r => r.Visible).Select(r => r.Cells["Value"].Value.ToString()).ToArray();
+                    f.Close();
+                });
+                Assert.Equal(new[] { "Question " + id }, shown);
+            }
+        }
+
+        [Fact]
         public void Helps_TheHelpOfAnExamAQuestionAndAnAnswerIsEditedAndDeletedInTheWindow()
         {
             int group = NewGroup(), exam = NewExam(group);

@@ -186,7 +186,7 @@ INNER JOIN [_exam].[Groups] g ON g.[ID] = v.[ID]
 GO
 
 -- One row per exam session, logged question and answer of that question. An answer is correct when it was chosen
--- exactly if it is a correct one; a question when none of its correct answers was left out (the rule of
+-- exactly if it is a correct one; a question when each of its answers was so (the rule of
 -- clsQuestion.IsAnsweredCorrect); an exam is passed with at least CountAnswersToPass correct questions.
 CREATE VIEW [_log].[GetExamSessions] AS
 SELECT le.[SessionID], le.[FK_User] AS [UserID], e.[ID] AS [ExamID], e.[Exam], e.[Description] AS [ExamDescription],
@@ -197,15 +197,15 @@ SELECT le.[SessionID], le.[FK_User] AS [UserID], e.[ID] AS [ExamID], e.[Exam], e
                   WHERE lq2.[SessionID] = le.[SessionID]
                   AND NOT EXISTS (SELECT 1 FROM [_exam].[Answers] a2
                                   WHERE a2.[FK_Question] = lq2.[FK_Question]
-                                  AND a2.[IsCorrect] = 1 AND NOT EXISTS (SELECT 1 FROM [_log].[Answers] la
-                                                                          WHERE la.[SessionID] = le.[SessionID] AND la.[FK_Answer] = a2.[ID])))
+                                  AND a2.[IsCorrect] <> CASE WHEN EXISTS (SELECT 1 FROM [_log].[Answers] la
+                                                                          WHERE la.[SessionID] = le.[SessionID] AND la.[FK_Answer] = a2.[ID]) THEN 1 ELSE 0 END))
                  >= ISNULL(e.[CountAnswersToPass], 0) THEN 1 ELSE 0 END AS [ExamSuccess],
        q.[ID] AS [QuestionID], q.[Question], q.[Description] AS [QuestionDescription], q.[Order] AS [QuestionOrder], lq.[IsMarked],
        lq.[Start] AS [StartQuestion], lq.[End] AS [EndQuestion], DATEDIFF(SECOND, lq.[Start], lq.[End]) AS [QuestionRunTime],
        CASE WHEN NOT EXISTS (SELECT 1 FROM [_exam].[Answers] a2
                              WHERE a2.[FK_Question] = q.[ID]
-                             AND a2.[IsCorrect] = 1 AND NOT EXISTS (SELECT 1 FROM [_log].[Answers] la
-                                                                     WHERE la.[SessionID] = le.[SessionID] AND la.[FK_Answer] = a2.[ID]))
+                             AND a2.[IsCorrect] <> CASE WHEN EXISTS (SELECT 1 FROM [_log].[Answers] la
+                                                                     WHERE la.[SessionID] = le.[SessionID] AND la.[FK_Answer] = a2.[ID]) THEN 1 ELSE 0 END)
             THEN 1 ELSE 0 END AS [CorrectQuestion],
        a.[ID] AS [AnswerID], a.[Answer], a.[Description] AS [AnswerDescription], a.[Order] AS [AnswerOrder], a.[IsCorrect],
        CASE WHEN a.[IsCorrect] = CASE WHEN EXISTS (SELECT 1 FROM [_log].[Answers] la

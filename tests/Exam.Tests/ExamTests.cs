@@ -166,6 +166,8 @@ namespace Exam.Tests
             Assert.True(exam.Success);
             exam.SessionID = session(new[] { exam.Questions[0].Answers.First(a => !a.IsCorrect).ID });
             Assert.False(exam.Success);
+            exam.SessionID = session(new[] { exam.Questions[0].Answers.First(a => a.IsCorrect).ID, exam.Questions[0].Answers.First(a => !a.IsCorrect).ID });
+            Assert.False(exam.Success);
         }
     }
 }

@@ -80,7 +80,7 @@ namespace bradavel.windows.forms
         {
             try
             {
-                return_Text = WinFormHtmlEditor_Editor.BodyHtml;
+                return_Text = (DialogResult == System.Windows.Forms.DialogResult.Cancel) ? input_Text : WinFormHtmlEditor_Editor.BodyHtml;
             }
             catch (Exception a_ex)
             {

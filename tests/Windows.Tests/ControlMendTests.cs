@@ -1,0 +1,97 @@
+using System;
+using System.Drawing;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using bradavel.data;
+using bradavel.foundation.settings;
+using bradavel.windows.controls.trees;
+using bradavel.windows.controls.trees.foundation;
+using bradavel.windows.messaging;
+using Xunit;
+
+namespace Windows.Tests
+{
+    public class ControlMendTests
+    {
+        [Fact]
+        public void AMaskedInputIsReturnedButNotOfferedAsTheNextDefault()
+        {
+            const string key = "GetInput.Windows.Tests PIN.DefaultInput";
+            clsSettings settings = new clsSettings();
+            settings.SetSetting("string", key, "");
+            clsMessaging messaging = new clsMessaging { input_PasswordChar = "*" };
+            string typed = null;
+
+            GridTests.Answer(() => typed = messaging.GetInput("Windows.Tests PIN", ""), f =>
+            {
+                f.Controls.Find("ctlTextBox_Input", true).Single().Text = "1234";
+                ((IButtonControl)f.Controls.Find("ctlButton_Left", true).Single()).PerformClick();
+            });
+
+            Assert.Equal("1234", typed);
+            Assert.Equal("", settings.GetSetting("string", key).ToString());
+        }
+
+        [Fact]
+        public void ANodeDroppedOntoItsOwnChildKeepsItsParent()
+        {
+            clsData data = ValueListTests.Connect();
+            bradavel.data._Variables.current_clsData = data;
+            const string where = "FROM [_BRADAVEL].[_processing].[Processes] WHERE [Process] LIKE 'windows-tests%'";
+            data.ExecuteQuery("DELETE " + where);
+            data.ExecuteQuery("INSERT INTO [_BRADAVEL].[_processing].[Processes] ([Process], [Order]) VALUES ('windows-tests', 1)");
+            int id = Convert.ToInt32(data.GetValue("SELECT [ID] " + where, 0, 0));
+            data.ExecuteQuery("INSERT INTO [_BRADAVEL].[_processing].[Processes] ([FK_ID], [Process], [Order]) VALUES (" + id + ", 'windows-tests child', 1)");
+            try
+            {
+                using (Form form = new Form { Size = new Size(400, 400) })
+                {
+                    ctlTreeViewOnline tree = new ctlTreeViewOnline { Dock = DockStyle.Fill };
+                    form.Controls.Add(tree);
+                    form.Show();
+                    tree.input_clsData = data;
+                    tree.input_Database = "[_BRADAVEL]";
+                    tree.input_Schema = "[_processing]";
+                    tree.input_Table = "[Processes]";
+                    tree.input_Attribute_Name = "[Process]";
+                    tree.input_IsExpanded = true;
+                    tree.Load();
+                    Application.DoEvents();
+
+                    ctlTreeNode parent = tree.Nodes.Cast<ctlTreeNode>().Single(n => n.ID == id);
+                    ctlTreeNode child = (ctlTreeNode)parent.Nodes[0];
+                    typeof(ctlTreeViewOnline).GetField("private_SourcePoint", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(tree, At(tree, parent));
+                    Point drop = tree.PointToScreen(At(tree, child));
+                    DragEventArgs e = new DragEventArgs(new DataObject(parent), 0, drop.X, drop.Y, DragDropEffects.Move, DragDropEffects.Move);
+
+                    // A move question, if one comes, is answered with Yes.
+                    Timer timer = new Timer { Interval = 200 };
+                    timer.Tick += delegate
+                    {
+                        Form dialog = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible);
+                        if (dialog != null) dialog.DialogResult = DialogResult.Yes;
+                    };
+                    timer.Start();
+                    try { typeof(ctlTreeViewOnline).GetMethod("ctlTreeView_DragDrop", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tree, new object[] { tree, e }); }
+                    finally { timer.Dispose(); }
+                }
+
+                Assert.Equal("0", data.GetValue("SELECT ISNULL([FK_ID], 0) " + where + " AND [ID] = " + id, 0, 0).ToString());
+            }
+            finally
+            {
+                data.ExecuteQuery("DELETE " + where);
+            }
+        }
+
+        /// <summary>A point of the tree's client area that shows the node.</summary>
+        private static Point At(ctlTreeViewOnline tree, ctlTreeNode node)
+        {
+            for (int y = 1; y < tree.Height; y += 2)
+                for (int x = 1; x < tree.Width; x += 8)
+                    if (tree.GetNodeFromPoint(new Point(x, y)) == node) return new Point(x, y);
+            throw new Exception("node not shown: " + node.Text);
+        }
+    }
+}

@@ -36,7 +36,7 @@ INSERT INTO [_sys].[Settings] ([Key], [Value]) VALUES
     ('AutoTranslateSourceCulture', 'de-DE');
 GO
 
--- Reporting: the data type of the setting keys, the keys a report reads (031 clsReport), the export
+-- Reporting: the data type of the setting keys, the keys a report reads (bradavel.reporting.data clsReport), the export
 -- types the Export menu and the settings grid's list offer (the grid stores the [Key], which clsReport.Export reads;
 -- per culture: 'Default' after a login with no saved culture, the languages' cultures, and '' for the invariant
 -- culture of a run under LANG=C.UTF-8)

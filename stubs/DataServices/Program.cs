@@ -1,6 +1,6 @@
 // Stand-in for the data services that bradavel.data calls: the SOAP web services SQLServer and MySQL
-// (clients in 017 src/webservices/bradavel/_data) and the WCF service of the contract proxy.Idata
-// (client in 017 src/proxy, basicHttpBinding). Answers their calls on http://127.0.0.1:<port>/, any
+// (clients in bradavel.data/src/webservices/bradavel/_data) and the WCF service of the contract proxy.Idata
+// (client in bradavel.data/src/proxy, basicHttpBinding). Answers their calls on http://127.0.0.1:<port>/, any
 // path, by running the query on the server the call names (the SQL Server stand-in through SqlClient,
 // MariaDB through MySql.Data) and returning the rows the way those services do: a DataTable or
 // DataSet as schema and diffgram. Any error goes back as a SOAP fault.

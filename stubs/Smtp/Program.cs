@@ -1,4 +1,4 @@
-// Stand-in for the SMTP server that 019 bradavel.email.smtp.clsSMTP.SendMail sends to: accepts
+// Stand-in for the SMTP server that bradavel.email.smtp.clsSMTP.SendMail sends to: accepts
 // every mail on 127.0.0.1 and stores it, envelope lines first, as a .eml file in a folder, so a
 // test can read it back. Usage: Smtp <port> <folder>
 using System;

@@ -1,4 +1,4 @@
-// Stand-in for the eCall SMS/FAX web service (the SOAP service that 046 bradavel.references.ecall.eCall
+// Stand-in for the eCall SMS/FAX web service (the SOAP service that bradavel.references.ecall.eCall
 // calls): takes the SOAP calls on http://127.0.0.1:<port>/ of its one account briraro / ecall. A call
 // with another account, no recipient address or no message text is answered with the service's error
 // code and text as a SOAP fault (11001 PermissionDenied, 11102 AdrAdCMissing, 11200 MsgNoCharacters),

@@ -21,7 +21,7 @@ namespace Exam.Tests
     /// </summary>
     public class ExamTests
     {
-        /// <summary>The briraRo connection that the program opens after the login (001 clsBase).</summary>
+        /// <summary>The briraRo connection that the program opens after the login (briraRo clsBase).</summary>
         static clsData Connect()
         {
             clsData data = new clsData(clsEnums.ConnectionTypes.SQLServer, Environment.GetEnvironmentVariable("EXAM_TESTS_SQLSERVER") ?? "127.0.0.1,1433", "online-dorterex", "sa", "briraRo");

@@ -1,4 +1,4 @@
-// Stand-in for the Infragistics document namespaces: the report types that 011 names (a plain image and graphics surface, no renderer) and the Excel namespaces that code only imports.
+// Stand-in for the Infragistics document namespaces: the report types that Infragistics.Documents.Reports.XPS names (a plain image and graphics surface, no renderer) and the Excel namespaces that code only imports.
 namespace Infragistics.Documents.Reports.Graphics
 {
     /// <summary>An image placed in a report document; the stand-in holds the picture only.</summary>

@@ -12,7 +12,7 @@ using Xunit;
 
 namespace Windows.Tests
 {
-    public class ControlMendTests
+    public class ControlTests
     {
         [Fact]
         public void AMaskedInputIsReturnedButNotOfferedAsTheNextDefault()

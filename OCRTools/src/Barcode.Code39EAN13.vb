@@ -130,7 +130,7 @@ Partial Public NotInheritable Class Barcode
     ''' the stop character. Fewer than three characters throws on the index. When mChecksum is off,
     ''' both row checksums are zeroed and the row passes unchecked.
     ''' </summary>
-    Private Function Verify_CheckSum_CODE39(ByVal pRowStatisticBar As RowStatisticBar) As Boolean
+    Private Function Verify_CheckSum_CODE93(ByVal pRowStatisticBar As RowStatisticBar) As Boolean
         Dim vRowStatisticBar As RowStatisticBar = pRowStatisticBar
 
         With vRowStatisticBar

@@ -775,7 +775,7 @@ Partial Public NotInheritable Class Barcode
 
             ' A checksum failure overwrites the status left by a failed character with
             ' Invalid_CheckSum_Value.
-            Status_2 = Verify_CheckSum_CODE39(RS)                                      'Verify the code 93 checksums
+            Status_2 = Verify_CheckSum_CODE93(RS)                                      'Verify the code 93 checksums
             If Status_2 = False Then                                                    'If the check sums dont match then write out a failure
                 RS.StatusCode = StatusCodeTypes.Invalid_CheckSum_Value
                 Status_1 = False
@@ -805,7 +805,7 @@ Partial Public NotInheritable Class Barcode
     ''' <summary>
     ''' Looks up a character's nine modules in Code93_Values; the value is also its checksum weight.
     ''' The start/stop pattern is typed StartStopCharacter with checksum 0, as Verify_Start_Stop_CODE39
-    ''' and Verify_CheckSum_CODE39 expect. An unknown pattern keeps mErrorCharacter and returns False.
+    ''' and Verify_CheckSum_CODE93 expect. An unknown pattern keeps mErrorCharacter and returns False.
     ''' </summary>
     Private Function Process_Code93_Character(ByRef RSC As RowStatisticBar.Character) As Boolean
         Dim lValue As Integer = Array.IndexOf(Code93_Values, RSC.BinaryValues)

@@ -79,7 +79,8 @@ namespace bradavel.windows.messaging
                         this.private_frmOpacityLabel.Show();
                         this.private_frmOpacityLabel.Size = new Size(0, 0);
 
-                        // Every border style gets a position and size below.
+                        // Fixed dialog, sizable, fixed single and 3D borders get a position and size; any
+                        // other style keeps the overlay at 0,0 with zero size.
                         if (this.input_Form.FormBorderStyle == FormBorderStyle.FixedDialog || this.input_Form.FormBorderStyle == FormBorderStyle.Sizable || this.input_Form.FormBorderStyle == FormBorderStyle.FixedSingle || this.input_Form.FormBorderStyle == FormBorderStyle.Fixed3D)
                         {
                             if (this.input_Form.IsMdiChild == true)

@@ -390,6 +390,7 @@ Public NotInheritable Class Attributes
         CS.Matrix = SG.HashedOriginalMatrix(pElement.HashTableIndex)
 
         CS.GetHoles()
+        mHoles_Processed = False
 
         If CS.HoleCount = 0 Then Return True
 
@@ -737,8 +738,8 @@ Public NotInheritable Class Attributes
             If Not mHoles_Processed Then
                 CS.GetHoles()
                 mHoles_Processed = True
-                b = True
             End If
+            b = True
 
         Else : b = False : Return b
         End If

@@ -122,8 +122,8 @@ Public NotInheritable Class BMP
         Dim mWidth As Integer = pVector.Width
         Dim mHeight As Integer = pVector.Height
 
-        ' Negative dimensions give a 1x1 placeholder.
-        If mWidth < 0 OrElse mHeight < 0 Then Return New Bitmap(1, 1)
+        ' Zero or negative dimensions give a 1x1 placeholder.
+        If mWidth < 1 OrElse mHeight < 1 Then Return New Bitmap(1, 1)
 
         Dim mBitmap As New Bitmap(mWidth, mHeight)
 
@@ -293,7 +293,7 @@ Public NotInheritable Class BMP
             Else
                 Dim lRawBitmap As Bitmap = New Bitmap(pBitmapImageFile)
                 Dim lBitmap As Bitmap = ToStandardBitmap(lRawBitmap)
-                lRawBitmap.Dispose()
+                If lBitmap IsNot lRawBitmap Then lRawBitmap.Dispose()
                 Return lBitmap
             End If
 
@@ -378,8 +378,12 @@ Public NotInheritable Class BMP
             lDemoBitmap = New Bitmap(lWidth, lHeight, PixelFormat.Format32bppArgb)
             lGFXText = Graphics.FromImage(lDemoBitmap)
             ' Black text on a white background at the origin.
-            lGFXText.FillRectangle(New SolidBrush(Color.White), New Rectangle(0, 0, lWidth, lHeight))
-            lGFXText.DrawString(lText, lFont, New SolidBrush(Color.Black), 0, 0)
+            Using lWhiteBrush As New SolidBrush(Color.White), lBlackBrush As New SolidBrush(Color.Black)
+                lGFXText.FillRectangle(lWhiteBrush, New Rectangle(0, 0, lWidth, lHeight))
+                lGFXText.DrawString(lText, lFont, lBlackBrush, 0, 0)
+            End Using
+            lGFXText.Dispose()
+            lFont.Dispose()
 
             '6. Return bitmap
             Return lDemoBitmap

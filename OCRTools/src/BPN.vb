@@ -225,7 +225,7 @@ Public NotInheritable Class BPN
             pNodeCur.OutputError = vDiff * pNodeCur.NodeValue * (1 - pNodeCur.NodeValue)
             ' Adds half the squared difference. A difference of 0.2 adds 0.02.
             mNetworkError = mNetworkError + (0.5 * (UT.Square(vDiff)))
-            mTotalNetworkError = mTotalNetworkError + mNetworkError
+            mTotalNetworkError = mTotalNetworkError + (0.5 * (UT.Square(vDiff)))
 
         Next
 

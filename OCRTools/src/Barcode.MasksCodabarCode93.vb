@@ -168,10 +168,9 @@ Partial Public NotInheritable Class Barcode
                                         ' TrueRight 120 and a next bar with TrueLeft 130 give a
                                         ' width of 11.
                                         RSBI_First_Compare.Width = RSBI_Last_Compare.TrueLeft - RSBI_Last_Current.TrueRight + 1    'Set item width
-                                        ' TrueWidth takes the width of the current row's last bar,
-                                        ' while Width holds the gap. The vertical pass sets both
-                                        ' to the gap.
-                                        RSBI_First_Compare.TrueWidth = RSBI_Last_Current.Width                                      'Set item width
+                                        ' Both Width and TrueWidth hold the gap, as in the vertical
+                                        ' pass.
+                                        RSBI_First_Compare.TrueWidth = RSBI_First_Compare.Width                                     'Set item width
                                         RSB_Current.Items.Add(RSBI_First_Compare)                                                'Add item to barcode
                                         RSB_Current.Count += 1                                                                  'Increase item count
 
@@ -187,6 +186,7 @@ Partial Public NotInheritable Class Barcode
                                             If RSBI_Insert.Black = True Then RSB_Current.BarCount += 1             'Increase bar count
                                             RSB_Current.Count += 1                                                  'Increase item count
                                         Next i
+                                        RSBI_Last_Current = DirectCast(RSB_Current.Items(RSB_Current.Items.Count - 1), RowStatisticBar.Item)    'Get the new last row item of the current bar
 
                                         ' The emptied row stays in the list, marked deleted, until
                                         ' the removal loop at the end. The Deleted checks keep it
@@ -523,7 +523,7 @@ Partial Public NotInheritable Class Barcode
 
             ' Codabar uses A–D for both start and stop, so the first and last characters must both
             ' decode as StartCharacter. This check runs only when no character failed. The
-            ' returned value does not reflect the start and stop statuses set here.
+            ' returned value also reflects the start and stop statuses set here.
             If RS.StatusCode = StatusCodeTypes.No_Error AndAlso Me.mStartStopCodesRequired Then
 
                 RSC = DirectCast(RS.Characters(0), RowStatisticBar.Character)
@@ -538,6 +538,7 @@ Partial Public NotInheritable Class Barcode
                     End If
 
                 End If
+                If RS.StatusCode <> StatusCodeTypes.No_Error Then Status_1 = False
             End If
             Return Status_1                                                              'Return the status code.
 
@@ -654,10 +655,10 @@ Partial Public NotInheritable Class Barcode
                 If RS.BarcodeValue.Trim().Length > best_count Then
                     best_count = RS.BarcodeValue.Trim().Length
                 End If
-                ' Each failed attempt goes to LogStatusCode, always as Code93 even when
-                ' Code93Extended was requested. A successful attempt is not logged. After three
-                ' failures RS holds the offset-0 attempt.
-                LogStatusCode(RS, BarcodeTypes.Code93)
+                ' Each failed attempt goes to LogStatusCode with the requested barcode type. A
+                ' successful attempt is not logged. After three failures RS holds the offset-0
+                ' attempt.
+                LogStatusCode(RS, pBarcodeType)
             Next
 
             Return Status_1

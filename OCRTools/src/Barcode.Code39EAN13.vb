@@ -71,7 +71,7 @@ Partial Public NotInheritable Class Barcode
                     Case "101010010101" : .CharacterUnit = "%"c : .CheckSum = 44
                     Case "101001001011" : .CharacterUnit = "/"c : .CheckSum = 45
                     Case "100101001011" : .CharacterUnit = "+"c : .CheckSum = 46
-                    Case "101001001101" : .CharacterUnit = "*"c : .CharacterType = CharacterTypes.StartStopCharacter : .CheckSum = 0
+                    Case "100101101101" : .CharacterUnit = "*"c : .CharacterType = CharacterTypes.StartStopCharacter : .CheckSum = 0
                     Case Else
                         .StatusCode = StatusCodeTypes.Unable_To_Translate
                         .StatusMessage = Languages.Messages.msgBinarytoCharacterNotFound & .BinaryValues
@@ -374,7 +374,7 @@ Partial Public NotInheritable Class Barcode
                     Return False
                 End If
 
-                vOK2 = Verify_CheckSum_EAN13(RS)
+                vOK2 = Verify_CheckSum_EAN13(RS) AndAlso vOK2
                 Return vOK2
             End If
         Catch ex As Exception

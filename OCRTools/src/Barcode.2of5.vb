@@ -445,14 +445,14 @@ Partial Public NotInheritable Class Barcode
         If ubEvenIntensitySet(CType(RS.Items(1), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mBarSpaceInterLocking) = False Then Return False 'start "even set" wide
         If ubOddIntensitySet(CType(RS.Items(2), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mValidated) = False Then Return False 'start "odd set" narrow
         If ubEvenIntensitySet(CType(RS.Items(3), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mBarSpaceInterLocking) = False Then Return False 'start "even set" narrow
-        If ubEvenIntensitySet(CType(RS.Items(4), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mValidated) = False Then Return False 'start "odd set" narrow
+        If ubOddIntensitySet(CType(RS.Items(4), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mValidated) = False Then Return False 'start "odd set" narrow
         If ubEvenIntensitySet(CType(RS.Items(5), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mBarSpaceInterLocking) = False Then Return False 'start "even set" narrow
 
         'note from study: this check for undersize stop char IS very important
         'lets it read underranged barcodes!
         If ubOddIntensitySet(CType(RS.Items(mCount - 4), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mValidated) = False Then Return False 'stop "odd set" narrow
         If ubEvenIntensitySet(CType(RS.Items(mCount - 3), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mBarSpaceInterLocking) = False Then Return False 'stop "even set" narrow
-        If ubEvenIntensitySet(CType(RS.Items(mCount - 2), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mValidated) = False Then Return False 'stop "odd set" narrow
+        If ubOddIntensitySet(CType(RS.Items(mCount - 2), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mValidated) = False Then Return False 'stop "odd set" narrow
         If ubEvenIntensitySet(CType(RS.Items(mCount - 1), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mBarSpaceInterLocking) = False Then Return False 'stop "even set" narrow
         If ubOddIntensitySet(CType(RS.Items(mCount), RowStatisticBar.Item), msumOfpositions, wNarrowCount, mAverageItemWidth, mValidated) = False Then Return False 'stop "odd set" narrow
 

@@ -347,10 +347,10 @@ Partial Public NotInheritable Class Barcode
             Code128 = CType(mCode128.Item(RSC.CodeIndex), Code128)
             '   Нулиране на символа грешка.
 
-            If RSC.CharacterType = CharacterTypes.DataCharacter Then
+            If RSC.CharacterType = CharacterTypes.DataCharacter AndAlso RSC.StatusCode = StatusCodeTypes.Unable_To_Translate Then
 
-                ' Data characters always take this first branch. The branch below therefore only
-                ' sees checksum characters, and only when mDisplayChecksum is set.
+                ' Untranslatable data characters take this first branch. Other data characters,
+                ' and checksum characters when mDisplayChecksum is set, take the branch below.
                 If mErrorCharacter.ToString.Trim.Length > 0 Then
                     RSC.CharacterValue = mErrorCharacter.ToString.Trim
                 End If
@@ -696,7 +696,7 @@ Partial Public NotInheritable Class Barcode
 
                 '   Проверка за различна стойност.
 
-                If mDisplayChecksum AndAlso chkCheckSumValue <> RSC.CheckSum Then
+                If chkCheckSumValue <> RSC.CheckSum Then
 
                     '   Не проконвертира в случай, че нищо не съответства.
 

@@ -608,6 +608,8 @@ Partial Public NotInheritable Class Barcode
 
             ' BaseWidth is the midpoint between the narrowest and widest black bar. With LowWidth
             ' 2 and HighWidth 6 it is 2 + 4 / 2 = 4.
+            If LowWidth < 0 OrElse HighWidth < 0 Then Return False
+
             BaseWidth = GL.IntegerDivideRound(HighWidth - LowWidth, 2)
             BaseWidth = BaseWidth + LowWidth
 
@@ -635,9 +637,9 @@ Partial Public NotInheritable Class Barcode
 
             ' Calculates the number of bits to be added to the string
 
-            Dim BitValue As Integer = LowWidth \ Width
+            Dim BitValue As Integer = Width \ LowWidth
             ' A ratio above 1 has HighWidth added, which usually lifts it past the cap of 4. With
-            ' LowWidth 6 and Width 2 the ratio is 3, then 3 + HighWidth, then capped to 4.
+            ' LowWidth 2 and Width 6 the ratio is 3, then 3 + HighWidth, then capped to 4.
             If BitValue > 1 Then BitValue += HighWidth
 
             ' Gets the proper 1 or 0 to be added to the string.
@@ -653,7 +655,7 @@ Partial Public NotInheritable Class Barcode
             If BitValue > 4 Then BitValue = 4
 
             ' One bit is always written, so a ratio of 0 or 1 still gives a single bit. With
-            ' LowWidth 2 and Width 3 the ratio is 0 and the result is one bit.
+            ' LowWidth 2 and Width 3 the ratio is 1 and the result is one bit.
             S = S & V
 
             For I As Integer = 1 To BitValue - 1

@@ -21,7 +21,7 @@ Public Class Cereal
         ' This count only presizes the list. For example, 100 inputs, 2 hidden layers of 50 and 26
         ' outputs give 100 + 100 + 26 = 226.
         Dim vNodeCount As Integer = SN.TotalInputNodes + (SN.TotalHiddenLayers * SN.TotalHiddenNodesPerLayer) + SN.TotalOutputNodes
-        SN.Nodes.Clear()
+        If SN.Nodes IsNot Nothing Then SN.Nodes.Clear()
         SN.Nodes = New ArrayList(vNodeCount)
     End Sub
 
@@ -65,9 +65,12 @@ Public Class Cereal
     Public Sub SerializeNodes(ByVal pFileName As String)
         ' FileMode.Create overwrites any existing file of that name.
         Dim vStream As Stream = New FileStream(pFileName, FileMode.Create)
-        Dim vFormat As IFormatter = New BinaryFormatter
-        vFormat.Serialize(vStream, SN)
-        vStream.Close()
+        Try
+            Dim vFormat As IFormatter = New BinaryFormatter
+            vFormat.Serialize(vStream, SN)
+        Finally
+            vStream.Close()
+        End Try
     End Sub
 
     '*********************************************
@@ -78,12 +81,15 @@ Public Class Cereal
     ''' </summary>
     Public Sub DeSerializeNodes(ByVal pFileName As String)
         Dim vStream As Stream = New FileStream(pFileName, FileMode.Open)
-        Dim vFormat As IFormatter = New BinaryFormatter
-        ' The binder has to be set before Deserialize so that every type named in the file goes
-        ' through NodeBinder.
-        vFormat.Binder = New NodeBinder
-        SN = CType(vFormat.Deserialize(vStream), SerialNetwork)
-        vStream.Close()
+        Try
+            Dim vFormat As IFormatter = New BinaryFormatter
+            ' The binder has to be set before Deserialize so that every type named in the file goes
+            ' through NodeBinder.
+            vFormat.Binder = New NodeBinder
+            SN = CType(vFormat.Deserialize(vStream), SerialNetwork)
+        Finally
+            vStream.Close()
+        End Try
     End Sub
 
     ''' <summary>

@@ -642,7 +642,7 @@ Partial Public NotInheritable Class Characteristics
                 ' Rows are read from the corner while they start with a blank pixel. The widest
                 ' blank lead-in goes to maxstemcorner and the last such row to cnt.
                 If GetIndexPixelOriented(pOrientation, pMirror, i, j) = True Then Exit Do
-                Do While GetIndexPixelOriented(pOrientation, pMirror, i, j) = False
+                Do While (i < x) AndAlso GetIndexPixelOriented(pOrientation, pMirror, i, j) = False
                     lastcorner = i
                     cornercount += 1
                     i = i + 1

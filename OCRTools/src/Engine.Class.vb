@@ -91,6 +91,10 @@ Public NotInheritable Class Engine
 
         lMapItem = GetMapItem(pCodeValue)
 
+        If lMapItem.CodeValue <> pCodeValue Then
+            Throw New ArgumentException("Code value not found in map: " & pCodeValue.ToString(), "pCodeValue")
+        End If
+
         n = CType(NN.OutputNodeList(lMapItem.ID), ND)
 
         n.TargetDescription = "E"

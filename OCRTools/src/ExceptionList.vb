@@ -252,7 +252,7 @@ Partial Public NotInheritable Class ExceptionList
     End Function
 
     Public Function SerializeExceptions(ByVal pFileName As String) As Boolean
-        Dim mStream As System.IO.Stream
+        Dim mStream As System.IO.Stream = Nothing
         Dim mFormatter As IFormatter
 
         Try
@@ -264,11 +264,13 @@ Partial Public NotInheritable Class ExceptionList
             Return True
         Catch
             Return False
+        Finally
+            If mStream IsNot Nothing Then mStream.Close()
         End Try
     End Function
 
     Public Function DeSerializeExceptions(ByVal pFileName As String) As Boolean
-        Dim mStream As System.IO.Stream
+        Dim mStream As System.IO.Stream = Nothing
         Dim mFormatter As IFormatter
 
         Try
@@ -284,6 +286,8 @@ Partial Public NotInheritable Class ExceptionList
             Return True
         Catch
             Return False
+        Finally
+            If mStream IsNot Nothing Then mStream.Close()
         End Try
     End Function
 

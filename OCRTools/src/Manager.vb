@@ -272,8 +272,8 @@ Public NotInheritable Class DBG
           L.SubItems.Add(S.Y0.ToString)
           L.SubItems.Add(S.X1.ToString)
           L.SubItems.Add(S.Y1.ToString)
-          L.SubItems.Add(S.Width.ToString)
           L.SubItems.Add(S.Height.ToString)
+          L.SubItems.Add(S.Width.ToString)
           pList.Items.Add(L)
           vSeq += 1
         End If
@@ -287,8 +287,8 @@ Public NotInheritable Class DBG
             L.SubItems.Add(R.Y0.ToString)
             L.SubItems.Add(R.X1.ToString)
             L.SubItems.Add(R.Y1.ToString)
-            L.SubItems.Add(R.Width.ToString)
             L.SubItems.Add(R.Height.ToString)
+            L.SubItems.Add(R.Width.ToString)
             ' Without QuickVerify, recognised text is replaced by DBG_N_A.
             If Verify Then
               L.SubItems.Add(R.RowValue)
@@ -305,8 +305,8 @@ Public NotInheritable Class DBG
               L.SubItems.Add(W.Y0.ToString)
               L.SubItems.Add(W.X1.ToString)
               L.SubItems.Add(W.Y1.ToString)
-              L.SubItems.Add(W.Width.ToString)
               L.SubItems.Add(W.Height.ToString)
+              L.SubItems.Add(W.Width.ToString)
               If Verify Then
                 L.SubItems.Add(W.WordValue)
               Else
@@ -322,8 +322,8 @@ Public NotInheritable Class DBG
                 L.SubItems.Add(X.Y0.ToString)
                 L.SubItems.Add(X.X1.ToString)
                 L.SubItems.Add(X.Y1.ToString)
-                L.SubItems.Add(X.Width.ToString)
                 L.SubItems.Add(X.Height.ToString)
+                L.SubItems.Add(X.Width.ToString)
                 If Verify Then
                   ' Convert.ToChar throws OverflowException for codes outside 0..65535. The
                   ' exception is rewrapped below.
@@ -397,8 +397,8 @@ Public NotInheritable Class DBG
               L.SubItems.Add(X.Y0.ToString)
               L.SubItems.Add(X.X1.ToString)
               L.SubItems.Add(X.Y1.ToString)
-              L.SubItems.Add(X.Width.ToString)
               L.SubItems.Add(X.Height.ToString)
+              L.SubItems.Add(X.Width.ToString)
               pList.Items.Add(L)
             Next
           Next

@@ -28,6 +28,7 @@ Public NotInheritable Class Mapping
     Public Function GetMapItem(ByVal pCodeValue As Integer) As MapItem
 
         Dim i As Integer
+        mLength = MapList.Count
         For i = 0 To mLength - 1
             Dim iMap As MapItem = CType(MapList.Item(i), MapItem)
             If iMap.CodeValue = pCodeValue Then

@@ -46,10 +46,10 @@ Public NotInheritable Class MappingSerialize
 
         Try
 
-            Dim iStream As Stream = New FileStream(pFileName, FileMode.Open)
-            Dim iFormatter As IFormatter = New BinaryFormatter()
-            mMapping = CType(iFormatter.Deserialize(iStream), Mapping)
-            iStream.Close()
+            Using iStream As Stream = New FileStream(pFileName, FileMode.Open)
+                Dim iFormatter As IFormatter = New BinaryFormatter()
+                mMapping = CType(iFormatter.Deserialize(iStream), Mapping)
+            End Using
 
             Return mMapping
 
@@ -66,7 +66,7 @@ Public NotInheritable Class MappingSerialize
         Try
 
             ' Only open OCR style configuration files
-            If pFileName.EndsWith(".ite") Then
+            If pFileName.ToUpper.EndsWith(".OCR") Then
                 Dim iStream As Stream = New FileStream(pFileName, FileMode.Open)
                 Dim iFormatter As IFormatter = New BinaryFormatter()
                 Dim iLocalMapping As Mapping = CType(iFormatter.Deserialize(iStream), Mapping)

@@ -905,9 +905,9 @@ Public NotInheritable Class OCR
 
             ' After vectorization and segmentation mProgress is 25, so the bars share the
             ' remaining 75. For example, 40 bars gives 75 \ 40 = 1 per bar. With 100 bars the
-            ' result is 0 and is raised to 1. An empty BarList makes this division throw, which
-            ' ends the pass through the Catch below.
-            lProgressModulo = (100 - mProgress) \ SG.BarList.Count
+            ' result is 0 and is raised to 1. An empty BarList skips the division, so the pass
+            ' returns False and the sweep goes on to the next level.
+            If SG.BarList.Count > 0 Then lProgressModulo = (100 - mProgress) \ SG.BarList.Count
             If lProgressModulo <= 0 Then lProgressModulo = 1
             Dim I As Integer = 0
             Dim cBar As RowStatisticBar
@@ -1789,7 +1789,7 @@ Public NotInheritable Class OCR
             Return mErrorCharacter
         End Get
         Set(ByVal Value As Char)
-            If Char.Parse(Value.ToString) = Nothing Then mErrorCharacter = "?"c
+            If Char.Parse(Value.ToString) = Nothing Then Value = "?"c
             mErrorCharacter = Value
             BC.ErrorCharacter = Value
         End Set

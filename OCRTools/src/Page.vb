@@ -2480,15 +2480,15 @@ Partial Public NotInheritable Class Page
 
         Next
 
-        ' The original sections are discarded. The single new section shares the same
-        ' ArrayList instance as mPageList.RowList.
+        ' The original sections are discarded. The single new section holds its own copy
+        ' of mPageList.RowList.
         mSectionList.Clear()
 
         m_Section = New Page.Section(0)
         mSectionList.Add(m_Section)
-        m_Section.RowList = mPageList.RowList
 
         mPageList.RowList.Sort(New SectionRowSort(SectionRowSort.SortOrder.Y0))
+        m_Section.RowList = New ArrayList(mPageList.RowList)
 
 
     End Sub

@@ -199,10 +199,10 @@ Partial Public NotInheritable Class Page
                     _ElementX.TopHalf = False
                     _ElementX.BottomHalf = False
 
-                    ' The half span runs between the bands that exist but is added to Y0.
-                    ' Example: Y0 100, i_A 104 and i_B 126 give 100 + 23 \ 2 = 111, so an
-                    ' element starting at 111 is in neither half.
-                    i_Halfway = Me.Y0 + (((i_B - i_A) + 1) \ 2)
+                    ' The half span runs between the bands that exist and is added to i_A.
+                    ' Example: i_A 104 and i_B 126 give 104 + 23 \ 2 = 115, so an
+                    ' element starting at 115 is in neither half.
+                    i_Halfway = i_A + (((i_B - i_A) + 1) \ 2)
                     If _ElementX.Y0 < i_Halfway Then _ElementX.TopHalf = True
                     If _ElementX.Y0 > i_Halfway Then _ElementX.BottomHalf = True
 

@@ -65,29 +65,30 @@ Public NotInheritable Class Picture
             If pFileName.Length > 0 AndAlso System.IO.File.Exists(pFileName) Then
                 ' An empty path or missing file returns without changing the display. A
                 ' Nothing path throws and is rethrown below.
-                Dim fs As New System.IO.FileStream(pFileName, IO.FileMode.Open, IO.FileAccess.Read)
+                Using fs As New System.IO.FileStream(pFileName, IO.FileMode.Open, IO.FileAccess.Read)
 
-                ' AutoSize keeps the box the size of the image, so mouse coordinates are
-                ' pixels of the displayed bitmap.
-                If mPictureBox.SizeMode <> PictureBoxSizeMode.AutoSize Then
-                    mPictureBox.SizeMode = PictureBoxSizeMode.AutoSize
-                End If
+                    ' AutoSize keeps the box the size of the image, so mouse coordinates are
+                    ' pixels of the displayed bitmap.
+                    If mPictureBox.SizeMode <> PictureBoxSizeMode.AutoSize Then
+                        mPictureBox.SizeMode = PictureBoxSizeMode.AutoSize
+                    End If
 
-                'load the image
-                mPictureBox.Image = Image.FromStream(fs)
+                    'load the image
+                    Dim loaded As Image = Image.FromStream(fs)
+                    mPictureBox.Image = loaded
 
-                fs.Close()
+                    ' The path is kept in Tag so the Tag property can read it back.
+                    mPictureBox.Tag = pFileName
 
-                ' The path is kept in Tag so the Tag property can read it back.
-                mPictureBox.Tag = pFileName
+                    ' Original and current start as the same bitmap, so no scaling applies until a
+                    ' resize.
+                    mOriginalBitmap = New Bitmap(mPictureBox.Image)
 
-                ' Original and current start as the same bitmap, so no scaling applies until a
-                ' resize.
-                mOriginalBitmap = New Bitmap(mPictureBox.Image)
+                    mCurrentBitmap = mOriginalBitmap
 
-                mCurrentBitmap = mOriginalBitmap
-
-                mPictureBox.Image = CType(mCurrentBitmap, Image)
+                    mPictureBox.Image = CType(mCurrentBitmap, Image)
+                    loaded.Dispose()
+                End Using
                 mPictureBox.Refresh()
 
             End If
@@ -148,6 +149,8 @@ Public NotInheritable Class Picture
         If m_NewY < m_OldY Then
             m_OldY = m_NewY
         End If
+        m_NewX = m_OldX + m_OldWidth
+        m_NewY = m_OldY + m_OldHeight
 
         'calculate scaling ratios
         m_ScaleWidth = 1 ' use 1 as default
@@ -337,10 +340,8 @@ Public NotInheritable Class Picture
                 Return mOriginalBitmap
             End If
 
-            If mOriginalBitmap.Width < mOriginalBitmap.Height Then
-                ' Integer division truncates the target height.
-                y = pWidth * mOriginalBitmap.Height \ mOriginalBitmap.Width
-            End If
+            ' Integer division truncates the target height.
+            y = pWidth * mOriginalBitmap.Height \ mOriginalBitmap.Width
 
             Dim resize As Size
             ' While the computed size overshoots, each pass shrinks the opposite target by one

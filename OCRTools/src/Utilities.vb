@@ -44,8 +44,7 @@ Public Class Utilities
         Do : lValue = R.RandomRange(pLow, pHigh) : Loop Until lValue <> pPrevious
 
         If pLow < 0 Then
-            lValue = R.RandomRange(1, 2)
-            If lValue = 1 Then lValue *= -1
+            If R.RandomRange(1, 2) = 1 Then lValue *= -1
         End If
 
         Return lValue

@@ -274,6 +274,7 @@ Partial Public NotInheritable Class Barcode
                                     If RSBI_Insert.Black = True Then RSB_Current.BarCount += 1                      'Increase bar count
                                     RSB_Current.Count += 1                                                          'Increase item count
                                 Next i
+                                RSBI_Last_Current = DirectCast(RSB_Current.Items(RSB_Current.Items.Count - 1), RowStatisticBar.Item)    'Get the new last row item of the current bar
 
                                 RSB_Search.BarCount = 0                                                             'Set deleted row bar count to 0
                                 RSB_Search.Count = 0                                                                'Set deleted row item count

@@ -63,13 +63,13 @@ Partial Public NotInheritable Class Page
             If X0 = X1 Then
                 Me.Width = 1
             Else
-                Me.Width = (X1 - X0) + 1
+                Me.Width = Math.Abs(X1 - X0) + 1
             End If
 
             If Y0 = Y1 Then
                 Me.Height = 1
             Else
-                Me.Height = (Y1 - Y0) + 1
+                Me.Height = Math.Abs(Y1 - Y0) + 1
             End If
 
             If (Width < 0) Then

@@ -26,10 +26,10 @@ Public NotInheritable Class MappingSerialize
 
             ' Binary serialization
             If pFileName.ToUpper.EndsWith(".OCR") Then
-                Dim iStream As Stream = New FileStream(pFileName, FileMode.Create)
-                Dim iFormatter As IFormatter = New BinaryFormatter()
-                iFormatter.Serialize(iStream, pMapping)
-                iStream.Close()
+                Using iStream As Stream = New FileStream(pFileName, FileMode.Create)
+                    Dim iFormatter As IFormatter = New BinaryFormatter()
+                    iFormatter.Serialize(iStream, pMapping)
+                End Using
             Else
                 Throw New Exception("Not supported file type")
             End If
@@ -67,10 +67,11 @@ Public NotInheritable Class MappingSerialize
 
             ' Only open OCR style configuration files
             If pFileName.ToUpper.EndsWith(".OCR") Then
-                Dim iStream As Stream = New FileStream(pFileName, FileMode.Open)
-                Dim iFormatter As IFormatter = New BinaryFormatter()
-                Dim iLocalMapping As Mapping = CType(iFormatter.Deserialize(iStream), Mapping)
-                iStream.Close()
+                Dim iLocalMapping As Mapping
+                Using iStream As Stream = New FileStream(pFileName, FileMode.Open)
+                    Dim iFormatter As IFormatter = New BinaryFormatter()
+                    iLocalMapping = CType(iFormatter.Deserialize(iStream), Mapping)
+                End Using
 
                 Dim iMapItem As MapItem
 

@@ -55,4 +55,29 @@ Public Class ImageTests
         Assert.True(EL2.FindMatrix(New String("0"c, 144)) < 0)
     End Sub
 
+    <Fact>
+    Public Sub AnArgbImageFileLoadsIntoAUsableBitmap()
+        Dim lFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
+        Using lBitmap As New Bitmap(4, 3, Imaging.PixelFormat.Format32bppArgb)
+            lBitmap.SetPixel(1, 1, Color.FromArgb(128, 255, 0, 0))
+            lBitmap.Save(lFile, Imaging.ImageFormat.Png)
+        End Using
+        Using lLoaded As Bitmap = New BMP(Date.Now.Day * Date.Now.Month).SetBitmapFile(lFile)
+            Assert.Equal(New Size(4, 3), lLoaded.Size)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PictureKeepsAFrameDraggedUpLeftAndScalesALandscapeToAWidth()
+        Using lBox As New Windows.Forms.PictureBox, lBitmap As New Bitmap(200, 100)
+            Dim P As New Picture(Date.Now.Day * Date.Now.Month, lBox)
+            P.LoadPictureBox(lBitmap)
+            P.MouseDown(lBox, New Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, 120, 80, 0))
+            P.MouseMove(lBox, New Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Left, 0, 40, 20, 0))
+            P.MouseUp(lBox, New Windows.Forms.MouseEventArgs(Windows.Forms.MouseButtons.Left, 1, 40, 20, 0))
+            Assert.Equal(New Integer() {40, 20, 80, 60}, New Integer() {P.X, P.Y, P.Width, P.Height})
+            Assert.Equal(New Size(100, 50), P.ScaleImageWidth(100).Size)
+        End Using
+    End Sub
+
 End Class

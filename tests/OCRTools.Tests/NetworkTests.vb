@@ -83,4 +83,28 @@ Public Class NetworkTests
         Assert.Equal(0, NN.GetWinnerQualify(lValue))
     End Sub
 
+    <Fact>
+    Public Sub BackPropagateAddsEachOutputErrorOnceToTheTotal()
+        Dim NN As New BPN(Z, NewNetworkFile(2, 2, 3))
+        NN.InputOneBitPatternToNetwork("10")
+        NN.ForwardPropagateInputPattern()
+        NN.SetNetworkOutputTargetValue(0, 1)
+        NN.BackPropagate()
+        Assert.Equal(NN.NetworkError, NN.TotalNetworkError, 12)
+    End Sub
+
+    <Fact>
+    Public Sub AMappingSavedAsOcrIsReadBackAndSearched()
+        Dim MP As New Mapping
+        MP.SetMapList(3)
+        For i As Integer = 0 To 2
+            CType(MP.MapList(i), MapItem).CodeValue = 65 + i
+        Next
+        Dim lFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".OCR")
+        Dim MS As New MappingSerialize
+        MS.SaveToFile(MP, lFile)
+        Dim MP2 As Mapping = MS.ReadFromFile(lFile, OCRNetworkType.CombineAll)
+        Assert.Equal(66, MP2.GetMapItem(66).CodeValue)
+    End Sub
+
 End Class

@@ -370,7 +370,6 @@ Partial Public NotInheritable Class Barcode
                 ' Verify_String_EAN13 set; its message is left in place.
                 If vOK = False Then
                     RS.StatusCode = StatusCodeTypes.Undefined_Barcode
-                    RS.StatusCode = StatusCodeTypes.Undefined_Barcode
                     Return False
                 End If
 

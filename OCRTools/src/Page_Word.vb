@@ -665,13 +665,6 @@ Partial Public NotInheritable Class Page
             Else
                 Me.Height = Math.Abs(Y1 - Y0) + 1
             End If
-
-            If (Width < 0) Then
-                Me.Width *= (-1)
-            End If
-            If (Height < 0) Then
-                Me.Height *= (-1)
-            End If
         End Sub
 
         ''' <summary>

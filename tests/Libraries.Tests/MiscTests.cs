@@ -56,6 +56,8 @@ namespace Libraries.Tests
             Assert.Equal(NextDay(d => d == DayOfWeek.Monday), Day(days.GetNextSchedule(today, F.day, 1, 0, F.day, DF.weekdays, bradavel.misc.enums.clsEnums.Weekdays.Monday)));
             Assert.Equal(NextDay(d => d != DayOfWeek.Saturday && d != DayOfWeek.Sunday), Day(days.GetNextSchedule(today, F.day, 1, 0, F.day, DF.workdays)));
             Assert.Equal(NextDay(d => d == DayOfWeek.Saturday || d == DayOfWeek.Sunday), Day(days.GetNextSchedule(today, F.day, 1, 0, F.day, DF.nonworkdays)));
+            // A run on an earlier matching day is followed by the next matching day, not by itself.
+            Assert.Equal(Day(today), Day(days.GetNextSchedule(today.AddDays(-1), F.day, 1, 0, F.day, DF.weekdays, (bradavel.misc.enums.clsEnums.Weekdays)127)));
         }
 
         [Fact]

@@ -1358,7 +1358,7 @@ namespace bradavel.misc.periodicity
                         var tmpCalendarCount = 0;
 
                         // Check if exist one day to start
-                        if (new clsDateTime().GetDateFormated("DatPer", DateTime.Now, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
+                        if (new clsDateTime().GetDateFormated("DatPer", _LastSchedule, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
                         {
                             tmpCalendarCount = 0;
                         }
@@ -1426,7 +1426,7 @@ namespace bradavel.misc.periodicity
                         var tmpCalendarCount = 0;
 
                         // Check if exist one day to start
-                        if (new clsDateTime().GetDateFormated("DatPer", DateTime.Now, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
+                        if (new clsDateTime().GetDateFormated("DatPer", _LastSchedule, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
                         {
                             tmpCalendarCount = 0;
                         }
@@ -1485,7 +1485,7 @@ namespace bradavel.misc.periodicity
                         var tmpCalendarCount = 0;
 
                         // Check if exist one day to start
-                        if (new clsDateTime().GetDateFormated("DatPer", DateTime.Now, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
+                        if (new clsDateTime().GetDateFormated("DatPer", _LastSchedule, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
                         {
                             tmpCalendarCount = 0;
                         }
@@ -1539,7 +1539,7 @@ namespace bradavel.misc.periodicity
                         var tmpCalendarCount = 0;
 
                         // Check if exist one day to start
-                        if (new clsDateTime().GetDateFormated("DatPer", DateTime.Now, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
+                        if (new clsDateTime().GetDateFormated("DatPer", _LastSchedule, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
                         {
                             tmpCalendarCount = 0;
                         }
@@ -1598,7 +1598,7 @@ namespace bradavel.misc.periodicity
                         var tmpCalendarCount = 0;
 
                         // Check if exist one day to start
-                        if (new clsDateTime().GetDateFormated("DatPer", DateTime.Now, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
+                        if (new clsDateTime().GetDateFormated("DatPer", _LastSchedule, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
                         {
                             tmpCalendarCount = 0;
                         }
@@ -1652,7 +1652,7 @@ namespace bradavel.misc.periodicity
                         var tmpCalendarCount = 0;
 
                         // Check if exist one day to start
-                        if (new clsDateTime().GetDateFormated("DatPer", DateTime.Now, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
+                        if (new clsDateTime().GetDateFormated("DatPer", _LastSchedule, 0) == this.private_CalendarDataView[0]["DatPer"].ToString())
                         {
                             tmpCalendarCount = 0;
                         }

@@ -278,10 +278,9 @@ namespace bradavel.data
         /// <param name="_AsynchronousProcessing">BO A bool value indicating whether this object is asynchronous processing.</param>
         public clsData(bradavel.data.enums.clsEnums.ConnectionTypes _ConnectionType, string _Server, string _Database, bool _WithMultipleActiveResultSets, bool _AsynchronousProcessing)
         {
-            // Only the server is stored. private_Database stays empty even though _Database goes
-            // to the connection class, so GetDatabase returns the caller's default for instances
-            // built here.
+            // The database is stored exactly as given, as in the form without the two flags.
             this.private_Server = _Server;
+            this.private_Database = _Database;
 
             if (_ConnectionType == enums.clsEnums.ConnectionTypes.SQLServer)
             {
@@ -3439,23 +3438,23 @@ namespace bradavel.data
         /// <param name="_Value">The value.</param>
         public string ReplaceFromConnectionString(string _Input, string _Key, string _Value)
         {
-            // Rebuilds the string piece by piece. Every piece that contains the key is replaced as
+            // Rebuilds the string piece by piece. Every piece whose key is the key is replaced as
             // a whole by "key=value", and every other piece is kept. Each piece is then followed
             // by ';'. The result therefore always ends in ';'. A null _Input throws
             // NullReferenceException.
             string _output = "";
             // Convert.ToChar(";") is the single character ';'. Splitting "Server=a;Database=b;"
-            // gives three pieces, and the last one is empty.
-            string[] _inputArray = _Input.Split(Convert.ToChar(";"));
+            // gives two pieces, as empty pieces are dropped.
+            string[] _inputArray = _Input.Split(new char[] { Convert.ToChar(";") }, StringSplitOptions.RemoveEmptyEntries);
             foreach (string str in _inputArray)
             {
                 string _value = "";
 
-                // String.Contains is an ordinal, case-sensitive substring test over the whole
-                // piece, value included. Key "User" also matches "Initial Catalog=UserDb", and key
-                // "database" does not match "Database=b". When several pieces contain the key,
-                // each of them is replaced, so duplicates stay duplicates.
-                if (str.Contains(_Key))
+                // The text before '=' is compared ordinally and case-sensitively with the key, so
+                // key "User" does not match "Initial Catalog=UserDb", and key "database" does not
+                // match "Database=b". When several pieces have the key, each of them is replaced,
+                // so duplicates stay duplicates.
+                if (str.Split(Convert.ToChar("="))[0].Trim() == _Key)
                 {
                     // The matched piece is rewritten with the key spelled exactly as given,
                     // whatever spelling and spacing the old piece had. _Value is inserted raw, so
@@ -3466,9 +3465,9 @@ namespace bradavel.data
                 if (_value != "")
                 {
                     // Worked example: "Server=a;Database=b;" with key "Database" and value "c"
-                    // becomes "Server=a;Database=c;;", because the empty trailing piece also gets
-                    // a ';'. Without the trailing ';' the input gives "Server=a;Database=c;". When
-                    // no piece contains the key, the result is the input with one ';' appended.
+                    // becomes "Server=a;Database=c;", and so does the input without the trailing
+                    // ';'. When no piece has the key, the result is the input's pieces, each
+                    // followed by ';'.
                     _output = _output + _value + ";";
                 }
                 else

@@ -27,6 +27,14 @@ namespace Data.Tests
         }
 
         [Fact]
+        public void FlagFormKeepsTheDatabaseAndOnlyTheKeyedPieceOfAConnectionStringIsReplaced()
+        {
+            clsData data = new clsData(clsEnums.ConnectionTypes.ProxyData, Service("data.svc"), "_BRADAVEL", true, false);
+            Assert.Equal("_BRADAVEL", data.GetDatabase("[_reporting]"));
+            Assert.Equal("Data Source=Catalogs;Catalog=b;", data.ReplaceFromConnectionString("Data Source=Catalogs;Catalog=a;", "Catalog", "b"));
+        }
+
+        [Fact]
         public void WebservicesOfBothTypesReadAndExecute()
         {
             bradavel.data.webservices.bradavel._data.SQLServer.SQLServer.static_URL = Service("SQLServer.asmx");

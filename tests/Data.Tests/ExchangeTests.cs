@@ -24,6 +24,29 @@ namespace Data.Tests
         }
 
         [Fact]
+        public void HtmlTableIsReadFromAUrlAndARowThatDoesNotFitFails()
+        {
+            System.Net.HttpListener listener = new System.Net.HttpListener();
+            listener.Prefixes.Add("http://127.0.0.1:8131/");
+            listener.Start();
+            System.Threading.Tasks.Task.Run(() =>
+            {
+                foreach (string page in new[] { "<tr><td>2</td></tr>", "<tr><td>2</td><td>x</td></tr><tr><td>3</td></tr>" })
+                {
+                    System.Net.HttpListenerContext context = listener.GetContext();
+                    byte[] body = System.Text.Encoding.UTF8.GetBytes("<table><tr><th>A</th></tr><tr><td>1</td></tr>" + page + "</table>");
+                    context.Response.OutputStream.Write(body, 0, body.Length);
+                    context.Response.Close();
+                }
+            });
+            bradavel.data.html.clsHTML html = new bradavel.data.html.clsHTML();
+            DataTable table = html.GetDataSetFromURL("http://127.0.0.1:8131/", "", "", "", "", "", "", "").Tables[0];
+            Assert.Equal(new object[] { "1", "2" }, new[] { table.Rows[0]["A"], table.Rows[1]["A"] });
+            Assert.ThrowsAny<System.Exception>(() => html.GetDataSetFromURL("http://127.0.0.1:8131/", "", "", "", "", "", "", ""));
+            listener.Stop();
+        }
+
+        [Fact]
         public void XlsFileIsReadIntoADataSetWithOneTablePerSheet()
         {
             string file = Path.Combine(folder, "items.xls");

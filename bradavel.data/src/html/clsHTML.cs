@@ -360,10 +360,11 @@ namespace bradavel.data.html
 					}
 					catch
 					{
+						throw;
 					}
 					// Whatever table is in progress when the rows run out is always added, even if
-					// it is empty. An exception while reading rows is swallowed, so the partly
-					// filled table is kept.
+					// it is empty. An exception while reading rows, such as a row with more cells
+					// than columns, is passed on, so no partly filled table is returned.
 					_Output.Tables.Add(_DataTable);
 				}
 			}

@@ -35,6 +35,25 @@ namespace Data.Tests
         }
 
         [Fact]
+        public void BackgroundQueriesOnOneInstanceEachRunOnce()
+        {
+            clsData setup = Connect("mysql");
+            setup.ExecuteQuery("DROP DATABASE IF EXISTS datateststhreads");
+            setup.ExecuteQuery("CREATE DATABASE datateststhreads");
+            clsData data = Connect("datateststhreads");
+            data.ExecuteQuery("CREATE TABLE [datateststhreads].[dbo].[Items] ([Name] VARCHAR(50) NOT NULL)");
+
+            bradavel.data.mysql.clsMySQL mySql = (bradavel.data.mysql.clsMySQL)data.return_ConnectionClass;
+            mySql.ExecuteQueryMultiThread("INSERT INTO [datateststhreads].[dbo].[Items] ([Name]) VALUES ('first')");
+            mySql.ExecuteQueryMultiThread("INSERT INTO [datateststhreads].[dbo].[Items] ([Name]) VALUES ('second')");
+            string select = "SELECT GROUP_CONCAT([Name] ORDER BY [Name]) FROM [datateststhreads].[dbo].[Items]";
+            for (int i = 0; i < 100 && data.GetValue(select, 0, 0).ToString() != "first,second"; i++) System.Threading.Thread.Sleep(100);
+
+            Assert.Equal("first,second", data.GetValue(select, 0, 0).ToString());
+            setup.ExecuteQuery("DROP DATABASE datateststhreads");
+        }
+
+        [Fact]
         public void DeletedParentAndChildRowsOfADataSetAreSaved()
         {
             clsData setup = Connect("mysql");

@@ -2474,17 +2474,14 @@ namespace bradavel.data.mysql
                 _Query = ReplaceInvalid(ReplaceSchema(_Query));
             }
 
-            // Hands the query to the worker through this field. Until the worker reads it, another
-            // call on the same instance replaces it, so only one queued query per instance is
-            // safe.
-            private_QueryThreading = _Query;
-
+            // Hands the query to the worker with its delegate, so another call on the same
+            // instance can't replace it.
             clsThreading _ExecuteThread = new clsThreading();
             _ExecuteThread.input_WithInterval = false;
             _ExecuteThread.input_ThreadPriority = System.Threading.ThreadPriority.Normal;
             _ExecuteThread.input_ProcessorAffinityString = "ALL";
             _ExecuteThread.input_ThreadName = "ThreadQueryExecute";
-            _ExecuteThread.StartThread(new clsThreading.input_DelegateVoid(ExecuteQueryMultiThreadRun));
+            _ExecuteThread.StartThread(delegate { ExecuteQueryMultiThreadRun(_Query); });
         }
 
         public void ExecuteQueryMultiThread(string _Query, MySqlTransaction _MySqlTransaction)
@@ -2494,58 +2491,57 @@ namespace bradavel.data.mysql
                 _Query = ReplaceInvalid(ReplaceSchema(_Query));
             }
 
-            private_QueryThreading = _Query;
-
             clsThreading _ExecuteThread = new clsThreading();
             _ExecuteThread.input_WithInterval = false;
             _ExecuteThread.input_ThreadPriority = System.Threading.ThreadPriority.Normal;
             _ExecuteThread.input_ProcessorAffinityString = "ALL";
             _ExecuteThread.input_ThreadName = "ThreadQueryExecute";
-            _ExecuteThread.StartThread(new clsThreading.input_DelegateVoid(ExecuteQueryMultiThreadRun));
+            _ExecuteThread.StartThread(delegate { ExecuteQueryMultiThreadRun(_Query, _MySqlTransaction); });
         }
 
         /// <summary>
-        /// Runs on the thread started by ExecuteQueryMultiThread and shares return_MySqlConnection
-        /// and return_MySqlCommand with every other call on this instance.
+        /// Runs on the thread started by ExecuteQueryMultiThread, on a connection and command of
+        /// its own, so other calls on this instance don't share them.
         /// </summary>
-        private void ExecuteQueryMultiThreadRun()
+        private void ExecuteQueryMultiThreadRun(string _QueryThreading)
         {
             if (input_QueryIsMSSQL)
             {
-                private_QueryThreading = ReplaceInvalid(ReplaceSchema(private_QueryThreading));
+                _QueryThreading = ReplaceInvalid(ReplaceSchema(_QueryThreading));
             }
 
             // Set before the command starts, so callers can see that a background run was started.
             return_ExecuteIsRunning = true;
 
-            //Verbindung prüfen
-            ConnectionCreate();
-
-            return_MySqlCommand = new MySqlCommand();
-            return_MySqlCommand.CommandText = private_QueryThreading;
-            return_MySqlCommand.CommandTimeout = input_QueryTimeout;
-            return_MySqlCommand.Connection = return_MySqlConnection;
-            return_MySqlCommand.ExecuteNonQuery();
+            using (MySqlConnection _MySqlConnection = new MySqlConnection(GetConnectionString()))
+            {
+                _MySqlConnection.Open();
+                MySqlCommand _MySqlCommand = new MySqlCommand();
+                _MySqlCommand.CommandText = _QueryThreading;
+                _MySqlCommand.CommandTimeout = input_QueryTimeout;
+                _MySqlCommand.Connection = _MySqlConnection;
+                _MySqlCommand.ExecuteNonQuery();
+            }
         }
 
-        private void ExecuteQueryMultiThreadRun(object _MySqlTransaction)
+        /// <summary>
+        /// Runs in the transaction, on its connection, with a command of its own.
+        /// </summary>
+        private void ExecuteQueryMultiThreadRun(string _QueryThreading, object _MySqlTransaction)
         {
             if (input_QueryIsMSSQL)
             {
-                private_QueryThreading = ReplaceInvalid(ReplaceSchema(private_QueryThreading));
+                _QueryThreading = ReplaceInvalid(ReplaceSchema(_QueryThreading));
             }
 
             return_ExecuteIsRunning = true;
 
-            //Verbindung prüfen
-            ConnectionCreate();
-
-            return_MySqlCommand = new MySqlCommand();
-            return_MySqlCommand.CommandText = private_QueryThreading;
-            return_MySqlCommand.CommandTimeout = input_QueryTimeout;
-            return_MySqlCommand.Connection = return_MySqlConnection;
-            return_MySqlCommand.Transaction = (MySqlTransaction)_MySqlTransaction;
-            return_MySqlCommand.ExecuteNonQuery();
+            MySqlCommand _MySqlCommand = new MySqlCommand();
+            _MySqlCommand.CommandText = _QueryThreading;
+            _MySqlCommand.CommandTimeout = input_QueryTimeout;
+            _MySqlCommand.Connection = ((MySqlTransaction)_MySqlTransaction).Connection;
+            _MySqlCommand.Transaction = (MySqlTransaction)_MySqlTransaction;
+            _MySqlCommand.ExecuteNonQuery();
         }
 
         #endregion

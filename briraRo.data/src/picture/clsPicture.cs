@@ -39,25 +39,25 @@ namespace briraRo.data.picture
 		public int FK_Exam {
 			get
 			{
-				return Convert.ToInt32(private_DataTable_Picture.Rows[0][_Variables.static_attribute_Pictures_FK_Exam.Replace("[","").Replace("]","")].ToString());
+				return private_DataTable_Picture.Rows[0].IsNull(_Variables.static_attribute_Pictures_FK_Exam.Replace("[","").Replace("]","")) ? 0 : Convert.ToInt32(private_DataTable_Picture.Rows[0][_Variables.static_attribute_Pictures_FK_Exam.Replace("[","").Replace("]","")].ToString());
 			}
 		}
 		public int FK_Question {
 			get
 			{
-				return Convert.ToInt32(private_DataTable_Picture.Rows[0][_Variables.static_attribute_Pictures_FK_Question.Replace("[","").Replace("]","")].ToString());
+				return private_DataTable_Picture.Rows[0].IsNull(_Variables.static_attribute_Pictures_FK_Question.Replace("[","").Replace("]","")) ? 0 : Convert.ToInt32(private_DataTable_Picture.Rows[0][_Variables.static_attribute_Pictures_FK_Question.Replace("[","").Replace("]","")].ToString());
 			}
 		}
 		public int FK_Answer {
 			get
 			{
-				return Convert.ToInt32(private_DataTable_Picture.Rows[0][_Variables.static_attribute_Pictures_FK_Answer.Replace("[","").Replace("]","")].ToString());
+				return private_DataTable_Picture.Rows[0].IsNull(_Variables.static_attribute_Pictures_FK_Answer.Replace("[","").Replace("]","")) ? 0 : Convert.ToInt32(private_DataTable_Picture.Rows[0][_Variables.static_attribute_Pictures_FK_Answer.Replace("[","").Replace("]","")].ToString());
 			}
 		}
 		public int FK_Help {
 			get
 			{
-				return Convert.ToInt32(private_DataTable_Picture.Rows[0][_Variables.static_attribute_Pictures_FK_Help.Replace("[","").Replace("]","")].ToString());
+				return private_DataTable_Picture.Rows[0].IsNull(_Variables.static_attribute_Pictures_FK_Help.Replace("[","").Replace("]","")) ? 0 : Convert.ToInt32(private_DataTable_Picture.Rows[0][_Variables.static_attribute_Pictures_FK_Help.Replace("[","").Replace("]","")].ToString());
 			}
 		}
 

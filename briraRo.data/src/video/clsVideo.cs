@@ -64,9 +64,9 @@ namespace briraRo.data.video
         {
             get
             {
-                // A NULL foreign key becomes an empty string, and Convert.ToInt32 throws on it, so
-                // an unset FK_Exam, FK_Question, FK_Answer or FK_Help cannot be read.
-                return
+                // An unset foreign key, NULL in the row, reads as 0, as on FK_Question, FK_Answer
+                // and FK_Help.
+                return private_DataTable_Video.Rows[0].IsNull(_Variables.static_attribute_Videos_FK_Exam.Replace("[", "").Replace("]", "")) ? 0 :
                     Convert.ToInt32(
                         private_DataTable_Video.Rows[0][_Variables.static_attribute_Videos_FK_Exam.Replace("[", "").Replace("]", "")].ToString()
                     );
@@ -79,7 +79,7 @@ namespace briraRo.data.video
         {
             get
             {
-                return
+                return private_DataTable_Video.Rows[0].IsNull(_Variables.static_attribute_Videos_FK_Question.Replace("[", "").Replace("]", "")) ? 0 :
                     Convert.ToInt32(
                         private_DataTable_Video.Rows[0][_Variables.static_attribute_Videos_FK_Question.Replace("[", "").Replace("]", "")].ToString()
                     );
@@ -92,7 +92,7 @@ namespace briraRo.data.video
         {
             get
             {
-                return
+                return private_DataTable_Video.Rows[0].IsNull(_Variables.static_attribute_Videos_FK_Answer.Replace("[", "").Replace("]", "")) ? 0 :
                     Convert.ToInt32(
                         private_DataTable_Video.Rows[0][_Variables.static_attribute_Videos_FK_Answer.Replace("[", "").Replace("]", "")].ToString()
                     );
@@ -105,7 +105,7 @@ namespace briraRo.data.video
         {
             get
             {
-                return
+                return private_DataTable_Video.Rows[0].IsNull(_Variables.static_attribute_Videos_FK_Help.Replace("[", "").Replace("]", "")) ? 0 :
                     Convert.ToInt32(
                         private_DataTable_Video.Rows[0][_Variables.static_attribute_Videos_FK_Help.Replace("[", "").Replace("]", "")].ToString()
                     );

@@ -48,6 +48,7 @@ Public NotInheritable Class MappingSerialize
 
             Using iStream As Stream = New FileStream(pFileName, FileMode.Open)
                 Dim iFormatter As IFormatter = New BinaryFormatter()
+                iFormatter.Binder = New MappingBinder()
                 mMapping = CType(iFormatter.Deserialize(iStream), Mapping)
             End Using
 
@@ -70,6 +71,7 @@ Public NotInheritable Class MappingSerialize
                 Dim iLocalMapping As Mapping
                 Using iStream As Stream = New FileStream(pFileName, FileMode.Open)
                     Dim iFormatter As IFormatter = New BinaryFormatter()
+                    iFormatter.Binder = New MappingBinder()
                     iLocalMapping = CType(iFormatter.Deserialize(iStream), Mapping)
                 End Using
 
@@ -101,5 +103,21 @@ Public NotInheritable Class MappingSerialize
     End Function
 
 #End Region
+
+    ' Only lets the types of a saved mapping be read back from a file
+    Private NotInheritable Class MappingBinder
+        Inherits SerializationBinder
+
+        ' Compares the full type name only and ignores the assembly name. Any other type throws
+        ' SerializationException, which ReadFromFile reports as an invalid mapping file.
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim iAllowed As Type() = {GetType(Mapping), GetType(MapItem), GetType(ArrayList), _
+                                      GetType(LanguageType), GetType(CaseType), GetType(Object())}
+            For Each iType As Type In iAllowed
+                If iType.FullName = typeName Then Return iType
+            Next
+            Throw New SerializationException("Unexpected type in mapping file: " & typeName)
+        End Function
+    End Class
 
 End Class

@@ -105,6 +105,18 @@ Public Class NetworkTests
         MS.SaveToFile(MP, lFile)
         Dim MP2 As Mapping = MS.ReadFromFile(lFile, OCRNetworkType.CombineAll)
         Assert.Equal(66, MP2.GetMapItem(66).CodeValue)
+        Assert.Equal(67, MS.ReadFromFile(lFile).GetMapItem(67).CodeValue)
+    End Sub
+
+    <Fact>
+    Public Sub AMappingFileHoldingAnotherTypeIsRefused()
+        Dim MP As New Mapping
+        MP.MapList.Add(New Version(1, 2))
+        Dim lFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".OCR")
+        Using lStream As New FileStream(lFile, FileMode.Create)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(lStream, MP)
+        End Using
+        Assert.Throws(Of Exception)(Function() New MappingSerialize().ReadFromFile(lFile))
     End Sub
 
 End Class

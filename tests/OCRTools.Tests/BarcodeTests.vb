@@ -17,6 +17,33 @@ Public Class BarcodeTests
         Return RS.StatusCode
     End Function
 
+    ' A Code 39 row: quiet space, then the 12-module characters, each pair parted by a narrow space.
+    Private Shared Function Read39(ByVal pCharacters As String(), ByRef pValue As String) As StatusCodeTypes
+        Dim RS As New RowStatisticBar
+        For Each lRun As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches("0" & String.Join("0", pCharacters), "1+|0+")
+            RS.Items.Add(New RowStatisticBar.Item With {.Black = lRun.Value(0) = "1"c, .Width = 3 * lRun.Length})
+        Next
+        Dim BC As New Barcode(Nothing, Nothing, Date.Now.Day * Date.Now.Month)
+        BC.Checksum = True
+        BC.StartStopCodesRequired = True
+        BC.StartStopCodesCharacter = "*"
+        Assert.True(BC.PreProcess(RS, BarcodeTypes.Code39))
+        Dim lRead As Boolean = BC.Process_Code39(RS, BarcodeTypes.Code39)
+        Assert.Equal(RS.StatusCode = StatusCodeTypes.No_Error, lRead)
+        pValue = RS.BarcodeValue
+        Return RS.StatusCode
+    End Function
+
+    <Fact>
+    Public Sub Code39ReadsStartStopLettersAndCheckCharacter()
+        ' * C F L, the check character "5" (12 + 15 + 21 = 48, mod 43 = 5) or a wrong "6", *.
+        Dim S As String = "100101101101", C As String = "110110100101", F As String = "101101100101", L As String = "101101010011"
+        Dim lValue As String = Nothing
+        Assert.Equal(StatusCodeTypes.No_Error, Read39({S, C, F, L, "110100110101", S}, lValue))
+        Assert.Equal("CFL", lValue)
+        Assert.Equal(StatusCodeTypes.Invalid_CheckSum_Value, Read39({S, C, F, L, "101100110101", S}, lValue))
+    End Sub
+
     ' T E S T 9 3 and the check character C "+".
     Private Const TEST93 As String = "110100110110010010110101100110100110100001010101000010101110110"
 

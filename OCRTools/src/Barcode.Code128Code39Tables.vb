@@ -675,6 +675,7 @@ Partial Public NotInheritable Class Barcode
             '   Проверка на стартиращите и спиращите символи.
 
             ValidateStartStopCodes(RS)
+            If RS.StatusCode <> StatusCodeTypes.No_Error Then bReturn = False
 
             '   Проверка за контролна сума.
 

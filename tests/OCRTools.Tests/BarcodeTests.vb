@@ -3,13 +3,8 @@ Public Class BarcodeTests
     ' A Code 93 row as the bar scan finds it, 3 pixels a module: quiet space, start, the characters,
     ' stop and termination bar. PreProcess drops the quiet space and the termination bar.
     Private Shared Function Read(ByVal pModules As String, ByVal pType As BarcodeTypes, ByRef pValue As String) As StatusCodeTypes
-        Dim RS As New RowStatisticBar
-        For Each lRun As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches("0101011110" & pModules & "1010111101", "1+|0+")
-            RS.Items.Add(New RowStatisticBar.Item With {.Black = lRun.Value(0) = "1"c, .Width = 3 * lRun.Length})
-        Next
-        Dim BC As New Barcode(Nothing, Nothing, Date.Now.Day * Date.Now.Month)
-        BC.Checksum = True
-        BC.StartStopCodesRequired = True
+        Dim RS As RowStatisticBar = Row("0101011110" & pModules & "1010111101")
+        Dim BC As Barcode = NewBarcode()
         Assert.True(BC.PreProcess(RS, pType))
         Dim lRead As Boolean = BC.Process_Code93(RS, pType)
         Assert.Equal(RS.StatusCode = StatusCodeTypes.No_Error, lRead)
@@ -17,16 +12,27 @@ Public Class BarcodeTests
         Return RS.StatusCode
     End Function
 
-    ' A Code 39 row: quiet space, then the 12-module characters, each pair parted by a narrow space.
-    Private Shared Function Read39(ByVal pCharacters As String(), ByRef pValue As String) As StatusCodeTypes
+    ' The row's items from a module string, "1" a bar module and "0" a space module.
+    Private Shared Function Row(ByVal pModules As String) As RowStatisticBar
         Dim RS As New RowStatisticBar
-        For Each lRun As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches("0" & String.Join("0", pCharacters), "1+|0+")
+        For Each lRun As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(pModules, "1+|0+")
             RS.Items.Add(New RowStatisticBar.Item With {.Black = lRun.Value(0) = "1"c, .Width = 3 * lRun.Length})
         Next
+        Return RS
+    End Function
+
+    Private Shared Function NewBarcode() As Barcode
         Dim BC As New Barcode(Nothing, Nothing, Date.Now.Day * Date.Now.Month)
         BC.Checksum = True
         BC.StartStopCodesRequired = True
         BC.StartStopCodesCharacter = "*"
+        Return BC
+    End Function
+
+    ' A Code 39 row: quiet space, then the characters, each pair parted by a narrow space.
+    Private Shared Function Read39(ByVal pCharacters As String(), ByRef pValue As String) As StatusCodeTypes
+        Dim RS As RowStatisticBar = Row("0" & String.Join("0", pCharacters))
+        Dim BC As Barcode = NewBarcode()
         Assert.True(BC.PreProcess(RS, BarcodeTypes.Code39))
         Dim lRead As Boolean = BC.Process_Code39(RS, BarcodeTypes.Code39)
         Assert.Equal(RS.StatusCode = StatusCodeTypes.No_Error, lRead)
@@ -42,6 +48,17 @@ Public Class BarcodeTests
         Assert.Equal(StatusCodeTypes.No_Error, Read39({S, C, F, L, "110100110101", S}, lValue))
         Assert.Equal("CFL", lValue)
         Assert.Equal(StatusCodeTypes.Invalid_CheckSum_Value, Read39({S, C, F, L, "101100110101", S}, lValue))
+        Assert.Equal(StatusCodeTypes.Invalid_Start_Stop_Characters, Read39({C, F, L, "110100110101"}, lValue))
+    End Sub
+
+    <Fact>
+    Public Sub CodabarWithoutStartAndStopFails()
+        ' 1 2 3 with no start/stop letters A to D.
+        Dim RS As RowStatisticBar = Row("0" & String.Join("0", {"101011001", "101001011", "110010101"}))
+        Dim BC As Barcode = NewBarcode()
+        Assert.True(BC.PreProcess(RS, BarcodeTypes.Codabar))
+        Assert.False(BC.Process_Codabar(RS))
+        Assert.Equal(StatusCodeTypes.Invalid_Start_Stop_Characters, RS.StatusCode)
     End Sub
 
     ' T E S T 9 3 and the check character C "+".

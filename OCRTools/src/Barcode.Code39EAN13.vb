@@ -89,9 +89,9 @@ Partial Public NotInheritable Class Barcode
     End Function
 
     ''' <summary>
-    ''' Retypes the first and last characters as start and stop. When mStartStopCodesRequired is
-    ''' off, missing codes pass and those characters keep their types. An empty character list
-    ''' throws on index 0.
+    ''' Retypes the first and last characters as start and stop. A missing code sets its status on
+    ''' the character and the row. When mStartStopCodesRequired is off, missing codes pass and those
+    ''' characters keep their types. An empty character list throws on index 0.
     ''' </summary>
     Private Function Verify_Start_Stop_CODE39(ByVal pRowStatisticBar As RowStatisticBar) As Boolean
         Dim vRowStatisticBar As RowStatisticBar = pRowStatisticBar
@@ -105,6 +105,8 @@ Partial Public NotInheritable Class Barcode
                 If mStartStopCodesRequired Then
                     vBarcodeCharacter.StatusCode = StatusCodeTypes.Invalid_Start_Character
                     vBarcodeCharacter.StatusMessage = Languages.Messages.msgInvalidBarcodeStartCode
+                    .StatusCode = vBarcodeCharacter.StatusCode
+                    .StatusMessage = vBarcodeCharacter.StatusMessage
                     Return False
                 End If
             End If
@@ -116,6 +118,8 @@ Partial Public NotInheritable Class Barcode
                 If mStartStopCodesRequired Then
                     vBarcodeCharacter.StatusCode = StatusCodeTypes.Invalid_Stop_Character
                     vBarcodeCharacter.StatusMessage = Languages.Messages.msgInvalidBarcodeStopCode
+                    .StatusCode = vBarcodeCharacter.StatusCode
+                    .StatusMessage = vBarcodeCharacter.StatusMessage
                     Return False
                 End If
             End If

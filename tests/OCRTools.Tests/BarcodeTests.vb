@@ -71,6 +71,12 @@ Public Class BarcodeTests
         Assert.Equal("TEST93", lValue)
         ' K "7" instead of "6".
         Assert.Equal(StatusCodeTypes.Invalid_CheckSum_Value, Read(TEST93 & "101010000", BarcodeTypes.Code93, lValue))
+        ' No start character.
+        Dim RS As RowStatisticBar = Row("0" & TEST93 & "1001000101010111101")
+        Dim BC As Barcode = NewBarcode()
+        Assert.True(BC.PreProcess(RS, BarcodeTypes.Code93))
+        Assert.False(BC.Process_Code93(RS, BarcodeTypes.Code93))
+        Assert.Equal(StatusCodeTypes.Invalid_Start_Character, RS.StatusCode)
     End Sub
 
     <Fact>

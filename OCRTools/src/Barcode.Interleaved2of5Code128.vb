@@ -120,8 +120,7 @@ Partial Public NotInheritable Class Barcode
             Next
 
             ' The ITF check runs only when the 2of5 start check fails, and it then overwrites
-            ' that check's status. When neither matches, cleanup is skipped and ReturnSuccess
-            ' stays True. The failure shows only in RS.StatusCode and RS.StatusMessage.
+            ' that check's status. When neither matches, cleanup is skipped and the row fails.
             If Determine_Start_Characters_2of5(RS) OrElse Determine_Start_Characters_ITF(RS) Then
 
                 'Scan for invalid items.
@@ -150,6 +149,8 @@ Partial Public NotInheritable Class Barcode
                     ReturnSuccess = False
                 End If
 
+            Else
+                ReturnSuccess = False
             End If
 
             Return ReturnSuccess

@@ -61,6 +61,20 @@ Public Class BarcodeTests
         Assert.Equal(StatusCodeTypes.Invalid_Start_Stop_Characters, RS.StatusCode)
     End Sub
 
+    <Fact>
+    Public Sub Interleaved2of5FailsWhenNoStartShapeMatches()
+        ' Start, the pair 1 2 and stop, with every bar a pixel wider and every space a pixel
+        ' narrower, so the start bars are twice its spaces.
+        Dim RS As RowStatisticBar = Row("1010" & "111010001010111000" & "11101")
+        For Each lItem As RowStatisticBar.Item In RS.Items
+            lItem.Width += If(lItem.Black, 1, -1)
+        Next
+        Dim BC As Barcode = NewBarcode()
+        Assert.True(BC.PreProcess(RS, BarcodeTypes.Interleaved2of5))
+        Assert.False(BC.Process_2of5Int(RS, BarcodeTypes.Interleaved2of5))
+        Assert.Equal(StatusCodeTypes.Invalid_Start_Character, RS.StatusCode)
+    End Sub
+
     ' T E S T 9 3 and the check character C "+".
     Private Const TEST93 As String = "110100110110010010110101100110100110100001010101000010101110110"
 

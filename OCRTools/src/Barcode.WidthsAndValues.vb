@@ -129,7 +129,8 @@ Partial Public NotInheritable Class Barcode
         Public Const Code128_Start_A As String = "11010000100"
         Public Const Code128_Start_B As String = "11010010000"
         Public Const Code128_Start_C As String = "11010011100"
-        Public Const Code128_Stop As String = "1100011101011"
+        ' The stop without its closing two-module bar, which PreProcess drops from the row.
+        Public Const Code128_Stop As String = "11000111010"
         Public Const Interleaved_2_of_5 As String = "The 2 of 5 start character needs four items"
         Public Const Start_Character_2of5 As String = "The 2 of 5 start character must be bar, space, bar, space"
         Public Const Start_Character_Width_2of5 As String = "The 2 of 5 start items must all be narrow"

@@ -75,6 +75,17 @@ Public Class BarcodeTests
         Assert.Equal(StatusCodeTypes.Invalid_Start_Character, RS.StatusCode)
     End Sub
 
+    <Fact>
+    Public Sub Code128ReadsUpToItsStopCharacter()
+        ' Quiet space, start B, H i, the check character 84 ((104 + 40 + 2 * 73) mod 103) and stop
+        ' with its closing bar, which PreProcess drops.
+        Dim RS As RowStatisticBar = Row("0" & "11010010000" & "11000101000" & "10000110100" & "10011110100" & "1100011101011")
+        Dim BC As Barcode = NewBarcode()
+        Assert.True(BC.PreProcess(RS, BarcodeTypes.Code128))
+        Assert.True(BC.Process_Code128(RS, BarcodeTypes.Code128))
+        Assert.Equal("Hi", RS.BarcodeValue)
+    End Sub
+
     ' T E S T 9 3 and the check character C "+".
     Private Const TEST93 As String = "110100110110010010110101100110100110100001010101000010101110110"
 

@@ -526,10 +526,11 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.ID = 0;
                                 this.FK = 0;
                                 this.Level = 0;
-                                // The result of Nodes.Add is cast to ctlTreeNode. The cast
-                                // succeeds only if the collection returns that type, and an
-                                // invalid cast throws.
-                                return (ctlTreeNode)this.Nodes.Add("");
+                                // The child is created as a ctlTreeNode and then added, since
+                                // Nodes.Add with a text returns a plain UltraTreeNode.
+                                ctlTreeNode TreeNode = new ctlTreeNode("");
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -555,7 +556,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.ID = 0;
                                 this.FK = 0;
                                 this.Level = 0;
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -576,7 +579,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -597,7 +602,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         
                         }
@@ -619,7 +626,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -640,7 +649,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
                         }
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5)
@@ -660,7 +671,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -681,7 +694,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -702,7 +717,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -723,7 +740,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -744,7 +763,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -765,7 +786,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = 0;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -787,7 +810,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = _FK;
                                 this.Level = 0;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 
@@ -813,7 +838,9 @@ namespace bradavel.windows.controls.trees.foundation
                                 this.FK = _FK;
                                 this.Level = _Level;
 
-                                return (ctlTreeNode)this.Nodes.Add(_Text);
+                                ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                this.Nodes.Add(TreeNode);
+                                return TreeNode;
 
                         }
 

@@ -509,26 +509,26 @@ namespace bradavel.windows.controls.trees.foundation
                         #region Add
                         public virtual ctlTreeNode Add()
                         {
-                                // Before the child is created, this overload overwrites this
-                                // node's own Text, keys, ID, FK and Level. Every Add overload
-                                // follows the same pattern.
-                                this.Text="";
-                                this.Key1="";
-                                this.Key2="";
-                                this.Key3="";
-                                this.Key4="";
-                                this.Key5="";
-                                this.Key6="";
-                                this.Key7="";
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-                                // The child is created as a ctlTreeNode and then added, since
-                                // Nodes.Add with a text returns a plain UltraTreeNode.
                                 ctlTreeNode TreeNode = new ctlTreeNode("");
+                                // The new child receives the Text, keys, ID, FK and Level, and
+                                // this node keeps its own. Every Add overload follows the same
+                                // pattern.
+                                TreeNode.Text="";
+                                TreeNode.Key1="";
+                                TreeNode.Key2="";
+                                TreeNode.Key3="";
+                                TreeNode.Key4="";
+                                TreeNode.Key5="";
+                                TreeNode.Key6="";
+                                TreeNode.Key7="";
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+                                // The child is added as the ctlTreeNode created above, since
+                                // Nodes.Add with a text returns a plain UltraTreeNode.
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -536,27 +536,27 @@ namespace bradavel.windows.controls.trees.foundation
 
 
                         /// <summary>
-                        /// Like every Add overload, this sets this node's fields from the arguments
-                        /// and then adds a child that receives only _Text. The child's keys and IDs
-                        /// are not set here.
+                        /// Like every Add overload, this adds a child whose fields are set from the
+                        /// arguments. Here the child receives only _Text and its keys and IDs stay
+                        /// empty.
                         /// </summary>
                         public virtual ctlTreeNode Add(System.String _Text)
                         {
-                                this.Text=_Text;
-                                this.Key1="";
-                                this.Key2="";
-                                this.Key3="";
-                                this.Key4="";
-                                this.Key5="";
-                                this.Key6="";
-                                this.Key7="";
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1="";
+                                TreeNode.Key2="";
+                                TreeNode.Key3="";
+                                TreeNode.Key4="";
+                                TreeNode.Key5="";
+                                TreeNode.Key6="";
+                                TreeNode.Key7="";
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -564,22 +564,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2="";
-                                this.Key3="";
-                                this.Key4="";
-                                this.Key5="";
-                                this.Key6="";
-                                this.Key7="";
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2="";
+                                TreeNode.Key3="";
+                                TreeNode.Key4="";
+                                TreeNode.Key5="";
+                                TreeNode.Key6="";
+                                TreeNode.Key7="";
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -587,22 +587,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3="";
-                                this.Key4="";
-                                this.Key5="";
-                                this.Key6="";
-                                this.Key7="";
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3="";
+                                TreeNode.Key4="";
+                                TreeNode.Key5="";
+                                TreeNode.Key6="";
+                                TreeNode.Key7="";
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -611,22 +611,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4="";
-                                this.Key5="";
-                                this.Key6="";
-                                this.Key7="";
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4="";
+                                TreeNode.Key5="";
+                                TreeNode.Key6="";
+                                TreeNode.Key7="";
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -634,44 +634,44 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5="";
-                                this.Key6="";
-                                this.Key7="";
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5="";
+                                TreeNode.Key6="";
+                                TreeNode.Key7="";
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
                         }
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5=_Key5;
-                                this.Key6="";
-                                this.Key7="";
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5=_Key5;
+                                TreeNode.Key6="";
+                                TreeNode.Key7="";
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -679,22 +679,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5=_Key5;
-                                this.Key6=_Key6;
-                                this.Key7="";
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5=_Key5;
+                                TreeNode.Key6=_Key6;
+                                TreeNode.Key7="";
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -702,22 +702,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5=_Key5;
-                                this.Key6=_Key6;
-                                this.Key7=_Key7;
-                                this.Key8="";
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5=_Key5;
+                                TreeNode.Key6=_Key6;
+                                TreeNode.Key7=_Key7;
+                                TreeNode.Key8="";
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -725,22 +725,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5=_Key5;
-                                this.Key6=_Key6;
-                                this.Key7=_Key7;
-                                this.Key8=_Key8;
-                                this.Key9="";
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5=_Key5;
+                                TreeNode.Key6=_Key6;
+                                TreeNode.Key7=_Key7;
+                                TreeNode.Key8=_Key8;
+                                TreeNode.Key9="";
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -748,22 +748,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8,System.String _Key9)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5=_Key5;
-                                this.Key6=_Key6;
-                                this.Key7=_Key7;
-                                this.Key8=_Key8;
-                                this.Key9=_Key9;
-
-                                this.ID = 0;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5=_Key5;
+                                TreeNode.Key6=_Key6;
+                                TreeNode.Key7=_Key7;
+                                TreeNode.Key8=_Key8;
+                                TreeNode.Key9=_Key9;
+
+                                TreeNode.ID = 0;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -771,22 +771,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8,System.String _Key9,int _ID)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5=_Key5;
-                                this.Key6=_Key6;
-                                this.Key7=_Key7;
-                                this.Key8=_Key8;
-                                this.Key9=_Key9;
-
-                                this.ID = _ID;
-                                this.FK = 0;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5=_Key5;
+                                TreeNode.Key6=_Key6;
+                                TreeNode.Key7=_Key7;
+                                TreeNode.Key8=_Key8;
+                                TreeNode.Key9=_Key9;
+
+                                TreeNode.ID = _ID;
+                                TreeNode.FK = 0;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -795,22 +795,22 @@ namespace bradavel.windows.controls.trees.foundation
 
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8,System.String _Key9, int _ID,Int32 _FK)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5=_Key5;
-                                this.Key6=_Key6;
-                                this.Key7=_Key7;
-                                this.Key8=_Key8;
-                                this.Key9=_Key9;
-
-                                this.ID = _ID;
-                                this.FK = _FK;
-                                this.Level = 0;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5=_Key5;
+                                TreeNode.Key6=_Key6;
+                                TreeNode.Key7=_Key7;
+                                TreeNode.Key8=_Key8;
+                                TreeNode.Key9=_Key9;
+
+                                TreeNode.ID = _ID;
+                                TreeNode.FK = _FK;
+                                TreeNode.Level = 0;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 
@@ -819,26 +819,26 @@ namespace bradavel.windows.controls.trees.foundation
 
                         /// <summary>
                         /// This is the only Add overload that passes Level through. The shorter
-                        /// overloads reset Level to 0.
+                        /// overloads set the child's Level to 0.
                         /// </summary>
                         public virtual ctlTreeNode Add(System.String _Text,System.String _Key1,System.String _Key2,System.String _Key3,System.String _Key4,System.String _Key5,System.String _Key6,System.String _Key7,System.String _Key8,System.String _Key9, int _ID,Int32 _FK,Int32 _Level)
                         {
-                                this.Text=_Text;
-                                this.Key1=_Key1;
-                                this.Key2=_Key2;
-                                this.Key3=_Key3;
-                                this.Key4=_Key4;
-                                this.Key5=_Key5;
-                                this.Key6=_Key6;
-                                this.Key7=_Key7;
-                                this.Key8=_Key8;
-                                this.Key9=_Key9;
-
-                                this.ID = _ID;
-                                this.FK = _FK;
-                                this.Level = _Level;
-
                                 ctlTreeNode TreeNode = new ctlTreeNode(_Text);
+                                TreeNode.Text=_Text;
+                                TreeNode.Key1=_Key1;
+                                TreeNode.Key2=_Key2;
+                                TreeNode.Key3=_Key3;
+                                TreeNode.Key4=_Key4;
+                                TreeNode.Key5=_Key5;
+                                TreeNode.Key6=_Key6;
+                                TreeNode.Key7=_Key7;
+                                TreeNode.Key8=_Key8;
+                                TreeNode.Key9=_Key9;
+
+                                TreeNode.ID = _ID;
+                                TreeNode.FK = _FK;
+                                TreeNode.Level = _Level;
+
                                 this.Nodes.Add(TreeNode);
                                 return TreeNode;
 

@@ -85,6 +85,21 @@ namespace Windows.Tests
             }
         }
 
+        [Fact]
+        public void AddPutsANewOrGivenChildUnderTheNodeAndLeavesTheNodeAsItWas()
+        {
+            ctlTreeNode parent = new ctlTreeNode("parent", "p1", "", "", "", "", "", "", "", "", 7, 3, 1);
+            ctlTreeNode child = parent.Add("child", "c1", "c2", "c3", "c4", "c5", "c6", "c7", "c8", "c9", 8, 7, 2);
+            ctlTreeNode text = parent.Add("text", "t1");
+            ctlTreeNode given = new ctlTreeNode("given", "g1");
+            Assert.Equal(2, parent.Add(given));
+
+            Assert.Equal(new object[] { "parent", "p1", 7, 3, 1 }, new object[] { parent.Text, parent.Key1, parent.ID, parent.FK, parent.Level });
+            Assert.Equal(new object[] { "child", "c1", "c9", 8, 7, 2 }, new object[] { child.Text, child.Key1, child.Key9, child.ID, child.FK, child.Level });
+            Assert.Equal(new object[] { "text", "t1", "", 0 }, new object[] { text.Text, text.Key1, text.Key2, text.ID });
+            Assert.Equal(new[] { child, text, given }, parent.Nodes.Cast<ctlTreeNode>());
+        }
+
         /// <summary>A point of the tree's client area that shows the node.</summary>
         private static Point At(ctlTreeViewOnline tree, ctlTreeNode node)
         {

@@ -845,27 +845,12 @@ namespace bradavel.windows.controls.trees.foundation
                         }
 
                         /// <summary>
-                        /// Unlike the other overloads, this one copies every field from the given
-                        /// node onto this node and then adds that same node as a child. It returns
-                        /// the value from Nodes.Add instead of a node.
+                        /// Unlike the other overloads, this one adds the given node as a child with
+                        /// the fields it already has, and this node keeps its own. It returns the
+                        /// value from Nodes.Add instead of a node.
                         /// </summary>
                         public virtual System.Int32 Add(ctlTreeNode TreeNode)
                         {
-                                this.Text=TreeNode.Text;
-                                this.Key1=TreeNode.Key1;
-                                this.Key2=TreeNode.Key2;
-                                this.Key3=TreeNode.Key3;
-                                this.Key4=TreeNode.Key4;
-                                this.Key5=TreeNode.Key5;
-                                this.Key6=TreeNode.Key6;
-                                this.Key7=TreeNode.Key7;
-                                this.Key8=TreeNode.Key8;
-                                this.Key9=TreeNode.Key9;
-
-                                this.ID = TreeNode.ID;
-                                this.FK = TreeNode.FK;
-                                this.Level = TreeNode.Level;
-
                           return this.Nodes.Add(TreeNode);
 
                         }

@@ -100,6 +100,32 @@ namespace Windows.Tests
             Assert.Equal(new[] { child, text, given }, parent.Nodes.Cast<ctlTreeNode>());
         }
 
+        [Fact]
+        public void SelectedNodeSelectsTheNodeGivenBelowTheRootLevel()
+        {
+            using (Form form = new Form())
+            {
+                ctlTreeView tree = new ctlTreeView();
+                ctlTreeViewOnline online = new ctlTreeViewOnline();
+                form.Controls.Add(tree);
+                form.Controls.Add(online);
+                ctlTreeNode[] children = new ctlTreeNode[2];
+                for (int i = 0; i < 2; i++)
+                {
+                    ctlTreeNode first = new ctlTreeNode("first"), second = new ctlTreeNode("second");
+                    children[i] = new ctlTreeNode("child");
+                    (i == 0 ? tree.Nodes : online.Nodes).Add(first);
+                    (i == 0 ? tree.Nodes : online.Nodes).Add(second);
+                    second.Nodes.Add(children[i]);
+                }
+
+                tree.SelectedNode = children[0];
+                online.SelectedNode = children[1];
+                Assert.Same(children[0], tree.SelectedNode);
+                Assert.Same(children[1], online.SelectedNode);
+            }
+        }
+
         /// <summary>A point of the tree's client area that shows the node.</summary>
         private static Point At(ctlTreeViewOnline tree, ctlTreeNode node)
         {

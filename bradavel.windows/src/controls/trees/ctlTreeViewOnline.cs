@@ -1051,9 +1051,9 @@ namespace bradavel.windows.controls.trees
             {
                 if (value != null)
                 {
-                    // value.Index is the node's position among its siblings, and it is looked up
-                    // in the root collection.
-                    this.Nodes[value.Index].Selected = true;
+                    // value itself is selected; value.Index is only its position among its
+                    // siblings, so it cannot be looked up in the root collection.
+                    value.Selected = true;
                 }
             }
         }

@@ -62,10 +62,9 @@ namespace bradavel.windows.controls.trees.foundation
                 {
                     if (this.Nodes.Count != 0)
                     {
-                        // The node chosen is the root-level node at the same position as
-                        // value.Index, not value itself. A null value or a tree with no root nodes
-                        // leaves the current selection unchanged.
-                        this.Nodes[value.Index].Selected = true;
+                        // value itself is selected, at whatever level it sits. A null value or a
+                        // tree with no root nodes leaves the current selection unchanged.
+                        value.Selected = true;
                     }
                 }
             }

@@ -268,8 +268,8 @@ namespace bradavel.windows.controls.grids
         /// <summary>
         /// With no DataSource yet, the grid binds to the data set itself, or to a filtered view
         /// when input_WHERE is set. Once a DataSource exists, new data is merged into it when
-        /// input_WithDataMerge is on, and rebound otherwise. A null input_DataSet leaves the grid
-        /// unchanged.
+        /// input_WithDataMerge is on, and rebound otherwise; a filtered merge then shows the merged
+        /// first table through the filter. A null input_DataSet leaves the grid unchanged.
         /// </summary>
         private bool LoadGrid()
         {
@@ -324,8 +324,9 @@ namespace bradavel.windows.controls.grids
                                 ((DataSet)this.DataSource).Tables[dataTable1.TableName].AcceptChanges();
                             }
 
-                            // Repaints the rows that are already bound, because the grid is not
-                            // rebound after a merge.
+                            // The bound data set still holds every row of an unfiltered load, so
+                            // its merged first table is shown through the filter.
+                            this.DataSource = new DataView(((DataSet)this.DataSource).Tables[dataView1.Table.TableName], this.input_WHERE, "", DataViewRowState.CurrentRows);
                             this.Rows.Refresh(RefreshRow.RefreshDisplay, true);
                         }
                         else

@@ -177,6 +177,31 @@ namespace Windows.Tests
         }
 
         [Fact]
+        public void GridsLoadedFirstWithoutAFilterShowOnlyTheFilteredRowsWhenLoadedWithOne()
+        {
+            DataSet set = new DataSet();
+            set.Tables.Add(Exams());
+            using (Form form = new Form())
+            {
+                ctlGridDataSet grid = new ctlGridDataSet { Dock = DockStyle.Fill };
+                ctlGridDataTable gridTable = new ctlGridDataTable { Dock = DockStyle.Fill };
+                form.Controls.Add(grid);
+                form.Controls.Add(gridTable);
+                form.Show();
+                grid.input_DataSet = set;
+                gridTable.input_DataTable = Exams();
+                foreach (string where in new[] { "", "Name = 'Geometry'", "" })
+                {
+                    grid.input_WHERE = gridTable.input_WHERE = where;
+                    grid.Load();
+                    gridTable.Load();
+                    Assert.Equal(where == "" ? 2 : 1, grid.Rows.Count);
+                    Assert.Equal(where == "" ? 2 : 1, gridTable.Rows.Count);
+                }
+            }
+        }
+
+        [Fact]
         public void CsvExportQuotesACellThatHoldsTheSeparator()
         {
             DataTable table = new DataTable("Exams");

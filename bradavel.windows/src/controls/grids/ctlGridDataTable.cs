@@ -320,6 +320,12 @@ namespace bradavel.windows.controls.grids
                             dataTable2.AcceptChanges();
                             dataTable2.Merge(dataTable1, false);
                             dataTable2.AcceptChanges();
+                            // A table bound by an unfiltered load still shows every row, so it is
+                            // shown through the filter.
+                            if (this.DataSource is DataTable)
+                            {
+                                this.DataSource = new DataView(dataTable2, this.input_WHERE, "", DataViewRowState.CurrentRows);
+                            }
                             this.Rows.Refresh(RefreshRow.RefreshDisplay, true);
                         }
                         else

@@ -65,6 +65,21 @@ namespace Platform.Tests
         }
 
         [Fact]
+        public void TheProcessPickerOpenedReadOnlyKeepsItsContextMenuEmpty()
+        {
+            Connect();
+            foreach (string tag in new[] { "READONLY", null })
+            {
+                using (frmProcesses form = new frmProcesses { Tag = tag })
+                {
+                    form.Show();
+                    ctlTreeViewOnline_Processes tree = Find<ctlTreeViewOnline_Processes>(form, "ctlTreeViewOnline_Processes");
+                    Assert.Equal(tag == null, tree.return_ContextMenuStrip.Items.Count != 0);
+                }
+            }
+        }
+
+        [Fact]
         public void MaintainProcesses_TheTreeIsEditedAndTheParametersAndListsOfAProcessAreSaved()
         {
             clsData data = Connect();

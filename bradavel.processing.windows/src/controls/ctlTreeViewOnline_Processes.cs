@@ -73,7 +73,8 @@ namespace bradavel.processing.windows.controls
             input_Database = bradavel.data._Variables.current_clsData.GetDatabase(bradavel.processing.data._Variables.static_Database);
             input_Schema = bradavel.processing.data._Variables.static_Schema;
             input_Table = bradavel.processing.data._Variables.static_table_Processes;
-            input_ShowContextMenu = true;
+            // A tree opened read-only keeps its context menu off.
+            input_ShowContextMenu = !input_IsReadOnly;
             input_Parent = input_Parent;
             input_IsExpanded = true;
             input_NodeIconBitmap = Resources.Node;

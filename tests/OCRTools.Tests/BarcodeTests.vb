@@ -86,6 +86,66 @@ Public Class BarcodeTests
         Assert.Equal("Hi", RS.BarcodeValue)
     End Sub
 
+    ' A Standard 2 of 5 row from its item widths, bar first; its value, or Nothing when refused.
+    Private Shared Function Read2of5(ByVal pWidths As Integer()) As String
+        Dim RS As New RowStatisticBar
+        For i As Integer = 0 To pWidths.Length - 1
+            RS.Items.Add(New RowStatisticBar.Item With {.Black = i Mod 2 = 0, .Width = pWidths(i)})
+        Next
+        Dim BC As Barcode = NewBarcode()
+        Assert.True(BC.PreProcess(RS, BarcodeTypes.Standard2of5))
+        Return If(BC.Process_2of5(RS, BarcodeTypes.Standard2of5), RS.BarcodeValue, Nothing)
+    End Function
+
+    <Fact>
+    Public Sub Standard2of5RefusesAWideStartOrStopBarWhereANarrowOneBelongs()
+        ' Start, 1, the check digit 7 and stop; bars 3 or 9 pixels, spaces 3, one start and one
+        ' stop bar a pixel narrower so the two widest are plain.
+        Dim lWidths As Integer() = {3, 3, 2, 3, 3, 3, 9, 3, 3, 3, 3, 3, 3, 3, 9, 3, 3, 3, 3, 3, 3, 3, 9, 3, 9, 3, 3, 3, 3, 3, 2}
+        Assert.Equal("1", Read2of5(lWidths))
+        ' The last start bar, then the middle stop bar, wide.
+        For Each lItem As Integer In {4, 28}
+            Dim lWide As Integer() = CType(lWidths.Clone(), Integer())
+            lWide(lItem) = 9
+            Assert.Null(Read2of5(lWide))
+        Next
+    End Sub
+
+    ' A row of one orientation from 0 and 20 across, starting at pAt along it.
+    Private Shared Function Placed(ByVal pAt As Integer, ByVal pModules As String, ByVal pVertical As Boolean) As RowStatisticBar
+        Dim RS As RowStatisticBar = Row(pModules)
+        Dim lAt As Integer = pAt
+        For Each lItem As RowStatisticBar.Item In RS.Items
+            lItem.TrueLeft = lAt
+            lItem.TrueRight = lAt + lItem.Width - 1
+            lAt += lItem.Width
+        Next
+        RS.Sequence = pAt
+        If pVertical Then
+            RS.Orientation = RowStatisticBar.RowOrientationTypes.Vertical
+            RS.X2 = 20 : RS.Y1 = pAt : RS.Y2 = lAt - 1
+        Else
+            RS.Y2 = 20 : RS.X1 = pAt : RS.X2 = lAt - 1
+        End If
+        Return RS
+    End Function
+
+    <Fact>
+    Public Sub MergeBarcodesMeasuresEachJoinedGapFromTheBarBeforeIt()
+        For Each lVertical As Boolean In {False, True}
+            Dim BC As Barcode = NewBarcode()
+            BC.SG = New Segment(Date.Now.Day * Date.Now.Month)
+            ' Three pieces of one row of six items each, every piece a space module after the last.
+            BC.SG.BarList.AddRange({Placed(0, "0101101", lVertical), Placed(21, "0110101", lVertical), Placed(42, "0101011", lVertical)})
+            BC.MergeBarcodes()
+            Assert.Equal(1, BC.SG.BarList.Count)
+            Dim lItems As ArrayList = DirectCast(BC.SG.BarList(0), RowStatisticBar).Items
+            Assert.Equal(18, lItems.Count)
+            Assert.Equal(5, DirectCast(lItems(6), RowStatisticBar.Item).Width)
+            Assert.Equal(5, DirectCast(lItems(12), RowStatisticBar.Item).Width)
+        Next
+    End Sub
+
     ' T E S T 9 3 and the check character C "+".
     Private Const TEST93 As String = "110100110110010010110101100110100110100001010101000010101110110"
 

@@ -204,9 +204,10 @@ namespace Manage.Tests
                 Menu(form, group, 2, "Question " + id, "ToolStripMenuItem_AddVideo", OpenFile(file));
             }
             clsExam shown = new clsExam(data, exam);
+            briraRo.data.video.clsVideo[] videos = { shown.Videos.Single(), shown.Questions.Single().Videos.Single() };
             // The exam's video has no question, and the question's video no exam.
-            Assert.Equal(new[] { exam, 0, 0, question }, new[] { shown.Videos.Single().FK_Exam, shown.Videos.Single().FK_Question, shown.Questions.Single().Videos.Single().FK_Exam, shown.Questions.Single().Videos.Single().FK_Question });
-            foreach (briraRo.data.video.clsVideo video in new[] { shown.Videos.Single(), shown.Questions.Single().Videos.Single() })
+            Assert.Equal(new[] { exam, 0, 0, question }, new[] { videos[0].FK_Exam, videos[0].FK_Question, videos[1].FK_Exam, videos[1].FK_Question });
+            foreach (briraRo.data.video.clsVideo video in videos)
             {
                 Assert.Equal(System.IO.File.ReadAllBytes(file), new System.Net.WebClient().DownloadData(video.VideoURLComplete));
                 using (System.Drawing.Image thumbnail = System.Drawing.Image.FromStream(new MemoryStream(new System.Net.WebClient().DownloadData(video.VideoThumbnailURLComplete))))
@@ -324,8 +325,9 @@ namespace Manage.Tests
             int exam = NewExam(NewGroup());
             new clsPictures(data).Create(V.static_attribute_Pictures_FK_Exam, exam, new System.Drawing.Bitmap(1024, 768), "picture.png");
 
-            string url = new clsExam(data, exam).Pictures.Single().PictureURLComplete;
-            Assert.Equal(new[] { exam, 0 }, new[] { new clsExam(data, exam).Pictures.Single().FK_Exam, new clsExam(data, exam).Pictures.Single().FK_Question });
+            briraRo.data.picture.clsPicture picture = new clsExam(data, exam).Pictures.Single();
+            string url = picture.PictureURLComplete;
+            Assert.Equal(new[] { exam, 0 }, new[] { picture.FK_Exam, picture.FK_Question });
             using (System.Drawing.Image shown = System.Drawing.Image.FromStream(new MemoryStream(new System.Net.WebClient().DownloadData(url))))
                 Assert.Equal(800, shown.Width);
         }

@@ -71,7 +71,6 @@ namespace bradavel.data.mysql
 
         private bool private_Disposed = false;
         private System.ComponentModel.Component private_Component = new System.ComponentModel.Component();
-        private string private_QueryThreading = "";
 
         #endregion
 

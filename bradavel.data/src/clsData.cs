@@ -45,6 +45,7 @@ namespace bradavel.data
         private string private_Database = "";
         private string private_Username = "";
         private string private_Password = "";
+        private string private_WebserviceType = "";
 
         private IntPtr private_IntPtrHandle;
         private bool private_Disposed = false;
@@ -732,8 +733,8 @@ namespace bradavel.data
             {
                 // Compared case-sensitively with "SQLServer" and "MySQL". Any other value builds
                 // nothing and leaves return_ConnectionType at its default, yet DataChanged still
-                // fires. The same name must be passed again to the overloads that take a service
-                // type, because it is not stored.
+                // fires. The name is kept for the overloads that take no service type.
+                this.private_WebserviceType = _WebserviceType;
                 if (_WebserviceType == "SQLServer")
                 {
                     this.return_ConnectionClass = new webservices.bradavel._data.SQLServer.SQLServer();
@@ -1041,11 +1042,9 @@ namespace bradavel.data
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
-                // Every Webservice read through this overload is routed to the "SQLServer" service
-                // with an empty table name and schema. For an instance built with web service type
-                // "MySQL", the cast in that overload throws InvalidCastException. Only the
-                // overloads that take a service type explicitly can reach the MySQL service.
-                return this.GetDataTable(_Query, "SQLServer", "", "", false);
+                // Every Webservice read through this overload goes to the service the instance was
+                // built with, with an empty table name and schema.
+                return this.GetDataTable(_Query, this.private_WebserviceType, "", "", false);
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ProxyData)
             {
@@ -1114,10 +1113,9 @@ namespace bradavel.data
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
-                // Same route as the query-only overload: Webservice goes through the "SQLServer"
-                // service with an empty schema. A "MySQL" web service instance therefore throws
-                // InvalidCastException here.
-                return this.GetDataTable(_Query, "SQLServer", _DataTableName, "", false);
+                // Same route as the query-only overload: Webservice goes through the service the
+                // instance was built with, with an empty schema.
+                return this.GetDataTable(_Query, this.private_WebserviceType, _DataTableName, "", false);
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ProxyData)
             {
@@ -1154,9 +1152,8 @@ namespace bradavel.data
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
-                // The load-schema flag is forwarded, but the service name is still fixed to
-                // "SQLServer" and the schema is empty.
-                return this.GetDataTable(_Query, "SQLServer", _DataTableName, "", _WithDataTableLoadSchema);
+                // The load-schema flag is forwarded, and the schema is empty.
+                return this.GetDataTable(_Query, this.private_WebserviceType, _DataTableName, "", _WithDataTableLoadSchema);
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ProxyData)
             {
@@ -1213,9 +1210,9 @@ namespace bradavel.data
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
-                // Webservice reads use the "SQLServer" service with load-schema false. This is the
-                // only difference from the four-argument form below.
-                return this.GetDataTable(_Query, "SQLServer", _DataTableName, _DataTableSchema, false);
+                // Webservice reads use load-schema false. This is the only difference from the
+                // four-argument form below.
+                return this.GetDataTable(_Query, this.private_WebserviceType, _DataTableName, _DataTableSchema, false);
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ProxyData)
             {
@@ -1250,7 +1247,7 @@ namespace bradavel.data
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
-                return this.GetDataTable(_Query, "SQLServer", _DataTableName, _DataTableSchema, _WithDataTableLoadSchema);
+                return this.GetDataTable(_Query, this.private_WebserviceType, _DataTableName, _DataTableSchema, _WithDataTableLoadSchema);
             }
             else if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ProxyData)
             {
@@ -2756,10 +2753,9 @@ namespace bradavel.data
             }
             if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
-                // Routed to the overload that takes a service type, with "SQLServer" fixed. Only
-                // an instance built with that web service type can run queries through this
-                // method; a "MySQL" instance throws InvalidCastException in the cast there.
-                this.ExecuteQuery(_Query, "SQLServer");
+                // Routed to the overload that takes a service type, with the service the instance
+                // was built with.
+                this.ExecuteQuery(_Query, this.private_WebserviceType);
             }
             if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ProxyData)
             {
@@ -3536,10 +3532,10 @@ namespace bradavel.data
         /// <param name="_WithDataTableLoadSchema">BO A bool value indicating whether this object is with data table load schema.</param>
         public System.Data.DataTable GetDataTable(string _Query, string _WebserviceType, string _DataTableName, string _DataTableSchema, bool _WithDataTableLoadSchema)
         {
-            // The shorter GetDataTable overloads call this method with "SQLServer" for Webservice
-            // instances. For SQLServer, SQLAzure and MySQL the service type is never read and the
-            // flag goes straight to the connection class. SQLCE and ProxyData fall through to the
-            // final throw.
+            // The shorter GetDataTable overloads call this method with the instance's own service
+            // type for Webservice instances. For SQLServer, SQLAzure and MySQL the service type
+            // is never read and the flag goes straight to the connection class. SQLCE and
+            // ProxyData fall through to the final throw.
             if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLServer)
             {
                 return ((bradavel.data.sqlserver.clsSQLServer)this.return_ConnectionClass).GetDataTable(_Query, _DataTableName, _DataTableSchema, _WithDataTableLoadSchema);
@@ -3641,8 +3637,8 @@ namespace bradavel.data
             // The service type must equal "SQLServer" or "MySQL" exactly, including case. Any
             // other value makes the call do nothing, with no exception. It must also name the same
             // service class the constructor built, because the cast below throws
-            // InvalidCastException when the instance holds the other one. The instance does not
-            // remember which name it was built with.
+            // InvalidCastException when the instance holds the other one. ExecuteQuery(string)
+            // passes the name the instance was built with.
             if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
                 if (_WebserviceType == "SQLServer")

@@ -49,9 +49,12 @@ namespace Data.Tests
             // The MySQL service reaches the same table on MariaDB, in MySQL's own SQL.
             clsData mySql = new clsData(clsEnums.ConnectionTypes.Webservice, "MySQL", Servers.Host + ";port=" + Servers.Setting("DATA_TESTS_MYSQL_PORT", "3306"), "_reporting",
                 Servers.Setting("DATA_TESTS_MYSQL_USER", "briraro"), Servers.Setting("DATA_TESTS_MYSQL_PASSWORD", "briraro"));
-            DataSet set = mySql.GetDataSet("SELECT `Group` FROM Groups WHERE `Group` = 'remote-tests webservice'", "MySQL", "Reporting", "Groups", false);
+            string mySelect = "SELECT `Group` FROM Groups WHERE `Group` = 'remote-tests webservice'";
+            DataSet set = mySql.GetDataSet(mySelect, "MySQL", "Reporting", "Groups", false);
             Assert.Single(set.Tables["Groups"].Rows);
-            mySql.ExecuteQuery("DELETE FROM Groups WHERE `Group` = 'remote-tests webservice'", "MySQL");
+            // The forms without a service type use the service the instance was built with.
+            Assert.Single(mySql.GetDataTable(mySelect).Rows);
+            mySql.ExecuteQuery("DELETE FROM Groups WHERE `Group` = 'remote-tests webservice'");
 
             Assert.Empty(sqlServer.GetDataTable(select).Rows);
         }

@@ -2768,8 +2768,7 @@ namespace bradavel.data
         public void ExecuteQuery(string _Query, object _SqlTransaction)
         {
             // A string second argument, or a null literal, binds to ExecuteQuery(string, string)
-            // instead. SQLCE and Webservice have no branch here and run nothing; ORACLE and
-            // ProxyData throw.
+            // instead. ORACLE, SQLCE, Webservice and ProxyData throw.
             if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLServer)
             {
                 ((bradavel.data.sqlserver.clsSQLServer)this.return_ConnectionClass).ExecuteQuery(_Query, (SqlTransaction)_SqlTransaction);
@@ -2786,7 +2785,7 @@ namespace bradavel.data
             {
                 throw new System.NotImplementedException();
             }
-            if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ProxyData)
+            if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ProxyData || this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLCE || this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
                 throw new System.NotImplementedException();
             }
@@ -2827,8 +2826,8 @@ namespace bradavel.data
         public void ExecuteSQLFile(string _SQLFile, object _SqlTransaction)
         {
             // A List<string[]> second argument binds to the replacement overload instead, and so
-            // does a null literal, because List<string[]> is more specific than object. SQLCE,
-            // Webservice and ProxyData run nothing here.
+            // does a null literal, because List<string[]> is more specific than object. ORACLE,
+            // SQLCE and Webservice throw; ProxyData runs nothing here.
             if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLServer)
             {
                 ((bradavel.data.sqlserver.clsSQLServer)this.return_ConnectionClass).ExecuteSQLFile(_SQLFile, (SqlTransaction)_SqlTransaction);
@@ -2841,7 +2840,7 @@ namespace bradavel.data
             {
                 ((bradavel.data.mysql.clsMySQL)this.return_ConnectionClass).ExecuteSQLFile(_SQLFile, (MySqlTransaction)_SqlTransaction);
             }
-            if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ORACLE)
+            if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.ORACLE || this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLCE || this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
                 throw new System.NotImplementedException();
             }
@@ -2885,7 +2884,7 @@ namespace bradavel.data
         public void ExecuteSQLFile(string _SQLFile, object _SqlTransaction, List<string[]> _Replaces)
         {
             // SQLCE throws here, although ExecuteSQLFile(string, List<string[]>) accepts it.
-            // Webservice and ProxyData run nothing.
+            // Webservice throws too; ProxyData runs nothing.
             if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLServer)
             {
                 ((bradavel.data.sqlserver.clsSQLServer)this.return_ConnectionClass).ExecuteSQLFile(_SQLFile, (SqlTransaction)_SqlTransaction, _Replaces);
@@ -2902,7 +2901,7 @@ namespace bradavel.data
             {
                 throw new System.NotImplementedException();
             }
-            if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLCE)
+            if (this.return_ConnectionType == enums.clsEnums.ConnectionTypes.SQLCE || this.return_ConnectionType == enums.clsEnums.ConnectionTypes.Webservice)
             {
                 throw new System.NotImplementedException();
             }

@@ -21,6 +21,9 @@ namespace Data.Tests
 
             // SaveData(ref DataTable) leaves the insert to the command builder attached to its adapter.
             Rows.SaveAndCheck(data, "SELECT * FROM [Tests].[dbo].[Items]", byRef: true);
+
+            // SQLCE runs nothing within a transaction, and says so.
+            Assert.Throws<System.NotImplementedException>(() => data.ExecuteQuery("DELETE FROM [Tests].[dbo].[Items]", (object)null));
         }
     }
 

@@ -22,6 +22,9 @@ namespace Data.Tests
             // SaveData(ref DataTable) leaves the insert to the command builder attached to its adapter.
             Rows.SaveAndCheck(data, "SELECT * FROM [Tests].[dbo].[Items]", byRef: true);
 
+            // The single-value save stores text as it is, leading zeros included.
+            data.SaveData(1, "007", "Name", "Tests", "dbo", "Items");
+            Assert.Equal("007", data.GetDataTable("SELECT [Name] FROM [Tests].[dbo].[Items] WHERE [ID] = 1").Rows[0][0]);
             // SQLCE runs nothing within a transaction, and says so.
             Assert.Throws<System.NotImplementedException>(() => data.ExecuteQuery("DELETE FROM [Tests].[dbo].[Items]", (object)null));
         }

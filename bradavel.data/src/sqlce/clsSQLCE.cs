@@ -533,9 +533,10 @@ namespace bradavel.data.sqlce
 
             _Query = " UPDATE [" + _Schema.Replace("[", "").Replace("]", "") + "].[" + _Table.Replace("[", "").Replace("]", "") + "] ";
 
-            // A value whose text parses as decimal is sent as a decimal, so "5" writes the number
-            // 5. Anything else is sent as its text. A null _Value throws at ToString.
-            if (decimal.TryParse(_Value.ToString(), out _Result))
+            // A value that is not text and whose text parses as decimal is sent as a decimal, so 5
+            // writes the number 5. Text, such as "007", and anything else is sent as its text. A
+            // null _Value throws at ToString.
+            if (!(_Value is string) && decimal.TryParse(_Value.ToString(), out _Result))
             {
                 _Query += "SET [" + _Column.Replace("[", "").Replace("]", "") + "] = @Value ";
                 _Parameter = _Result;

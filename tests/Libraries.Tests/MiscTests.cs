@@ -61,6 +61,19 @@ namespace Libraries.Tests
         }
 
         [Fact]
+        public void SkippedRunsAreCaughtUpOverALongGapWithTheOffsetInItsOwnUnit()
+        {
+            clsPeriodicities p = new clsPeriodicities { input_RunMissedDates = false };
+            DateTime now = DateTime.Now;
+            // A one-second series thirty days behind: one call per missed second would overflow the stack.
+            Assert.InRange(p.GetNextSchedule(now.AddDays(-30), F.second, 1, 0), now, DateTime.Now.AddSeconds(2));
+            // 11 minutes behind a 10-minute series with a 30-second offset is missed, so the next run lies ahead.
+            Assert.InRange(p.GetNextSchedule(now.AddMinutes(-11), F.minute, 10, 30, F.second), now.AddMinutes(9), now.AddMinutes(11));
+            Assert.InRange(p.GetNextSchedule(now.AddHours(-3), F.hour, 2, 30, F.minute), now.AddHours(1.5), now.AddHours(2.5));
+            Assert.InRange(p.GetNextSchedule(now.AddDays(-2), F.day, 1, 3, F.hour, DF.daily), now.AddHours(5), now.AddHours(7));
+        }
+
+        [Fact]
         public void ImageIsResizedConvertedAndThumbnailedAndVideoGivesAThumbnail()
         {
             string picture = Path.Combine(folder, "picture.jpg"), video = Path.Combine(folder, "video.mp4");

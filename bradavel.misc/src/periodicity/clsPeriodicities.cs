@@ -534,8 +534,10 @@ namespace bradavel.misc.periodicity
                 if (_OffsetFrequency == clsEnums.Frequencies.second)
                 {
                     // Each skipped step also adds the offset, so a nonzero offset builds up once
-                    // per skipped step.
-                    return GetNext_second(_LastSchedule.AddSeconds(_Series).AddSeconds(_Offset), _Frequency, _Series, _Offset, _OffsetFrequency);
+                    // per skipped step. The steps that stay missed are skipped in one call, so a
+                    // long gap does not recurse once per step.
+                    double tmpSteps = Math.Max(1, Math.Floor(((DateTime.Now - _LastSchedule).TotalSeconds - this.input_RunMissedDatesTolerance_second * _Series - _Offset) / (_Series + _Offset)));
+                    return GetNext_second(_LastSchedule.AddSeconds(tmpSteps * _Series).AddSeconds(tmpSteps * _Offset), _Frequency, _Series, _Offset, _OffsetFrequency);
                 }
             }
             else
@@ -566,19 +568,21 @@ namespace bradavel.misc.periodicity
             double _Offset, 
             clsEnums.Frequencies _OffsetFrequency)
         {
-            // The offset is added to a count of minutes even when its unit is seconds, so a second
-            // offset moves this threshold by that many minutes.
-            if (this.input_RunMissedDates == false && (DateTime.Now - _LastSchedule).TotalMinutes > this.input_RunMissedDatesTolerance_minute * _Series + _Offset)
+            // The offset is counted in minutes here, a second offset as its part of a minute.
+            double tmpOffset = (_OffsetFrequency == bradavel.misc.enums.clsEnums.Frequencies.second) ? _Offset / 60 : _Offset;
+            if (this.input_RunMissedDates == false && (DateTime.Now - _LastSchedule).TotalMinutes > this.input_RunMissedDatesTolerance_minute * _Series + tmpOffset)
             {
+                // The steps that stay missed are skipped in one call, as in GetNext_second.
+                double tmpSteps = Math.Max(1, Math.Floor(((DateTime.Now - _LastSchedule).TotalMinutes - this.input_RunMissedDatesTolerance_minute * _Series - tmpOffset) / (_Series + tmpOffset)));
                 if (_OffsetFrequency == bradavel.misc.enums.clsEnums.Frequencies.second)
                 {
                     // Each catch-up step adds the series and the offset again, so the offset
                     // builds up per skipped step.
-                    return GetNext_minute(_LastSchedule.AddMinutes(_Series).AddSeconds(_Offset), _Frequency, _Series, _Offset, _OffsetFrequency);
+                    return GetNext_minute(_LastSchedule.AddMinutes(tmpSteps * _Series).AddSeconds(tmpSteps * _Offset), _Frequency, _Series, _Offset, _OffsetFrequency);
                 }
                 if (_OffsetFrequency == bradavel.misc.enums.clsEnums.Frequencies.minute)
                 {
-                    return GetNext_minute(_LastSchedule.AddMinutes(_Series).AddMinutes(_Offset), _Frequency, _Series, _Offset, _OffsetFrequency);
+                    return GetNext_minute(_LastSchedule.AddMinutes(tmpSteps * _Series).AddMinutes(tmpSteps * _Offset), _Frequency, _Series, _Offset, _OffsetFrequency);
                 }
             }
             else
@@ -613,16 +617,19 @@ namespace bradavel.misc.periodicity
             double _Offset,
             clsEnums.Frequencies _OffsetFrequency)
         {
-            // The offset is added to a count of hours even when its unit is minutes.
-            if (this.input_RunMissedDates == false && (DateTime.Now - _LastSchedule).TotalHours > this.input_RunMissedDatesTolerance_hour * _Series + _Offset)
+            // The offset is counted in hours here, a minute offset as its part of an hour.
+            double tmpOffset = (_OffsetFrequency == bradavel.misc.enums.clsEnums.Frequencies.minute) ? _Offset / 60 : _Offset;
+            if (this.input_RunMissedDates == false && (DateTime.Now - _LastSchedule).TotalHours > this.input_RunMissedDatesTolerance_hour * _Series + tmpOffset)
             {
+                // The steps that stay missed are skipped in one call, as in GetNext_second.
+                double tmpSteps = Math.Max(1, Math.Floor(((DateTime.Now - _LastSchedule).TotalHours - this.input_RunMissedDatesTolerance_hour * _Series - tmpOffset) / (_Series + tmpOffset)));
                 if (_OffsetFrequency == bradavel.misc.enums.clsEnums.Frequencies.minute)
                 {
-                    return GetNext_hour(_LastSchedule.AddHours(_Series).AddMinutes(_Offset), _Frequency, _Series, _Offset, _OffsetFrequency);
+                    return GetNext_hour(_LastSchedule.AddHours(tmpSteps * _Series).AddMinutes(tmpSteps * _Offset), _Frequency, _Series, _Offset, _OffsetFrequency);
                 }
                 if (_OffsetFrequency == bradavel.misc.enums.clsEnums.Frequencies.hour)
                 {
-                    return GetNext_hour(_LastSchedule.AddHours(_Series).AddHours(_Offset), _Frequency, _Series, _Offset, _OffsetFrequency); 
+                    return GetNext_hour(_LastSchedule.AddHours(tmpSteps * _Series).AddHours(tmpSteps * _Offset), _Frequency, _Series, _Offset, _OffsetFrequency); 
                 }
             }
             else
@@ -661,9 +668,9 @@ namespace bradavel.misc.periodicity
             Boolean _OnlyWorkdays,
             Boolean _OnlyWhenPreviousDayIsWorkday)
         {
-            // Elapsed days are compared with tolerance × series + offset, whatever the offset unit
-            // is.
-            if (this.input_RunMissedDates == false && (DateTime.Now - _LastSchedule).TotalDays > this.input_RunMissedDatesTolerance_day * _Series + _Offset)
+            // Elapsed days are compared with tolerance × series + offset, an hour offset counted as
+            // its part of a day.
+            if (this.input_RunMissedDates == false && (DateTime.Now - _LastSchedule).TotalDays > this.input_RunMissedDatesTolerance_day * _Series + ((_OffsetFrequency == clsEnums.Frequencies.hour) ? _Offset / 24 : _Offset))
             {
                 // Every day
                 if (_DayFrequency == clsEnums.DayFrequencies.daily)

@@ -202,6 +202,40 @@ namespace Windows.Tests
         }
 
         [Fact]
+        public void AMergingLoadMatchesRowsByTheIDColumnSetForTheGrid()
+        {
+            Func<string, DataSet> ranked = name =>
+            {
+                DataTable table = new DataTable("Exams");
+                table.Columns.Add("Category", typeof(string));
+                table.Columns.Add("ID", typeof(int));
+                table.Columns.Add("Name", typeof(string));
+                table.Rows.Add("Math", 1, "Algebra");
+                table.Rows.Add("Math", 2, name);
+                DataSet set = new DataSet();
+                set.Tables.Add(table);
+                return set;
+            };
+            using (Form form = new Form())
+            {
+                ctlGridDataSet grid = new ctlGridDataSet { Dock = DockStyle.Fill, input_IDColumn = 1 };
+                ctlGridDataTable gridTable = new ctlGridDataTable { Dock = DockStyle.Fill, input_IDColumn = 1 };
+                form.Controls.Add(grid);
+                form.Controls.Add(gridTable);
+                form.Show();
+                foreach (string name in new[] { "Geometry", "Geometry II" })
+                {
+                    grid.input_DataSet = ranked(name);
+                    gridTable.input_DataTable = ranked(name).Tables[0];
+                    grid.Load();
+                    gridTable.Load();
+                }
+                Assert.Equal(new object[] { "Algebra", "Geometry II" }, grid.Rows.Cast<Infragistics.Win.UltraWinGrid.UltraGridRow>().Select(r => r.Cells["Name"].Value).ToArray());
+                Assert.Equal(new object[] { "Algebra", "Geometry II" }, gridTable.Rows.Cast<Infragistics.Win.UltraWinGrid.UltraGridRow>().Select(r => r.Cells["Name"].Value).ToArray());
+            }
+        }
+
+        [Fact]
         public void CsvExportQuotesACellThatHoldsTheSeparator()
         {
             DataTable table = new DataTable("Exams");

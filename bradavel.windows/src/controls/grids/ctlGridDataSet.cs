@@ -313,10 +313,10 @@ namespace bradavel.windows.controls.grids
                                 if (dataTable1.PrimaryKey == null || dataTable1.PrimaryKey.Length == 0)
                                 {
                                     // Merge matches rows by primary key. Without one, rows would
-                                    // be appended instead of updated, so the first column serves
-                                    // as the key. For example, a row with key 5 overwrites the
+                                    // be appended instead of updated, so the ID column serves as
+                                    // the key. For example, a row with key 5 overwrites the
                                     // existing row with key 5.
-                                    dataTable1.PrimaryKey = new DataColumn[] { dataTable1.Columns[0] };
+                                    dataTable1.PrimaryKey = new DataColumn[] { dataTable1.Columns[this.input_IDColumn] };
                                 }
 
                                 ((DataSet)this.DataSource).Tables[dataTable1.TableName].AcceptChanges();
@@ -354,7 +354,7 @@ namespace bradavel.windows.controls.grids
                                 DataTable dataTable1 = (DataTable)dataTable2;
                                 if (dataTable1.PrimaryKey == null || dataTable1.PrimaryKey.Length == 0)
                                 {
-                                    dataTable1.PrimaryKey = new DataColumn[] { dataTable1.Columns[0] };
+                                    dataTable1.PrimaryKey = new DataColumn[] { dataTable1.Columns[this.input_IDColumn] };
                                 }
 
                                 ((DataSet)this.DataSource).Tables[dataTable1.TableName].AcceptChanges();

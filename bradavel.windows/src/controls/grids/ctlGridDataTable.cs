@@ -303,11 +303,11 @@ namespace bradavel.windows.controls.grids
                         if (this.input_WithDataMerge && dataView1.Count != 0)
                         {
                             // Without a primary key, Merge would append duplicate rows instead of
-                            // updating matching ones. The first column becomes the key, and it
-                            // must be unique.
+                            // updating matching ones. The ID column becomes the key, and it must
+                            // be unique.
                             if (this.input_DataTable.PrimaryKey == null || this.input_DataTable.PrimaryKey.Length == 0)
                             {
-                                this.input_DataTable.PrimaryKey = new DataColumn[] { this.input_DataTable.Columns[0] };
+                                this.input_DataTable.PrimaryKey = new DataColumn[] { this.input_DataTable.Columns[this.input_IDColumn] };
                             }
 
                             DataTable dataTable1 = this.input_DataTable.Clone();
@@ -348,7 +348,7 @@ namespace bradavel.windows.controls.grids
                         {
                             if (this.input_DataTable.PrimaryKey == null || this.input_DataTable.PrimaryKey.Length == 0)
                             {
-                                this.input_DataTable.PrimaryKey = new DataColumn[] { this.input_DataTable.Columns[0] };
+                                this.input_DataTable.PrimaryKey = new DataColumn[] { this.input_DataTable.Columns[this.input_IDColumn] };
                             }
 
                             DataTable dataTable2 = GetMergeTarget();

@@ -11,6 +11,14 @@ namespace Data.Tests
         private readonly string folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "data-tests-exchange")).FullName;
 
         [Fact]
+        public void UmlautsBecomeCharacterReferencesThatAnXmlParserReadsBack()
+        {
+            System.Xml.XmlDocument document = new System.Xml.XmlDocument();
+            document.LoadXml("<Text>" + new bradavel.data.xml.clsXML().ReplaceNotValidXMLCharacters("Größe Übung") + "</Text>");
+            Assert.Equal("Größe Übung", document.DocumentElement.InnerText);
+        }
+
+        [Fact]
         public void DelimitedFileIsReadIntoADataSet()
         {
             string file = Path.Combine(folder, "items.csv");

@@ -282,19 +282,17 @@ namespace bradavel.data.xml
 
         #region ReplaceNotValidXMLCharacters ==============================================
         /// <summary>
-        /// Replaces the German umlauts and ß with numeric character references. The references have
-        /// no closing semicolon, so an XML parser will reject them unless the text is
-        /// post-processed.
+        /// Replaces the German umlauts and ß with numeric character references.
         /// </summary>
         public  string ReplaceNotValidXMLCharacters(string _String)
         {
-            _String = _String.Replace("Ä", "&#196");
-            _String = _String.Replace("Ö", "&#214");
-            _String = _String.Replace("Ü", "&#220");
-            _String = _String.Replace("ä", "&#228");
-            _String = _String.Replace("ö", "&#246");
-            _String = _String.Replace("ü", "&#252");
-            _String = _String.Replace("ß", "&#223");
+            _String = _String.Replace("Ä", "&#196;");
+            _String = _String.Replace("Ö", "&#214;");
+            _String = _String.Replace("Ü", "&#220;");
+            _String = _String.Replace("ä", "&#228;");
+            _String = _String.Replace("ö", "&#246;");
+            _String = _String.Replace("ü", "&#252;");
+            _String = _String.Replace("ß", "&#223;");
 
             return _String;
         }

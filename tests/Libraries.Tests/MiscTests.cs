@@ -71,6 +71,7 @@ namespace Libraries.Tests
             Assert.InRange(p.GetNextSchedule(now.AddMinutes(-11), F.minute, 10, 30, F.second), now.AddMinutes(9), now.AddMinutes(11));
             Assert.InRange(p.GetNextSchedule(now.AddHours(-3), F.hour, 2, 30, F.minute), now.AddHours(1.5), now.AddHours(2.5));
             Assert.InRange(p.GetNextSchedule(now.AddDays(-2), F.day, 1, 3, F.hour, DF.daily), now.AddHours(5), now.AddHours(7));
+            Assert.InRange(p.GetNextSchedule(now.AddDays(-18), F.week, 2, 1, F.week), now.AddDays(2), now.AddDays(4));
         }
 
         [Fact]

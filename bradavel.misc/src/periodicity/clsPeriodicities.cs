@@ -1712,9 +1712,9 @@ namespace bradavel.misc.periodicity
             double _Offset, 
             clsEnums.Frequencies _OffsetFrequency)
         {
-            // A week is counted as 7 × series days in the missed-run test. The offset is added as
-            // days even for a week offset unit.
-            if (this.input_RunMissedDates == false && (DateTime.Now - _LastSchedule).TotalDays > this.input_RunMissedDatesTolerance_week * (7 * _Series) + _Offset)
+            // A week is counted as 7 × series days in the missed-run test, and a week offset as 7
+            // days.
+            if (this.input_RunMissedDates == false && (DateTime.Now - _LastSchedule).TotalDays > this.input_RunMissedDatesTolerance_week * (7 * _Series) + ((_OffsetFrequency == clsEnums.Frequencies.week) ? _Offset * 7 : _Offset))
             {
                 if (_OffsetFrequency == bradavel.misc.enums.clsEnums.Frequencies.day)
                 {
